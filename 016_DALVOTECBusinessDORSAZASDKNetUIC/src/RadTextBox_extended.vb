@@ -1,0 +1,17 @@
+Imports Telerik.WinControls.UI
+
+''' <summary>
+''' Selects all text on focus so new typing replaces the existing content.
+''' </summary>
+Public Class RadTextBox_extended
+    Inherits Telerik.WinControls.UI.RadTextBox
+
+    Private Sub ToggleStateChanging_Extended()
+        Call Me.SelectAll()
+    End Sub
+
+    Private Sub Me_GotFocus(sender As Object, e As EventArgs) Handles Me.GotFocus
+        Call ToggleStateChanging_Extended()
+    End Sub
+
+End Class

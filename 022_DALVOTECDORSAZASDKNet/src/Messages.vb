@@ -1,0 +1,7 @@
+Imports DALVOTEC.Business
+''' <summary>
+''' Declares no members.
+''' </summary>
+Public Class Messages
+
+End Class
