@@ -352,6 +352,7 @@ Partial Public Class DFCache
         Second = 0
         Minute = 1
         Hour = 2
+        Hours = 2
         Day = 3
         Week = 4
         Month = 5
@@ -360,6 +361,7 @@ Partial Public Class DFCache
 
     Public Enum Store
         RAM = 0
+        Memory = 0
         Database = 10
     End Enum
 
@@ -610,11 +612,14 @@ Partial Public Class DFCache
         End Get
         Set(ByVal value As String)
             ' Each assignment replaces the wrapper. A value containing the Jet OLE DB provider
-            ' name, in any case, selects Jet syntax, and anything else selects SQL Server syntax.
+            ' name, in any case, selects Jet syntax, a MySQL one MySql syntax, and anything else
+            ' selects SQL Server syntax.
             ' A Nothing value throws on ToLower.
             myWrapper = New DALVOTEC.Business.DataBase.OleDB.Wrapper(value)
             If value.ToLower.Contains("Microsoft.Jet.OLEDB".ToLower) Then
                 myWrapper.Database = DALVOTEC.Business.DataBase.Utilities.Formatter.SqlSyntax.Jet4X
+            ElseIf DALVOTEC.Business.DataBase.Utilities.Helper.Database(value) = DALVOTEC.Business.DataBase.Utilities.Formatter.SqlSyntax.MySql Then
+                myWrapper.Database = DALVOTEC.Business.DataBase.Utilities.Formatter.SqlSyntax.MySql
             Else
                 myWrapper.Database = DALVOTEC.Business.DataBase.Utilities.Formatter.SqlSyntax.SqlServer
             End If
@@ -653,11 +658,16 @@ Partial Public Class DFCache
                         If Not directWrite Then
                             ' The old row is removed before the insert, so each full-path id has
                             ' at most one row.
-                            myWrapper.execute("delete from [" & TableName & "] where [id] = " & DALVOTEC.Business.DataBase.Utilities.Formatter.Convert.String(calculate_object_name_fullPath(cacheID, id)))
+                            myWrapper.execute("delete from [" & TableName & "] where [id] = " & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert().String(calculate_object_name_fullPath(cacheID, id)))
                             Dim b() As Byte = Nothing
                             DALVOTEC.Business.Utilities.Security.Encryption.Serialization.Memory.Do(itm, b)
+                            ' The MySQL client takes the same statement through the wrapper, with a
+                            ' MySQL parameter in place of the OLE DB one.
+                            If myWrapper.Database = DALVOTEC.Business.DataBase.Utilities.Formatter.SqlSyntax.MySql Then
+                                myWrapper.execute("INSERT INTO [" & TableName & "] ([id] , [value]) VALUES (" & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert().String(calculate_object_name_fullPath(cacheID, id)) & ",?)", New MySql.Data.MySqlClient.MySqlParameter("@Data", b))
+                            Else
                             Dim cn As New OleDbConnection(Me.ConnectionString)
-                            Dim cmd As New OleDbCommand("INSERT INTO [" & TableName & "] ([id] , [value]) VALUES (" & DALVOTEC.Business.DataBase.Utilities.Formatter.Convert.String(calculate_object_name_fullPath(cacheID, id)) & ",?)", cn)
+                            Dim cmd As New OleDbCommand("INSERT INTO [" & TableName & "] ([id] , [value]) VALUES (" & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert().String(calculate_object_name_fullPath(cacheID, id)) & ",?)", cn)
                             ' The serialized item is passed as a binary parameter. Only the id is
                             ' concatenated into the SQL text.
                             Dim p As New OleDbParameter("@Data", OleDb.OleDbType.LongVarBinary, b.Length, ParameterDirection.Input, False, 0, 0, Nothing, DataRowVersion.Current, b)
@@ -665,6 +675,7 @@ Partial Public Class DFCache
                             cn.Open()
                             cmd.ExecuteNonQuery()
                             cn.Close()
+                            End If
                         End If
                         ' In Database mode the pipeline keeps only the key, with Nothing as its
                         ' value. The serialized Item lives in the table row.
@@ -715,7 +726,7 @@ Partial Public Class DFCache
                         itm = CType(pln.Items(calculate_object_name(cacheID, id)), Item)
                     Case Store.Database
                         Try
-                            Dim dr As DataRow = myWrapper.get_DataRow("SELECT [value] FROM [" & TableName & "] WHERE [id] = " & DALVOTEC.Business.DataBase.Utilities.Formatter.Convert.String(calculate_object_name_fullPath(cacheID, id)))
+                            Dim dr As DataRow = myWrapper.get_DataRow("SELECT [value] FROM [" & TableName & "] WHERE [id] = " & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert().String(calculate_object_name_fullPath(cacheID, id)))
                             If Not dr Is Nothing Then
                                 If DALVOTEC.Business.DataBase.Utilities.Formatter.Contains.AnyData(dr("value")) Then
                                     itm = CType(Dalvotec.Business.Utilities.Security.Encryption.Serialization.Memory.UnDo(dr("value")), Item)
@@ -729,7 +740,7 @@ Partial Public Class DFCache
         Else
             If Repository = Store.Database Then
                 Try
-                    Dim dr As DataRow = myWrapper.get_DataRow("SELECT [value] FROM [" & TableName & "] WHERE [id] = " & DALVOTEC.Business.DataBase.Utilities.Formatter.Convert.String(calculate_object_name_fullPath(cacheID, id)))
+                    Dim dr As DataRow = myWrapper.get_DataRow("SELECT [value] FROM [" & TableName & "] WHERE [id] = " & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert().String(calculate_object_name_fullPath(cacheID, id)))
                     If Not dr Is Nothing Then
                         If DALVOTEC.Business.DataBase.Utilities.Formatter.Contains.AnyData(dr("value")) Then
                             itm = CType(Dalvotec.Business.Utilities.Security.Encryption.Serialization.Memory.UnDo(dr("value")), Item)
@@ -790,7 +801,7 @@ Partial Public Class DFCache
                 'do nothing
             Case Store.Database
                 Try
-                    myWrapper.execute("delete from [" & TableName & "] where [id] = " & DALVOTEC.Business.DataBase.Utilities.Formatter.Convert.String(calculate_object_name_fullPath(cacheID, id)))
+                    myWrapper.execute("delete from [" & TableName & "] where [id] = " & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert().String(calculate_object_name_fullPath(cacheID, id)))
                 Catch ex As Exception
                     Throw ex
                 End Try
@@ -806,8 +817,8 @@ Partial Public Class DFCache
     End Sub
 
     ''' <summary>
-    ''' Removes, in RAM mode, the items whose key starts with typeOf, skipping the pipelines named
-    ''' in excludePipelines.
+    ''' Removes the items whose key starts with typeOf; in RAM mode it skips the pipelines named in
+    ''' excludePipelines, in Database mode it also deletes their rows.
     ''' </summary>
     Private Sub deleteStartsWith(ByVal [typeOf] As String, ByVal excludePipelines As List(Of String))
         Select Case Repository
@@ -866,7 +877,21 @@ Partial Public Class DFCache
                 End SyncLock
             Case Store.Database
                 Try
-
+                    ' Same match as in RAM mode. Each matching row is deleted by the full-path id
+                    ' that deleteExpired also builds, then its key leaves the pipeline. The loops
+                    ' run over copies, because the tables change under them.
+                    SyncLock pHandler
+                        If DALVOTEC.Business.DataBase.Utilities.Formatter.Contains.AnyText([typeOf]) Then
+                            For Each ppln As Pipeline In New ArrayList(pHandler.Pipelines.Values)
+                                For Each key As String In New ArrayList(ppln.Items.Keys)
+                                    If key.StartsWith([typeOf]) Then
+                                        myWrapper.execute("delete from [" & TableName & "] where [id] = " & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert().String(calculate_object_name(ppln.cacheID, key)))
+                                        ppln.Items.Remove(key)
+                                    End If
+                                Next
+                            Next
+                        End If
+                    End SyncLock
                 Catch ex As Exception
                     Throw ex
                 End Try
@@ -913,7 +938,7 @@ Partial Public Class DFCache
                     Case Store.Database
                         Try
                             For Each key As String In ppln_Items_id
-                                myWrapper.execute("delete from [" & TableName & "] where [id] = " & DALVOTEC.Business.DataBase.Utilities.Formatter.Convert.String(key))
+                                myWrapper.execute("delete from [" & TableName & "] where [id] = " & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert().String(key))
                             Next
                         Catch ex As Exception
                             Throw ex

@@ -1,6 +1,8 @@
 Imports System
 Imports System.Collections.Generic
 
+Namespace Global.DALVOTEC.Business.DataBase
+
 <Serializable()> _
 Public MustInherit Class BaseClass
 
@@ -56,3 +58,5 @@ Public MustInherit Class BaseClass
     End Class
 
 End Class
+
+End Namespace

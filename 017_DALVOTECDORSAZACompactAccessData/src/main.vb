@@ -26,7 +26,7 @@ Module main
                 ' its exact casing.
                 If item.ToLower.Trim.Contains(AccessToken.ToLower) Then
                     dbFile = item.Replace(AccessToken, String.Empty)
-                    dbFile.Replace("""", String.Empty)
+                    dbFile = dbFile.Replace("""", String.Empty)
                     ' The wait happens only when the path comes from the command line.
                     delaySecond = 10
                     Exit For
@@ -132,6 +132,7 @@ Module main
             FileCopy(SourcDB, DestiDB)
             Kill(SourcDB)
 
+            Try
             objJetEng.CompactDatabase( _
              "Provider=Microsoft.Jet.OLEDB.4.0;" & _
              "Data Source=" & DestiDB & ";" & _
@@ -139,6 +140,11 @@ Module main
              "Provider=Microsoft.Jet.OLEDB.4.0;" & _
              "Data Source=" & SourcDB & ";" & _
              "Jet OLEDB:Database Password=" & Passwd)
+            Catch
+                ' A failed compaction puts the original back from the backup.
+                FileCopy(DestiDB, SourcDB)
+                Throw
+            End Try
 
         Catch ex As Exception
             Throw ex

@@ -74,7 +74,7 @@ Public Class Form1
         Dim SE As New Business.DF_MiniOffice.Utilities.Search.Engine
 
         SE.ComuniCodiciCatastali.Comune = InputBox("Filtra in base al comune?", , "Foggia")
-        SE.ComuniCodiciCatastali.Sort = Business.DF_MiniOffice.Utilities.Search.Parameters.ComuniCodiciCatastali.SortBy.codiceComune
+        SE.ComuniCodiciCatastali.Sort = Business.DF_MiniOffice.Utilities.Search.Parameters.ComuniCodiciCatastali.SortBy.Comune
         Dim RES As Business.DF_MiniOffice.Utilities.Results.Results = Business.DF_MiniOffice.Comuni.CodiciCatastali.Search(SE)
 
         Dim LST As List(Of Business.DF_MiniOffice.Utilities.Types.ComuneCodiceCatastale) = RES.List.ComuniCodiciCatastali
@@ -138,7 +138,7 @@ Public Class Form1
         Dim SE As New Business.DF_MiniOffice.Utilities.Search.Engine
 
         SE.PrefissiTelefoniciNazionali.DistrettoTelefonico = InputBox("Filtra in base al distretto?", , "Foggia")
-        SE.PrefissiTelefoniciNazionali.Sort = Business.DF_MiniOffice.Utilities.Search.Parameters.PrefissiTelefoniciNazionali.SortBy.Distretto
+        SE.PrefissiTelefoniciNazionali.Sort = Business.DF_MiniOffice.Utilities.Search.Parameters.PrefissiTelefoniciNazionali.SortBy.DistrettoTelefonico
         Dim RES As Business.DF_MiniOffice.Utilities.Results.Results = Business.DF_MiniOffice.PrefissiTelefonici.Nazionali.Search(SE)
 
         Dim LST As List(Of Business.DF_MiniOffice.Utilities.Types.PrefissoTelefonicoNazionale) = RES.List.PrefissiTelefoniciNazionali
@@ -196,7 +196,7 @@ Public Class Form1
         Dim SE As New Business.DF_MiniOffice.Utilities.Search.Engine
 
         SE.ComuniCodiciFiscali.Comune = InputBox("Filtra in base al comune?", , "Foggia")
-        SE.ComuniCodiciFiscali.Sort = Business.DF_MiniOffice.Utilities.Search.Parameters.ComuniCodiciFiscali.SortBy.codiceComune
+        SE.ComuniCodiciFiscali.Sort = Business.DF_MiniOffice.Utilities.Search.Parameters.ComuniCodiciFiscali.SortBy.Comune
         Dim RES As Business.DF_MiniOffice.Utilities.Results.Results = Business.DF_MiniOffice.Comuni.CodiciFiscali.Search(SE)
 
         Dim LST As List(Of Business.DF_MiniOffice.Utilities.Types.ComuneCodiceFiscale) = RES.List.ComuniCodiciFiscali
@@ -209,6 +209,27 @@ Public Class Form1
 
         TextBox_results.Clear()
         TextBox_results.Text = SBW
+
+    End Sub
+
+    Private Sub Button_CodiceFiscale_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+        ' Dati anagrafici, con il codice del comune di nascita
+        Dim DA As New Business.DF_MiniOffice.CodiceFiscale.Anagrafici
+        DA.Cognome = InputBox("Cognome?", , "Rossi")
+        DA.Nome = InputBox("Nome?", , "Mario")
+        Dim Nascita As String = InputBox("Data di nascita?", , "01/01/1980")
+        If Not IsDate(Nascita) Then Return
+        DA.DataNascita = CDate(Nascita)
+        DA.Sesso = If(InputBox("Sesso (M/F)?", , "M").ToUpper = "F", Business.DF_MiniOffice.CodiceFiscale.Sesso.Femmina, Business.DF_MiniOffice.CodiceFiscale.Sesso.Maschio)
+        DA.LuogoNascita = New Business.DF_MiniOffice.Utilities.Types.ComuneCodiceFiscale
+        DA.LuogoNascita.CodiceComune = InputBox("Codice del comune di nascita?", , "H501")
+
+        Dim CF As String = Business.DF_MiniOffice.CodiceFiscale.CodiceFiscale.CodiceFiscale(DA)
+        Dim Verifica As New Business.DF_MiniOffice.CodiceFiscale.CodiceFiscale
+
+        TextBox_results.Clear()
+        TextBox_results.Text = CF & " " & If(CF.Length = 16 AndAlso Verifica.check(CF), "(verificato)", "(non valido)")
 
     End Sub
 End Class

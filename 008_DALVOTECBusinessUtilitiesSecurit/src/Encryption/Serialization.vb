@@ -71,7 +71,7 @@ Public Class Serialization
             Public Shared Sub Write(ByVal fullPath As String, ByVal bytes As Byte())
                 Try
                     'verifico se existe o path, caso nao cria.
-                    Dim tempPath As String = fullPath.Substring(0, fullPath.LastIndexOf("\"))
+                    Dim tempPath As String = Path.GetDirectoryName(fullPath)
                     If Not Directory.Exists(tempPath) Then
                         Directory.CreateDirectory(tempPath)
                     End If

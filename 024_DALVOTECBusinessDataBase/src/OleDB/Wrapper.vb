@@ -19,8 +19,8 @@ Public Class Wrapper
 #Region "Fields"
     Public Event Log(ByVal sqlStatement As String)
     ''' <summary>
-    ''' Only MySql selects the MySQL client, and every other value uses OLE DB. SqlServer is
-    ''' required by execute_get_Identity, and Access changes how identity calls with parameters run.
+    ''' Only MySql selects the MySQL client, and every other value uses OLE DB. SqlServer or MySql
+    ''' is required by execute_get_Identity, and Access changes how identity calls with parameters run.
     ''' </summary>
     Private _database As Formatter.SqlSyntax = Formatter.SqlSyntax.SqlServer
     Private _PoolAutoIncrease As Boolean = False
@@ -67,10 +67,10 @@ Public Class Wrapper
     ''' </summary>
     Public Property LogStatements As Boolean
         Get
-            Return _LogStatements
+            Return MyBase.LogStatements
         End Get
         Set(value As Boolean)
-            _LogStatements = value
+            MyBase.LogStatements = value
         End Set
     End Property
 
@@ -193,7 +193,7 @@ Public Class Wrapper
     ''' <remarks></remarks>
     Public Function get_DataTable(ByVal SqlString As String, ByVal ConnectionString As String) As DataTable
         Dim dt As New DataTable
-        Dim conn As System.Data.OleDb.OleDbConnection
+        Dim conn As Object
         Dim ds As DataSet
         Try
             ' Overwrites the instance connection string for every later call, not just this one.
@@ -249,7 +249,7 @@ Public Class Wrapper
     ''' <remarks></remarks>
     Public Function get_DataRows(ByVal SqlString As String, ByVal ConnectionString As String) As DataRowCollection
         Dim rows As DataRowCollection = Nothing
-        Dim conn As System.Data.OleDb.OleDbConnection
+        Dim conn As Object
         Dim ds As DataSet
         Try
             Me.ConnectionString = create_ConnectionString(ConnectionString)
@@ -616,12 +616,13 @@ Public Class Wrapper
     ''' <remarks></remarks>
     Public Function execute_get_Identity(ByVal sqlString As String, ByRef SqlServer_Identity As String, ByVal useTransaction As Boolean) As Boolean
         Try
-            ' Only SqlServer syntax is accepted here. Every other Database value, MySql included,
-            ' throws before anything runs.
-            If Database <> Formatter.SqlSyntax.SqlServer Then Throw New Exception("execute_get_Identity not supported belong " & Database.ToString)
+            ' Only SqlServer and MySql syntax are accepted here. Every other Database value throws
+            ' before anything runs.
+            If Database <> Formatter.SqlSyntax.SqlServer AndAlso Database <> Formatter.SqlSyntax.MySql Then Throw New Exception("execute_get_Identity not supported belong " & Database.ToString)
             ' RowsAffected gets a throwaway -1, so no row count reaches the caller. With
             ' useTransaction False, the no-transaction loop ignores the identity flag and
             ' SqlServer_Identity keeps its incoming value.
+            If Database = Formatter.SqlSyntax.MySql Then Return executeStatements(FunctionsShared.get_SqlSlots(sqlString & "; SELECT LAST_INSERT_ID() AS LastID"), -1, useTransaction, True, SqlServer_Identity, New Generic.List(Of System.Data.OleDb.OleDbParameter))
             Return executeStatements(FunctionsShared.get_SqlSlots(sqlString & "; SELECT SCOPE_IDENTITY() AS LastID"), -1, useTransaction, True, SqlServer_Identity, New Generic.List(Of System.Data.OleDb.OleDbParameter))
         Catch ex As Exception
             Throw ex
@@ -816,13 +817,13 @@ Public Class Wrapper
                                     Dim Sqlcmd As New MySql.Data.MySqlClient.MySqlCommand(sqlSlot, LocalConnection)
                                     Sqlcmd.Transaction = localtransaction
                                     For Each parm As System.Data.OleDb.OleDbParameter In parameters
-                                        Sqlcmd.Parameters.Add(parm)
+                                        Sqlcmd.Parameters.AddWithValue(parm.ParameterName, parm.Value)
                                     Next
                                     If Not ReturnsIdentity Then
                                         internalRowsAffected = Sqlcmd.ExecuteNonQuery
                                         RowsAffected += internalRowsAffected
                                     Else
-                                        Identity = Sqlcmd.ExecuteScalar.ToString
+                                        Identity = System.Convert.ToString(Sqlcmd.ExecuteScalar)
                                     End If
                                     Sqlcmd.Dispose()
                                     Sqlcmd = Nothing

@@ -26,8 +26,8 @@ Namespace XML
                 Return _fileName
             End Get
             Set(ByVal value As String)
-                ' Stored trimmed and lower-cased; assigning Nothing throws here.
-                _fileName = value.Trim.ToLower
+                ' Stored trimmed; assigning Nothing throws here.
+                _fileName = value.Trim
             End Set
         End Property
         Private Sub checkFile()

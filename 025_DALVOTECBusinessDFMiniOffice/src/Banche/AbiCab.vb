@@ -244,6 +244,10 @@ Namespace Banche
                             If SearchParameters.Banche.Provincia.Length > 0 AndAlso selezionato AndAlso Not trovati.Provincia Is Nothing Then
                                 selezionato = Internals.FunctionsShared.Contains(trovati.Provincia.ToUpper, SearchParameters.Banche.Provincia.ToUpper, SearchParameters.Banche.WordsCriteria)
                             End If
+
+                            If SearchParameters.Banche.Localita.Length > 0 AndAlso selezionato AndAlso Not trovati.Localita Is Nothing Then
+                                selezionato = Internals.FunctionsShared.Contains(trovati.Localita.ToUpper, SearchParameters.Banche.Localita.ToUpper, SearchParameters.Banche.WordsCriteria)
+                            End If
                         End If
                     Else
                         'Default
@@ -283,6 +287,10 @@ Namespace Banche
 
                             If SearchParameters.Banche.Provincia.Length > 0 AndAlso Not selezionato AndAlso trovati.Provincia Is Nothing = False Then
                                 selezionato = Internals.FunctionsShared.Contains(trovati.Provincia.ToUpper, SearchParameters.Banche.Provincia.ToUpper, SearchParameters.Banche.WordsCriteria)
+                            End If
+
+                            If SearchParameters.Banche.Localita.Length > 0 AndAlso Not selezionato AndAlso trovati.Localita Is Nothing = False Then
+                                selezionato = Internals.FunctionsShared.Contains(trovati.Localita.ToUpper, SearchParameters.Banche.Localita.ToUpper, SearchParameters.Banche.WordsCriteria)
                             End If
                         End If
                     End If

@@ -228,8 +228,8 @@ Public Class COM
     End Function
 
     ''' <summary>
-    ''' Builds 8 fields in this order: id, Comune, CAP, Provincia id, Provincia d, Provincia Sigla,
-    ''' Regione id, Regione f. Only the last field has no trailing separator.
+    ''' Builds 8 fields in this order: id, Comune, CAP, Provincia id, Provincia name, Provincia Sigla,
+    ''' Regione id, Regione name. Only the last field has no trailing separator.
     ''' </summary>
     Private Function Composite_ComuneCodicePostale(ByVal Item As Utilities.Types.ComuneCodicePostale) As String
 
@@ -239,10 +239,10 @@ Public Class COM
         RtnValue &= Item.Comune & Me.ItemSeparator
         RtnValue &= Item.CAP & Me.ItemSeparator
         RtnValue &= Item.Provincia.id & Me.ItemSeparator
-        RtnValue &= Item.Provincia.d & Me.ItemSeparator
+        RtnValue &= Item.Provincia.Provincia & Me.ItemSeparator
         RtnValue &= Item.Provincia.Sigla & Me.ItemSeparator
         RtnValue &= Item.Provincia.Regione.id & Me.ItemSeparator
-        RtnValue &= Item.Provincia.Regione.f
+        RtnValue &= Item.Provincia.Regione.Regione
 
         Return RtnValue
 
@@ -250,7 +250,7 @@ Public Class COM
 
     ''' <summary>
     ''' Returns an empty Collection when Localita is Nothing or has no entries, never Nothing. Each
-    ''' entry holds 3 fields: id, c and CAP.
+    ''' entry holds 3 fields: id, Localita and CAP.
     ''' </summary>
     Private Function Composite_ComuneCodicePostale_LOCALITA(ByVal Item As Utilities.Types.ComuneCodicePostale) As Collection
 
@@ -268,7 +268,7 @@ Public Class COM
                     ' Plain assignment, not &=, starts a fresh string for each entry. This keeps
                     ' the previous entry's text from carrying over.
                     Text = .id & Me.ItemSeparator
-                    Text &= .c & Me.ItemSeparator
+                    Text &= .Localita & Me.ItemSeparator
                     Text &= .CAP
 
                     RtnValue.Add(Text)
@@ -472,7 +472,7 @@ Public Class COM
                 .Territoriale = Territoriale.Trim
                 .Urbano = Urbano.Trim
                 .Localita = Localita.Trim
-                .Top(Utilities.Types.Search.Kind.Classes) = Top
+                .Top(Utilities.Types.Kind.ComuniCodiceCatastali) = Top
                 .id = id
                 .WordsCriteria = CType(WordsCriteria, Utilities.Types.Search.WordsMatchCriteria)
                 .CrossSearchCriteria = CType(CrossSearchCriteria, Utilities.Types.Search.CrossSearchFieldsCriteria)

@@ -40,7 +40,7 @@ Public Class CodiciCatastali
 	End Sub
 	Private Shared Function DoIt() As System.Collections.Generic.List(Of Utilities.Types.ComuneCodiceCatastale)
 		Try
-			Return Utilities.Internals.FunctionsShared.loadIt(Utilities.Types.Search.Kind.ComuniCodiciCatastali)
+			Return Utilities.Internals.FunctionsShared.loadIt(Utilities.Types.Kind.ComuniCodiceCatastali)
 		Catch ex As Exception
 			Throw ex
 		End Try
@@ -277,14 +277,14 @@ Public Class CodiciCatastali
 					' The limit comes from the parameters' indexer. A negative limit keeps every
 					' match. A positive limit N keeps the first N matches. A limit of zero adds no
 					' item and never ends the loop early, so every entry is still scanned.
-					If SearchParameters.ComuniCodiciCatastali(Utilities.Types.Search.Kind.ComuniCodiciCatastali) >= Python OrElse SearchParameters.ComuniCodiciCatastali(Utilities.Types.Search.Kind.ComuniCodiciCatastali) < 0 Then
+					If SearchParameters.ComuniCodiciCatastali(Utilities.Types.Kind.ComuniCodiceCatastali) >= Python OrElse SearchParameters.ComuniCodiciCatastali(Utilities.Types.Kind.ComuniCodiceCatastali) < 0 Then
 						Items.Add(Log)
 					End If
-					If Not Utilities.Registration.isDemo AndAlso (SearchParameters.ComuniCodiciCatastali(Utilities.Types.Search.Kind.ComuniCodiciCatastali) > 0 AndAlso Python >= SearchParameters.ComuniCodiciCatastali(Utilities.Types.Search.Kind.ComuniCodiciCatastali)) Then Exit For
+					If Not Utilities.Registration.isDemo AndAlso (SearchParameters.ComuniCodiciCatastali(Utilities.Types.Kind.ComuniCodiceCatastali) > 0 AndAlso Python >= SearchParameters.ComuniCodiciCatastali(Utilities.Types.Kind.ComuniCodiceCatastali)) Then Exit For
 					' In a demo copy, reaching the limit appends the Limited placeholder and
 					' stops. This happens even when the last allowed match was also the last match
 					' overall. With a limit of 10 and 10 or more matches, the list holds 11 items.
-					If Utilities.Registration.isDemo AndAlso (SearchParameters.ComuniCodiciCatastali(Utilities.Types.Search.Kind.ComuniCodiciCatastali) > 0 AndAlso Python >= SearchParameters.ComuniCodiciCatastali(Utilities.Types.Search.Kind.ComuniCodiciCatastali)) Then Items.Add(Limited) : Exit For
+					If Utilities.Registration.isDemo AndAlso (SearchParameters.ComuniCodiciCatastali(Utilities.Types.Kind.ComuniCodiceCatastali) > 0 AndAlso Python >= SearchParameters.ComuniCodiciCatastali(Utilities.Types.Kind.ComuniCodiceCatastali)) Then Items.Add(Limited) : Exit For
 				End If
 			Next
 			' Sorting runs after the placeholder is added, so the placeholder is ordered by its
@@ -364,7 +364,7 @@ Public Class CodiciCatastali
 
 	Public Shared ReadOnly Property ReleaseDate() As String
 		Get
-			Return Utilities.Internals.FunctionsShared.AggiornamentoDati(Utilities.Types.Search.Kind.ComuniCodiciCatastali)
+			Return Utilities.Internals.FunctionsShared.AggiornamentoDati(Utilities.Types.Kind.ComuniCodiceCatastali)
 		End Get
 	End Property
 

@@ -6,6 +6,7 @@ Imports DALVOTEC.Business.DF_MiniOffice.Utilities.Search.Parameters
 Imports DALVOTEC.Business.DF_MiniOffice.Utilities.Results.ClassArray
 Imports DALVOTEC.Business.DF_MiniOffice.Utilities.Results
 Imports DALVOTEC.Business.DF_MiniOffice.Utilities.Internals.BaseClasses
+Imports Kind = DALVOTEC.Business.DF_MiniOffice.Utilities.Types.Search.Kind
 Namespace Comuni
 Public Class CodiciFiscali
 	Inherits BaseObject
@@ -42,7 +43,7 @@ Public Class CodiciFiscali
 	End Sub
 	Private Shared Function DoIt() As System.Collections.Generic.List(Of ComuneCodiceFiscale)
 		Try
-			Return loadIt(Kind.CodiciComuneFiscali)
+			Return loadIt(Utilities.Types.Kind.ComuniCodiciFiscali)
 		Catch ex As Exception
 			Throw ex
 		End Try
@@ -102,7 +103,7 @@ Public Class CodiciFiscali
 			'DATASET
 			If SearchParameters.ComuniCodiciFiscali.Output = Kind.All OrElse _
 			  SearchParameters.ComuniCodiciFiscali.Output = Kind.Dataset Then
-				Dim newDs As New DataSet
+				Dim newDs As New System.Data.DataSet
 				Dim newDt As MiniOffice_DataSet.CodiciFiscaliDataTable
 				newDt = New MiniOffice_DataSet.CodiciFiscaliDataTable
 				If FoundItems.Count > 0 Then
@@ -241,14 +242,14 @@ Public Class CodiciFiscali
 					Count += 1
 					' A negative limit keeps every match. With a limit of 0 nothing is added and
 					' the loop never stops early, so the result is empty.
-					If SearchParameters.ComuniCodiciFiscali(Kind.CodiciComuneFiscali) >= Count OrElse _
-					   SearchParameters.ComuniCodiciFiscali(Kind.CodiciComuneFiscali) < 0 Then
+					If SearchParameters.ComuniCodiciFiscali(Utilities.Types.Kind.ComuniCodiciFiscali) >= Count OrElse _
+					   SearchParameters.ComuniCodiciFiscali(Utilities.Types.Kind.ComuniCodiciFiscali) < 0 Then
 						FoundItems.Add(item)
 					End If
 					' With a limit of 3, matches 1 to 3 are added and the loop stops at the third.
 					' In demo mode the notice row is appended as a fourth item and is sorted with
 					' the rest.
-					If SearchParameters.ComuniCodiciFiscali(Kind.CodiciComuneFiscali) > 0 AndAlso Count >= SearchParameters.ComuniCodiciFiscali(Kind.CodiciComuneFiscali) Then
+					If SearchParameters.ComuniCodiciFiscali(Utilities.Types.Kind.ComuniCodiciFiscali) > 0 AndAlso Count >= SearchParameters.ComuniCodiciFiscali(Utilities.Types.Kind.ComuniCodiciFiscali) Then
 						If Utilities.Registration.isDemo Then
 							FoundItems.Add(Limited)
 						End If
@@ -315,7 +316,7 @@ Public Class CodiciFiscali
 	End Property
 	Public Shared ReadOnly Property ReleaseDate() As String
 		Get
-			Return Utilities.Internals.FunctionsShared.AggiornamentoDati(Kind.CodiciComuneFiscali)
+			Return Utilities.Internals.FunctionsShared.AggiornamentoDati(Utilities.Types.Kind.ComuniCodiciFiscali)
 		End Get
 	End Property
 	''' <summary>

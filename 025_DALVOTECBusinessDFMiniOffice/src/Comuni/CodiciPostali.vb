@@ -10,6 +10,7 @@ Namespace Comuni
         ''' later searches reuse it.
         ''' </summary>
         Protected Shared Comuni As New List(Of Utilities.Types.ComuneCodicePostale)
+        Private Shared ReadOnly ComuniLock As New Object
 
 #Region "Special"
 
@@ -35,7 +36,7 @@ Namespace Comuni
                 ' Reloads when the cache is Nothing or empty, so a load that yields no records is
                 ' repeated on every search.
                 If Comuni Is Nothing OrElse Comuni.Count = 0 Then
-                    SyncLock Comuni
+                    SyncLock ComuniLock
                         ' DoIt reads the encrypted records and UnDoIt decrypts them. The result
                         ' replaces the cache as a whole.
                         Comuni = UnDoIt(DoIt)
@@ -348,8 +349,7 @@ Namespace Comuni
                         ' entries found by the two later passes are returned. Searches by id and
                         ' full listings keep every child entry.
                         If SearchParameters.ComuniCodiciPostali.id <= 0 AndAlso ListALL = False Then
-                            liTmp.Localita.Clear()
-                            liTmp.Toponimi.Clear()
+                            liTmp = liTmp.SenzaFigli()
                         End If
 
                         Contatore += 1
@@ -564,7 +564,7 @@ Namespace Comuni
                                         If newCharge = False Then
                                             For Each liTmpR As Utilities.Types.ComuneCodicePostale In Comuni
                                                 If liTmpR.idOriginale = Toponimo.idOriginaleComune Then
-                                                    Dim _liTmpR As Utilities.Types.ComuneCodicePostale = liTmpR
+                                                    Dim _liTmpR As Utilities.Types.ComuneCodicePostale = liTmpR.SenzaFigli()
                                                     _liTmpR.Toponimi = New List(Of Utilities.Types.Toponimo)
                                                     _liTmpR.Toponimi.Clear()
                                                     _liTmpR.Toponimi.Add(NewTopData)
@@ -706,14 +706,13 @@ Namespace Comuni
                                             End If
                                         Next
                                         If newCharge = False Then
-                                            ' A recovered comune gets a new Localita list holding
-                                            ' this locality, and its Toponimi are left in place.
-                                            ' Because this pass runs first, the Toponimi pass
-                                            ' later finds the comune in the results and adds
-                                            ' streets to that list.
+                                            ' A recovered comune is a copy whose Localita list holds
+                                            ' this locality. Because this pass runs first, the
+                                            ' Toponimi pass later finds the comune in the results
+                                            ' and adds streets to its Toponimi.
                                             For Each liTmpR As Utilities.Types.ComuneCodicePostale In Comuni
                                                 If liTmpR.idOriginale = Toponimo.idOriginaleComune Then
-                                                    Dim _liTmpR As Utilities.Types.ComuneCodicePostale = liTmpR
+                                                    Dim _liTmpR As Utilities.Types.ComuneCodicePostale = liTmpR.SenzaFigli()
                                                     _liTmpR.Localita = New List(Of Utilities.Types.Localita)
                                                     _liTmpR.Localita.Clear()
                                                     _liTmpR.Localita.Add(NewTopData)

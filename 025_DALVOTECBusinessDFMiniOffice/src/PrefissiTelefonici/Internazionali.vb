@@ -196,7 +196,7 @@ Namespace PrefissiTelefonici
 
 					End If
 				Next
-				Return Items
+				Return Sort(Items, SearchParameters)
 
 
 			Catch ex As Exception

@@ -24,6 +24,7 @@ Namespace PrefissiTelefonici
         ''' so a change made by a caller shows up in every later search.
         ''' </summary>
         Protected Shared PrefissiTelefoniciNazionali As New List(Of PrefissoTelefonicoNazionale)
+        Private Shared ReadOnly PrefissiLock As New Object
 
 #End Region
 
@@ -62,7 +63,7 @@ Namespace PrefissiTelefonici
                 ' The list is loaded only when it is Nothing or empty. The check sits outside the
                 ' lock.
                 If PrefissiTelefoniciNazionali Is Nothing OrElse PrefissiTelefoniciNazionali.Count = 0 Then
-                    SyncLock PrefissiTelefoniciNazionali
+                    SyncLock PrefissiLock
                         ' Loading and decoding finish before the shared field is assigned, so the
                         ' field receives the decoded list in a single assignment.
                         PrefissiTelefoniciNazionali = UnDoIt(DoIt)

@@ -1,0 +1,8 @@
+Namespace CodiceFiscale
+
+    Public Enum Sesso
+        Maschio
+        Femmina
+    End Enum
+
+End Namespace
