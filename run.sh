@@ -69,6 +69,7 @@ case "${1:-test}" in
     case "$name" in
       stidesigner)   gui mono 001_StiDesigner/src/bin/Debug/StiDesigner.exe "$@" ;;
       styledesigner) gui mono 028_StyleDesigner/src/bin/Debug/StyleDesigner.exe "$@" ;;
+      sample1)       gui mono 027_WindowsApplicationSample1/src/bin/Debug/WindowsApplication_Sample1.exe ;;
       *) echo "unknown program: $name"; exit 2 ;;
     esac ;;
   *) echo "usage: bash run.sh test | start NAME | db"; exit 2 ;;

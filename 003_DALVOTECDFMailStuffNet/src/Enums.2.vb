@@ -1,3 +1,5 @@
+Imports System.ComponentModel
+
 Public Class Enums
 
 
@@ -81,21 +83,31 @@ Public Class Enums
     End Enum
 
     ''' <summary>
+    ''' List Enum
     ''' Implicit values 0 to 4, so reordering changes stored numbers.
     ''' </summary>
-    Friend Enum List
+    ''' <remarks></remarks>
+    Public Enum List
         'white e black..
-        domain_whiteList
-        domain_blackList
-        domain_bannedList
-        mailAdress_whiteList
-        mailAdress_bannedList
+        ''' <summary>
+        ''' Domain members are read by isInDomainList and mail address members by
+        ''' isInMailAddressList; get_Lists maps each member to one table of the data file.
+        ''' </summary>
+        <Description("Domain White List")> domain_whiteList
+        <Description("Domain Black List")> domain_blackList
+        <Description("Domain Banned List")> domain_bannedList
+
+        <Description("Mail Address WhiteList")> mailAdress_whiteList
+        <Description("Mail Address Banned List")> mailAdress_bannedList
     End Enum
 
-    Friend Enum ContieneSolo
+    ''' <summary>
+    ''' Character sets used by Functions.contieneSolo.
+    ''' </summary>
+    Enum ContieneSolo
+        numeri
         vocali
         consonanti
-        numeri
     End Enum
 
     ''' <summary>

@@ -30,4 +30,13 @@ Public Class Helper
         Return Enums.SqlSyntax.nd
     End Function
 
+    ''' <summary>
+    ''' The SQL "IN (1,2,3)" test for a list of ids; an empty list gives "IN (NULL)", which matches
+    ''' no row.
+    ''' </summary>
+    Public Shared Function [IN](ByVal ids As IEnumerable(Of Integer)) As String
+        Dim list As String = String.Join(",", ids)
+        Return "IN (" & If(list.Length > 0, list, "NULL") & ")"
+    End Function
+
 End Class

@@ -112,7 +112,9 @@ namespace DALVOTEC.DORSAZA.Notifier {
                 if ((System.Uri.TryCreate(this.LocalNews.Link, System.UriKind.Absolute, out linkUri) 
                             && ((linkUri.Scheme == System.Uri.UriSchemeHttp) 
                             || (linkUri.Scheme == System.Uri.UriSchemeHttps)))) {
-                    System.Diagnostics.Process.Start(linkUri.AbsoluteUri);
+                    // Mono on Linux does not shell-execute a web address: the desktop's opener gets it there.
+                    if (System.Environment.OSVersion.Platform == System.PlatformID.Unix) System.Diagnostics.Process.Start("xdg-open", "\"" + linkUri.AbsoluteUri + "\"");
+                    else System.Diagnostics.Process.Start(linkUri.AbsoluteUri);
                 }
             }
             catch (System.Exception ex) {

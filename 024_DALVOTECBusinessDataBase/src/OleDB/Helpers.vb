@@ -235,13 +235,13 @@ Namespace OleDB
 
     Public Class Structures
         ''' <summary>
-        ''' Bundles a MegaTransaction with an OLE DB connection and transaction, the shape that
-        ''' execute_Driven takes.
+        ''' Bundles a MegaTransaction with a connection and transaction (OLE DB or MySQL), the shape
+        ''' that execute_Driven takes.
         ''' </summary>
         Public Class MegaTransactionHolder
             Public Property MegaTransaction As MegaTransaction
-            Public Property Connection As System.Data.OleDb.OleDbConnection
-            Public Property Transaction As System.Data.OleDb.OleDbTransaction
+            Public Property Connection As System.Data.Common.DbConnection
+            Public Property Transaction As System.Data.Common.DbTransaction
         End Class
     End Class
 

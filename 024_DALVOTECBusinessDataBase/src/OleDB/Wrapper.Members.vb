@@ -51,6 +51,79 @@ Namespace OleDB
             Return executeStatements(FunctionsShared.get_SqlSlots(sqlString), 0, True, False, String.Empty, parameters)
         End Function
 
+#Region "Members the SDK (022) calls"
+
+        ''' <summary>
+        ''' Raised by the members below when a statement fails, before the error goes on.
+        ''' </summary>
+        Public Event Exception(ByVal ex As System.Exception)
+
+        Private _logToFile As Boolean = False
+        Private _logFolder As String = String.Empty
+
+        ''' <summary>
+        ''' True also appends each logged statement (see LogStatements) to the day's file
+        ''' sql_yyyyMMdd.log in LogFolder.
+        ''' </summary>
+        Public Property LogToFile() As Boolean
+            Get
+                Return _logToFile
+            End Get
+            Set(ByVal value As Boolean)
+                If value AndAlso Not _logToFile Then AddHandler Log, AddressOf writeLogFile
+                If Not value AndAlso _logToFile Then RemoveHandler Log, AddressOf writeLogFile
+                _logToFile = value
+            End Set
+        End Property
+
+        Public Property LogFolder() As String
+            Get
+                Return _logFolder
+            End Get
+            Set(ByVal value As String)
+                _logFolder = value
+            End Set
+        End Property
+
+        Private Sub writeLogFile(ByVal sqlStatement As String)
+            Dim folder As String = If(Formatter.Contains.AnyText(LogFolder), LogFolder, System.IO.Path.GetTempPath())
+            System.IO.Directory.CreateDirectory(folder)
+            SyncLock GetType(Wrapper)
+                System.IO.File.AppendAllText(System.IO.Path.Combine(folder, "sql_" & Now.ToString("yyyyMMdd") & ".log"),
+                                             Now.ToString("yyyy-MM-dd HH:mm:ss") & vbTab & sqlStatement & Environment.NewLine)
+            End SyncLock
+        End Sub
+
+        ''' <summary>
+        ''' True when the query returns at least one row (exists_Row).
+        ''' </summary>
+        Public Function Exists(ByVal sqlString As String) As Boolean
+            Return exists_Row(sqlString)
+        End Function
+
+        ''' <summary>
+        ''' Runs the statement(s) like execute(sqlString, UseTransaction). With show_error False a
+        ''' failure is only raised through the Exception event and the result is False.
+        ''' </summary>
+        Public Function execute(ByVal sqlString As String, ByVal show_error As Boolean, Optional ByVal UseTransaction As Boolean = True) As Boolean
+            Try
+                Return execute(sqlString, UseTransaction)
+            Catch ex As System.Exception
+                RaiseEvent Exception(ex)
+                If show_error Then Throw
+                Return False
+            End Try
+        End Function
+
+        ''' <summary>
+        ''' The rows of a table already read.
+        ''' </summary>
+        Public Function get_DataRows(ByVal table As DataTable) As DataRowCollection
+            Return table.Rows
+        End Function
+
+#End Region
+
     End Class
 
 End Namespace
