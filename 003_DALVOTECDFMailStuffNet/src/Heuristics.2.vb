@@ -59,7 +59,7 @@ Partial Class Heuristics
                 Dim disallowedWord As New ArrayList()
 
                 'Disallowed word
-                Dim myWord As String = cleanWord(Functions.User(emailAddress)).ToLower()
+                Dim myWord As String = cleanWord(Functions.get_User(emailAddress)).ToLower()
                 disallowedWord.Add("fuck")
                 disallowedWord.Add("aaa")
                 disallowedWord.Add("bbb")

@@ -3,6 +3,7 @@ Imports System.Text
 Imports System.Collections
 Imports System.Text.RegularExpressions
 Imports DALVOTEC.DF_MailStuff.Net.DNS
+Imports DALVOTEC.DF_MailStuff.Net.Functions
 
 ''' <summary>
 ''' Decides whether a domain is registered. It queries the whois server for the domain's suffix and

@@ -8,7 +8,7 @@ Imports DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture
 ''' of Contatto objects.
 ''' </summary>
 Public Class Anagrafica
-    Inherits DORSAZA.SDK.Net.Base
+    Inherits DALVOTEC.DORSAZA.SDK.Net.Base
 
     Sub New(ByVal connectionString As String)
         MyBase.New(connectionString)

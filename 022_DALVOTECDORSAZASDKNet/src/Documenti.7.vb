@@ -69,7 +69,7 @@ Partial Public Class Documenti
             ' MessageEvent instead of an exception.
             If Classi.Sicurezza.Exists_Utente(Classi.Sicurezza.Get_UtenteCorrente.ID) = False Then
                 If SmartInspect.LogEnabled Then SmartInspect.Logger.LogWarning("Nessun utente definito")
-                RaiseEvent MessageEvent("Nessun utente definito") : Return False
+                RaiseEvent Message("Nessun utente definito") : Return False
             End If
 
             Dim query As String = String.Empty
@@ -108,7 +108,7 @@ Partial Public Class Documenti
                 If SmartInspect.LogEnabled Then
                     SmartInspect.Logger.LogWarning("Nessun utente definito")
                 End If
-                RaiseEvent MessageEvent("Nessun utente definito")
+                RaiseEvent Message("Nessun utente definito")
                 Return False
             End If
             ' The current user's ID is stored with the new status, so the last user who
@@ -130,7 +130,7 @@ Partial Public Class Documenti
         Try
             If Classi.Sicurezza.Exists_Utente(Classi.Sicurezza.Get_UtenteCorrente.ID) = False Then
                 If SmartInspect.LogEnabled Then SmartInspect.Logger.LogWarning("Nessun utente definito")
-                RaiseEvent MessageEvent("Nessun utente definito") : Return False
+                RaiseEvent Message("Nessun utente definito") : Return False
             End If
 
             Set_Posizione_Pagamento_Frazionato = Database.Wrapper.Execute("UPDATE [Fatture Pagamenti] SET Posizione = " & Formatter.Convert.[String](lookupPosizione_String(NuovaPosizione)) & " WHERE IDFatturaPagamento = " & IDFatturaPagamento)

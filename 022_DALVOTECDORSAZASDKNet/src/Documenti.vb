@@ -6,7 +6,7 @@ Imports System.Reflection
 Partial Public Class Documenti
     Inherits Base
 
-    Public Event Message(ByVal messaggio As String)
+    Public Event Message As MessageEventHandler
 #Region " Contructor "
 
     ''' <summary>

@@ -319,7 +319,7 @@ Partial Public Class Magazzino
         End Try
     End Sub
 
-    Public Overloads Function [Set](ByVal ArticoloDaSalvare As Objects.Strutture.Articolo) As Boolean
+    Public Function [Set](ByVal ArticoloDaSalvare As Objects.Strutture.Articolo) As Boolean
         If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(Enums.DORSAZAApplication.DALVOTEC.ToString & "." & Me.GetType.Name & "." & New System.Diagnostics.StackTrace().GetFrame(0).GetMethod.Name)
         'SEQUENZE DI CONTROLLO INIZIALE FUNZIONE
         Dim L_Results As Boolean = False

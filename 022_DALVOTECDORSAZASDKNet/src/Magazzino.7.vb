@@ -10,7 +10,7 @@ Imports DALVOTEC.DF_Encryption.Net
 Imports DALVOTEC.DORSAZA.SDK.Net.Objects
 
 Partial Public Class Magazzino
-    Inherits DORSAZA.SDK.Net.Base
+    Inherits DALVOTEC.DORSAZA.SDK.Net.Base
 
 #Region "Vars"
 #End Region
@@ -201,7 +201,7 @@ Partial Public Class Magazzino
             Dim ean13 As String = oGen.Generate(CInt(firstDigitEAN13))
             ' There is no attempt limit. The loop keeps generating until Exists reports the code
             ' as new.
-            While DORSAZA.SDK.Net.Classi.Identita.Exists(ean13)
+            While DALVOTEC.DORSAZA.SDK.Net.Classi.Identita.Exists(ean13)
                 ean13 = oGen.Generate(CInt(firstDigitEAN13))
             End While
             Get_NewIdentita = ean13

@@ -8,7 +8,7 @@ Partial Public Class Magazzino
                            ByRef COM_Results As Collection,
                            Optional WildCard As String = "",
                            Optional ByVal CercaInTuttoIlMagazzino As Boolean = True,
-                           Optional ByVal Campi As DORSAZA.SDK.Net.Objects.Enums.CercaCampi = Objects.Enums.CercaCampi.Codice,
+                           Optional ByVal Campi As DALVOTEC.DORSAZA.SDK.Net.Objects.Enums.CercaCampi = Objects.Enums.CercaCampi.Codice,
                            Optional ByVal CercaQuantità As Boolean = False,
                            Optional ByVal Modo As Objects.Enums.CercaQuantita = Objects.Enums.CercaQuantita.Uguale,
                            Optional ByVal Quantità As Single = -1) As List(Of Objects.Strutture.Articolo)

@@ -6,7 +6,7 @@ Partial Public Class Magazzino
   Inherits Base
 
 #Region "Dichiarazioni"
-  Public Event Message(sender As Magazzino, ByVal e As String)
+  Public Event Message As MessageEventHandler
   Dim bl As BilanciaElettronica
 #End Region ''Dichiarazioni
 

@@ -88,7 +88,7 @@ Public Class Schede
     ''' Always inserts a new payment row. nuovoAcconto.ID is only logged and is not written, so
     ''' calling this twice records two payments.
     ''' </summary>
-    Public Function Set_Acconto(ByVal nuovoAcconto As DORSAZA.SDK.Net.Objects.Strutture.Acconto) As Boolean
+    Public Function Set_Acconto(ByVal nuovoAcconto As DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture.Acconto) As Boolean
         If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(Objects.Enums.DORSAZAApplication.DALVOTEC_DORSAZA.ToString & "." & Me.GetType.Name & "." & New StackTrace().GetFrame(0).GetMethod.Name)
         Dim res As Boolean = False
 
@@ -629,7 +629,7 @@ Public Class Schede
     ''' ControllaAnagrafica does not accept the customer. The flag lets ControllaAnagrafica create
     ''' the customer record when it is missing.
     ''' </summary>
-    Public Function [Set](ByVal nuovaScheda As DORSAZA.SDK.Net.Objects.Strutture.Scheda, ByVal creaAnagraficaAutomaticamente As Boolean) As Boolean
+    Public Function [Set](ByVal nuovaScheda As DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture.Scheda, ByVal creaAnagraficaAutomaticamente As Boolean) As Boolean
         If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(Objects.Enums.DORSAZAApplication.DALVOTEC_DORSAZA.ToString & "." & Me.GetType.Name & "." & New StackTrace().GetFrame(0).GetMethod.Name)
         Dim res As Boolean = False
 

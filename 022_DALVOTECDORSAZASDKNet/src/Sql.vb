@@ -57,10 +57,10 @@ Friend Class Sql
 	''' <param name="Tokens">[in] elenco dei token da sostituire nella select</param>
 	''' <returns>la stringa da utilizzare nella select</returns>
 	''' <remarks></remarks>
-	Public Function Banco(ByVal Tokens As DORSAZA.SDK.Net.Objects.Strutture.Database.SqlTokens) As String
+	Public Function Banco(ByVal Tokens As DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture.Database.SqlTokens) As String
 		Dim strReturn As String
 
-		Dim Costanti As New DORSAZA.SDK.Net.Objects.Costanti.Database
+		Dim Costanti As New DALVOTEC.DORSAZA.SDK.Net.Objects.Costanti.Database
 
 		strReturn = "SELECT " & Costanti.SqlTokens_TOP
 
@@ -92,10 +92,10 @@ Friend Class Sql
 	''' <param name="Tokens">[in] elenco dei token da sostituire nella select</param>
 	''' <returns>la stringa da utilizzare nella select</returns>
 	''' <remarks></remarks>
-	Public Function Taglie(ByVal Tokens As DORSAZA.SDK.Net.Objects.Strutture.Database.SqlTokens) As String
+	Public Function Taglie(ByVal Tokens As DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture.Database.SqlTokens) As String
 		Dim strReturn As String
 
-		Dim Costanti As New DORSAZA.SDK.Net.Objects.Costanti.Database
+		Dim Costanti As New DALVOTEC.DORSAZA.SDK.Net.Objects.Costanti.Database
 
 		strReturn = "SELECT distinct " & Costanti.SqlTokens_TOP
 
@@ -124,10 +124,10 @@ Friend Class Sql
 	''' <param name="Tokens">[in] elenco dei token da sostituire nella select</param>
 	''' <returns>la stringa da utilizzare nella select</returns>
 	''' <remarks></remarks>
-	Public Function Colori(ByVal Tokens As DORSAZA.SDK.Net.Objects.Strutture.Database.SqlTokens) As String
+	Public Function Colori(ByVal Tokens As DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture.Database.SqlTokens) As String
 		Dim strReturn As String
 
-		Dim Costanti As New DORSAZA.SDK.Net.Objects.Costanti.Database
+		Dim Costanti As New DALVOTEC.DORSAZA.SDK.Net.Objects.Costanti.Database
 
 		strReturn = "SELECT distinct " & Costanti.SqlTokens_TOP
 
@@ -158,8 +158,8 @@ Friend Class Sql
 	''' <param name="Top"></param>
 	''' <returns></returns>
 	''' <remarks></remarks>
-	Public Function makeToken(ByVal Fields As String, ByVal WhereClause As String, ByVal OrderBy As String, ByVal Top As Integer) As DORSAZA.SDK.Net.Objects.Strutture.Database.SqlTokens
-		Dim strReturn As New DORSAZA.SDK.Net.Objects.Strutture.Database.SqlTokens
+	Public Function makeToken(ByVal Fields As String, ByVal WhereClause As String, ByVal OrderBy As String, ByVal Top As Integer) As DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture.Database.SqlTokens
+		Dim strReturn As New DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture.Database.SqlTokens
 
 		'Fields
 		If Formatter.Contains.Text(Fields) Then
@@ -186,10 +186,10 @@ Friend Class Sql
 	''' <param name="Tokens">[in] l'insieme dei segnaposto</param>
 	''' <returns>la mascherina sostituita</returns>
 	''' <remarks></remarks>
-	Private Function ReplaceTokens(ByVal SourceSqlString As String, ByVal Tokens As DORSAZA.SDK.Net.Objects.Strutture.Database.SqlTokens) As String
+	Private Function ReplaceTokens(ByVal SourceSqlString As String, ByVal Tokens As DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture.Database.SqlTokens) As String
 		Dim FinalString As String
 
-		Dim Costanti As New DORSAZA.SDK.Net.Objects.Costanti.Database
+		Dim Costanti As New DALVOTEC.DORSAZA.SDK.Net.Objects.Costanti.Database
 
 		FinalString = SourceSqlString
 
@@ -227,10 +227,10 @@ Friend Class Sql
 	''' <param name="Tokens">[in] elenco dei token da sostituire nella select</param>
 	''' <returns>la stringa da utilizzare nella select</returns>
 	''' <remarks></remarks>
-	Public Function Magazzino(ByVal Tokens As DORSAZA.SDK.Net.Objects.Strutture.Database.SqlTokens) As String
+	Public Function Magazzino(ByVal Tokens As DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture.Database.SqlTokens) As String
 		Dim strReturn As String
 
-		Dim Costanti As New DORSAZA.SDK.Net.Objects.Costanti.Database
+		Dim Costanti As New DALVOTEC.DORSAZA.SDK.Net.Objects.Costanti.Database
 
 		strReturn = "SELECT " & Costanti.SqlTokens_TOP
 
@@ -278,11 +278,11 @@ Friend Class Sql
 	''' <param name="Tokens">[in] elenco dei token da sostituire nella select</param>
 	''' <returns>la stringa da utilizzare nella select</returns>
 	''' <remarks></remarks>
-	Public Function Prenotazioni(ByVal Tokens As DORSAZA.SDK.Net.Objects.Strutture.Database.SqlTokens) As String
+	Public Function Prenotazioni(ByVal Tokens As DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture.Database.SqlTokens) As String
 		Dim s_Prenotazioni As String
 		Dim strReturn As String
 
-		Dim Costanti As New DORSAZA.SDK.Net.Objects.Costanti.Database
+		Dim Costanti As New DALVOTEC.DORSAZA.SDK.Net.Objects.Costanti.Database
 
 		strReturn = "SELECT " & Costanti.SqlTokens_TOP
 

@@ -1,0 +1,46 @@
+Imports System.IO
+
+''' <summary>
+''' dorsaza.config: a plain text file holding the connection string that the SDK's parameterless
+''' constructors use.
+''' </summary>
+Public Class ConfigurationFile
+
+    Public Const FileName As String = "dorsaza.config"
+
+    ''' <summary>
+    ''' The file named by the environment variable DORSAZA_CONFIG; else dorsaza.config beside the
+    ''' SDK's assembly, else in the current directory; where neither exists, the one beside the
+    ''' assembly.
+    ''' </summary>
+    Public Shared ReadOnly Property DORSAZAConfigDefaultPath() As String
+        Get
+            Dim fromEnvironment As String = Environment.GetEnvironmentVariable("DORSAZA_CONFIG")
+            If Not String.IsNullOrWhiteSpace(fromEnvironment) Then Return fromEnvironment
+            Dim besideAssembly As String = Path.Combine(Path.GetDirectoryName(GetType(ConfigurationFile).Assembly.Location), FileName)
+            Dim inCurrentDirectory As String = Path.Combine(Environment.CurrentDirectory, FileName)
+            If Not File.Exists(besideAssembly) AndAlso File.Exists(inCurrentDirectory) Then Return inCurrentDirectory
+            Return besideAssembly
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Writes the connection string to the file (to dorsaza.config inside it when the path is a
+    ''' folder).
+    ''' </summary>
+    Public Shared Sub Write(ByVal connectionString As String, ByVal path As String)
+        File.WriteAllText(filePath(path), connectionString)
+    End Sub
+
+    Public Shared Function Read(ByVal path As String) As String
+        Dim fullPath As String = filePath(path)
+        If Not File.Exists(fullPath) Then Throw New FileNotFoundException("File di configurazione DORSAZA non trovato: " & fullPath, fullPath)
+        Return File.ReadAllText(fullPath).Trim
+    End Function
+
+    Private Shared Function filePath(ByVal path As String) As String
+        If Directory.Exists(path) Then Return IO.Path.Combine(path, FileName)
+        Return path
+    End Function
+
+End Class
