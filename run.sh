@@ -56,7 +56,7 @@ case "${1:-test}" in
     db_start
     mkdir -p tests/results
     gui mono "$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
-      tests/bin/Debug/DORSAZA.Tests.dll -xml tests/results/results.xml -noshadow ${TESTS_FILTER:-}
+      tests/bin/Debug/DORSAZA.Tests.dll -xml tests/results/results.xml -noshadow -parallel none ${TESTS_FILTER:-}
     rc=$?
     grep -o '<assembly [^>]*>' tests/results/results.xml | sed -E 's/.*passed="([0-9]+)".*failed="([0-9]+)".*/\1 passed, \2 failed/;s/.*failed="([0-9]+)".*passed="([0-9]+)".*/\2 passed, \1 failed/'
     exit $rc ;;
@@ -70,6 +70,7 @@ case "${1:-test}" in
       stidesigner)   gui mono 001_StiDesigner/src/bin/Debug/StiDesigner.exe "$@" ;;
       styledesigner) gui mono 028_StyleDesigner/src/bin/Debug/StyleDesigner.exe "$@" ;;
       sample1)       gui mono 027_WindowsApplicationSample1/src/bin/Debug/WindowsApplication_Sample1.exe ;;
+      compact)       gui mono 017_DALVOTECDORSAZACompactAccessData/src/bin/Debug/DALVOTEC.DORSAZA.CompactAccessDatabase.exe "$@" ;;
       *) echo "unknown program: $name"; exit 2 ;;
     esac ;;
   *) echo "usage: bash run.sh test | start NAME | db"; exit 2 ;;

@@ -86,6 +86,10 @@ namespace DF_ECR
         
         OLIVETTI_Prt100FX = 417,
         
+        OLIVETTI_Prt200F = 418,
+        
+        OLIVETTI_Prt200FX = 419,
+        
         RCH_G1200 = 1100,
         
         RCH_G2000 = 1101,
@@ -127,6 +131,10 @@ namespace DF_ECR
         ROYAL_Prt100F = 514,
         
         ROYAL_Prt100FX = 515,
+        
+        ROYAL_Prt200F = 516,
+        
+        ROYAL_Prt200FX = 517,
         
         SAREMA_Extra_XonXoff = 600,
         
@@ -170,6 +178,10 @@ namespace DF_ECR
         
         UNDERWOOD_Prt100FX = 1015,
         
+        UNDERWOOD_Prt200F = 1016,
+        
+        UNDERWOOD_Prt200FX = 1017,
+        
         YARD_Actual_T = 901,
         
         YARD_Alladia_FD = 902,
@@ -199,6 +211,20 @@ namespace DF_ECR
         YARD_Prt100F = 914,
         
         YARD_Prt100FX = 915,
+        
+        YARD_Prt200F = 916,
+        
+        YARD_Prt200FX = 917,
+        
+        TREi_Manhattan = 1300,
+        
+        TREi_Dallas = 1301,
+        
+        TREi_Ftp = 1302,
+        
+        TREi_Miami = 1303,
+        
+        TREi_Chicago = 1304,
     }
     
     [Guid("BDA3EDE7-7544-4AE2-A09A-2F34250D6721")]
@@ -218,7 +244,7 @@ namespace DF_ECR
     public struct ECR_Details
     {
         
-        public XonXoffDetails SAREMA_MWCR_SICO_ELSI_IBM_EntrySeries_XonXoff;
+        public XonXoffDetails XonXoff;
         
         public KABELDetails KABEL;
         
@@ -419,9 +445,10 @@ namespace DF_ECR
         void put_Item([In(), Out()] ref item newItem);
         
         [DispId(1610809348)]
+        Collection Queue {
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         [return: MarshalAs(UnmanagedType.Interface)]
-        Collection get_Queue();
+        get; }
     }
 
 [Guid("A86FB8CE-7EBC-47A9-AC80-FC351257E77E")]
@@ -440,9 +467,10 @@ public class ItemsQueueClass : _ItemsQueue, ItemsQueue
     public virtual extern void put_Item([In(), Out()] ref item newItem);
 
     [DispId(1610809348)]
+    public virtual extern Collection Queue {
     [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
     [return: MarshalAs(UnmanagedType.Interface)]
-    public virtual extern Collection get_Queue();
+    get; }
 }
 
 [Guid("E3DF9963-5838-4C55-967C-9829D927C58D")]
@@ -451,13 +479,15 @@ public class ItemsQueueClass : _ItemsQueue, ItemsQueue
 public interface _Main
 {
     [DispId(1610809366)]
+    ECRSetUp ECRSetup {
     [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
-    ECRSetUp get_ECRSetup();
+    get; }
 
     [DispId(1610809367)]
+    string Version {
     [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
     [return: MarshalAs(UnmanagedType.BStr)]
-    string get_Version();
+    get; }
 
     [DispId(1610809369)]
     [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
@@ -485,19 +515,22 @@ public interface _Main
     void Open_Drawer([In()]Drawers Drawer=Drawers.Drawer1);
 
     [DispId(1610809376)]
+    string ECR_SerialNumber {
     [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
     [return: MarshalAs(UnmanagedType.BStr)]
-    string get_ECR_SerialNumber();
+    get; }
 
     [DispId(1610809377)]
+    string ECR_Firmware {
     [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
     [return: MarshalAs(UnmanagedType.BStr)]
-    string get_ECR_Firmware();
+    get; }
 
     [DispId(1610809378)]
+    string ECR_SetUpSuggested {
     [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
     [return: MarshalAs(UnmanagedType.BStr)]
-    string get_ECR_SetUpSuggested();
+    get; }
 
     [DispId(1610809379)]
     [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
@@ -522,8 +555,15 @@ public interface _Main
     string get_ECRDescription([In()] ECRModel ECR);
 
     [DispId(1610809385)]
+    Bill NewBill {
     [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
-    Bill get_NewBill();
+    get; }
+
+    // Driver switches that 004 reads and sets (Simulate, Log, LogAllInOne, SuppressNAMessages).
+    bool Simulate { get; set; }
+    bool Log { get; set; }
+    bool LogAllInOne { get; set; }
+    bool SuppressNAMessages { get; set; }
 }
 
 [Guid("DF414CA2-ECDC-4494-B455-321F78C63CB7")]
@@ -534,13 +574,15 @@ public interface _Main
 public class MainClass : _Main, Main, __Main_Event
 {
     [DispId(1610809366)]
+    public virtual extern ECRSetUp ECRSetup {
     [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
-    public virtual extern ECRSetUp get_ECRSetup();
+    get; }
 
     [DispId(1610809367)]
+    public virtual extern string Version {
     [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
     [return: MarshalAs(UnmanagedType.BStr)]
-    public virtual extern string get_Version();
+    get; }
 
     [DispId(1610809369)]
     [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
@@ -568,19 +610,22 @@ public class MainClass : _Main, Main, __Main_Event
     public virtual extern void Open_Drawer([In()]Drawers Drawer=Drawers.Drawer1);
 
     [DispId(1610809376)]
+    public virtual extern string ECR_SerialNumber {
     [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
     [return: MarshalAs(UnmanagedType.BStr)]
-    public virtual extern string get_ECR_SerialNumber();
+    get; }
 
     [DispId(1610809377)]
+    public virtual extern string ECR_Firmware {
     [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
     [return: MarshalAs(UnmanagedType.BStr)]
-    public virtual extern string get_ECR_Firmware();
+    get; }
 
     [DispId(1610809378)]
+    public virtual extern string ECR_SetUpSuggested {
     [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
     [return: MarshalAs(UnmanagedType.BStr)]
-    public virtual extern string get_ECR_SetUpSuggested();
+    get; }
 
     [DispId(1610809379)]
     [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
@@ -605,7 +650,23 @@ public class MainClass : _Main, Main, __Main_Event
     public virtual extern string get_ECRDescription([In()] ECRModel ECR);
 
     [DispId(1610809385)]
+    public virtual extern Bill NewBill {
     [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
-    public virtual extern Bill get_NewBill();
+    get; }
+
+    public virtual extern bool Simulate { get; set; }
+    public virtual extern bool Log { get; set; }
+    public virtual extern bool LogAllInOne { get; set; }
+    public virtual extern bool SuppressNAMessages { get; set; }
+
+    public virtual extern event __Main_ErrorsEventHandler Errors;
+    public virtual extern event __Main_PrintingEventHandler Printing;
+    public virtual extern event __Main_LicenseMessageEventHandler LicenseMessage;
+    public virtual extern event __Main_MessageEventHandler Message;
+    public virtual extern event __Main_GrandTotalEventHandler GrandTotal;
+    public virtual extern event __Main_ChangeEventHandler Change;
+    public virtual extern event __Main_SetUpEventHandler SetUp;
+    public virtual extern event __Main_LogsEventHandler Logs;
+    public virtual extern event __Main_CurrentBillEventHandler CurrentBill;
 }
 }

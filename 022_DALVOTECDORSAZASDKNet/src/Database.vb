@@ -164,10 +164,10 @@ Public Class Database
         End Get
 
         Set(ByVal value As Enums.SqlSyntax)
-            ' Only Access and SqlServer are accepted. Any other value throws and leaves the
-            ' current type and settings objects as they were.
+            ' Only Access, SqlServer and MySql are accepted. Any other value throws and leaves
+            ' the current type and settings objects as they were.
             Select Case value
-                Case Enums.SqlSyntax.Access, Enums.SqlSyntax.SqlServer
+                Case Enums.SqlSyntax.Access, Enums.SqlSyntax.SqlServer, Enums.SqlSyntax.MySql
                     _database = value
 
                     ' Each valid set replaces that flavour's settings with a fresh default
@@ -189,10 +189,11 @@ Public Class Database
         Try
             ' This runs first, so a connection string of an unsupported type throws before the
             ' existing wrapper is replaced.
-            Me.DatabaseType = Helper.Database(value)
+            Me.DatabaseType = Business.DataBase.Utilities.Helper.Database(value)
             ' Assigning the WithEvents field moves the Exception and Log handlers to the new
             ' wrapper. The old wrapper's events stop reaching this class.
             _wrapper = New Wrapper(value)
+            _wrapper.Database = Me.DatabaseType
             _wrapper.LogStatements = True
             ' Statement logging is always on; file logging follows SmartInspect's switch and uses
             ' its folder.

@@ -211,7 +211,7 @@ Inherits Base
                                    If Formatter.Contains.Text(row("Seriale_codice")) Then Identita.Set_Stato_Seriale(row("Seriale_codice").ToString, "Non disponibile", False, CInt(Convert.ToSingle(row("Quantità"))))
                                End If
                            Else
-                               MetaArticoli.ScaricaMetaArticolo(Codice) = CSng(row("Quantità"))
+                               MetaArticoli.set_ScaricaMetaArticolo(Codice, CSng(row("Quantità")))
                            End If
 
                            If ProdottoNonAggiornato Then

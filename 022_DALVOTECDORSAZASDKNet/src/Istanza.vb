@@ -72,7 +72,7 @@ Public Class Istanza
             ' Istanze table are not consulted again for the life of the cache.
             If (Not CacheLocal.DF_cache.exists(Enums.cacheIDs.Get_IstanzaLocale.ToString)) Then
 
-                _macAddress = DALVOTEC.Business.Utilities.Networking.Get_MacAddress()
+                _macAddress = Networking.Get_MacAddress()
 
                 ' macAddress is still empty at this point, so this always takes the value read
                 ' from the card.

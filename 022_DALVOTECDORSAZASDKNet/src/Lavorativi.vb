@@ -137,8 +137,8 @@ Public Class Lavorativi
             If smartinspect.LogEnabled Then smartinspect.Logger.LogDateTime("Giorno", Giorno)
 
             Dim query As String = String.Empty
-            ' When the day already exists, query stays empty and that empty string is still
-            ' passed to Execute. The returned value is whatever Execute gives for it.
+            ' When the day already exists, query stays empty, nothing is executed and the
+            ' result is False.
             If Not Exists(Giorno) Then
 
                 query = "INSERT INTO [GiorniLavorati] "
@@ -151,13 +151,13 @@ Public Class Lavorativi
                 query &= "("
                 query &= Formatter.Convert.Date(Giorno) & ","
                 query &= Formatter.Convert.String(Note) & ","
-                query &= DALVOTEC.Business.Utilities.Formatter.Constants.Date
+                query &= Formatter.Constants.Date
                 query &= ")"
 
             End If
 
             ' [ INSERT SQL ]
-            resultSQL = Me.Database.Wrapper.Execute(query)
+            If Formatter.Contains.Text(query) Then resultSQL = Me.Database.Wrapper.Execute(query)
 
         Catch ex As Exception
             Throw Me.surroundEX(ex, Me.GetType().Name & "." & New System.Diagnostics.StackTrace().GetFrame(0).GetMethod.Name)

@@ -137,7 +137,7 @@ Partial Public Class Magazzino
             Dim CBE As String = [Get](ID).Codice
 
             'INSTANZIO OGGETTO IDENTITA
-            Dim objIdentita As New DALVOTEC.DORSAZA.SDK.Net.Classi.Identita(Database.Wrapper.ConnectionString)
+            Dim objIdentita As New DALVOTEC.DORSAZA.SDK.Net.Identita(Database.Wrapper.ConnectionString)
             'Invalido la cache
             Classi.Identita.Delete(CBE, String.Empty, False)
             'inizializzo transazione

@@ -1,8 +1,9 @@
 ''' <summary>
 ''' Names that the SDK's files reach inside its own classes: DataBase.Utilities.Formatter (the
-''' DataBase utilities of 005 seen through the SDK's Database class), Math.Round (System.Math
-''' seen through the SDK's Math class), Impostazioni as a value in SmartInspect (the local
-''' settings object) and Convert in Anagrafica (the Formatter's Convert of its dialect).
+''' DataBase utilities of 005 seen through the SDK's Database class) and the dialect under its
+''' several names, Helper.IN, Math.Round (System.Math seen through the SDK's Math class),
+''' Impostazioni as a value in SmartInspect (the local settings object), Convert in Anagrafica
+''' (the Formatter's Convert of its dialect), the local classes in Documenti.
 ''' </summary>
 Partial Public Class Database
     Friend Class Utilities
@@ -10,6 +11,36 @@ Partial Public Class Database
             Inherits Business.DataBase.Utilities.Formatter
         End Class
     End Class
+
+    Friend ReadOnly Property SqlSyntax() As Business.DataBase.Objects.Enums.SqlSyntax
+        Get
+            Return DatabaseType
+        End Get
+    End Property
+
+    Friend ReadOnly Property Syntax() As Business.DataBase.Objects.Enums.SqlSyntax
+        Get
+            Return DatabaseType
+        End Get
+    End Property
+
+    Friend ReadOnly Property mDBType() As Business.DataBase.Objects.Enums.SqlSyntax
+        Get
+            Return DatabaseType
+        End Get
+    End Property
+
+    Friend ReadOnly Property DBMS() As Business.DataBase.Objects.Enums.SqlSyntax
+        Get
+            Return DatabaseType
+        End Get
+    End Property
+End Class
+
+Partial Public Class Helper
+    Friend Shared Function [IN](ByVal ids As IEnumerable(Of Integer)) As String
+        Return Business.DataBase.Utilities.Helper.IN(ids)
+    End Function
 End Class
 
 Partial Public Class Math
@@ -36,4 +67,34 @@ Partial Public Class Anagrafica
             Return Me.Formatter.Convert
         End Get
     End Property
+End Class
+
+Partial Public Class Documenti
+    Private ReadOnly Property Magazzino() As Magazzino
+        Get
+            Return Classi.Magazzino
+        End Get
+    End Property
+
+    Private ReadOnly Property Identita() As Identita
+        Get
+            Return Classi.Identita
+        End Get
+    End Property
+
+    Private ReadOnly Property MetaArticoli() As MetaArticoli
+        Get
+            Return Classi.MetaArticoli
+        End Get
+    End Property
+
+    Private ReadOnly Property Banco() As Banco
+        Get
+            Return Classi.Banco
+        End Get
+    End Property
+
+    Public Function Get_Clienti() As List(Of Objects.Strutture.Contatto)
+        Return Get_Clienti(New Collection)
+    End Function
 End Class
