@@ -71,6 +71,7 @@ case "${1:-test}" in
       styledesigner) gui mono 028_StyleDesigner/src/bin/Debug/StyleDesigner.exe "$@" ;;
       sample1)       gui mono 027_WindowsApplicationSample1/src/bin/Debug/WindowsApplication_Sample1.exe ;;
       compact)       gui mono 017_DALVOTECDORSAZACompactAccessData/src/bin/Debug/DALVOTEC.DORSAZA.CompactAccessDatabase.exe "$@" ;;
+      ecrexample)    mono examples/EcrExample/bin/Debug/EcrExample.exe ;;
       *) echo "unknown program: $name"; exit 2 ;;
     esac ;;
   *) echo "usage: bash run.sh test | start NAME | db"; exit 2 ;;

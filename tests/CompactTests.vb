@@ -45,9 +45,10 @@ Public Class CompactTests
     Public Sub NoFileChosenGivesItsMessage()
         ' Cancels the file dialog and notes the text of the message box (Mono keeps it in msgbox_text).
         Dim seen As New List(Of String)
+        Dim before = Application.OpenForms.Cast(Of Form)().ToList()
         Dim closer As EventHandler =
             Sub(s, e)
-                For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) Not x.InvokeRequired).ToList()
+                For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible AndAlso Not x.InvokeRequired AndAlso Not before.Contains(x)).ToList()
                     Dim text = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                     seen.Add(If(text Is Nothing, f.Text, CStr(text.GetValue(f))))
                     f.Close()

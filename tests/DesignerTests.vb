@@ -11,7 +11,7 @@ Public Class DesignerTests
         Dim seen As New List(Of String), closed As New HashSet(Of Form)
         Dim closer As EventHandler =
             Sub(s, e)
-                For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) Not x.InvokeRequired AndAlso closed.Add(x)).ToList()
+                For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible AndAlso Not x.InvokeRequired AndAlso closed.Add(x)).ToList()
                     seen.Add(f.GetType().Name & "|" & f.Text & "|" & String.Join(" ", f.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
                     f.Close()
                 Next

@@ -10,7 +10,7 @@ Public Class DF_ECR_Net
     ''' Created with the wrapper and bound through WithEvents. Every Handles clause below depends on
     ''' this field, so replacing the instance moves the forwarding to the new one.
     ''' </summary>
-    Private WithEvents myDF_ECR As DF_ECR.Main = New DF_ECR.MainClass
+    Private WithEvents myDF_ECR As DF_ECR.Main = CType(CreateObject("DF_ECR.Main"), DF_ECR.Main)
 
 #Region "Events Throw"
     ''' <summary>
@@ -660,7 +660,7 @@ Public Class DF_ECR_Net
     ''' </summary>
     Public Sub ShowMessage(ByVal Where As WhichDisplay, ByVal MessageToShow As String)
         Try
-            myDF_ECR.ShowMessage(Where, MessageToShow)
+            myDF_ECR.ShowMessage(CType(Where, DF_ECR.WhichDisplay), MessageToShow)
 
         Catch ex As Exception
             Throw ex
@@ -761,7 +761,7 @@ Public Class DF_ECR_Net
     ''' </summary>
     Private Function convertBillToVB6(ByVal Bill As Bill) As DF_ECR.Bill
         Try
-            Dim iQueue As DF_ECR.ItemsQueue = New DF_ECR.ItemsQueueClass
+            Dim iQueue As DF_ECR.ItemsQueue = CType(CreateObject("DF_ECR.ItemsQueue"), DF_ECR.ItemsQueue)
             Dim Value = myDF_ECR.NewBill
             With Value
                 .BillPayment.Payed = Convert.ToDouble(Bill.BillPayment.Payed)
@@ -868,7 +868,7 @@ Public Class DF_ECR_Net
                 .COM.Speed = Info.COM.Speed
                 .COM.StopBits = Info.COM.StopBits
                 .COM.TimeOut = Info.COM.TimeOut
-                .ECRModel = Info.ECRModel
+                .ECRModel = CType(Info.ECRModel, DF_ECR.ECRModel)
                 .ECRDetails.KABEL.plu.PLU1 = Info.ECRDetails.Kabel.PLU.PLU1
                 .ECRDetails.KABEL.plu.PLU2 = Info.ECRDetails.Kabel.PLU.PLU2
                 .ECRDetails.KABEL.plu.PLU3 = Info.ECRDetails.Kabel.PLU.PLU3

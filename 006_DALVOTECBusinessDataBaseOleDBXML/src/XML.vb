@@ -51,6 +51,13 @@ Public Class XML
 
     End Sub
 
+    ''' <summary>
+    ''' The XML file by its path, as the form above.
+    ''' </summary>
+    Public Sub New(ByVal XmlFileName As String)
+        Me.New(New FileInfo(XmlFileName))
+    End Sub
+
     Public Sub New(ByVal Xml As StringBuilder)
 
         _XML = Xml.ToString

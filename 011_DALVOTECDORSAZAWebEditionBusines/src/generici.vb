@@ -30,12 +30,12 @@ Public Class Generici
     End Sub
 
     ''' <summary>
-    ''' Returns the page's folder on disk with a trailing backslash, so a file name can be appended
-    ''' directly.
+    ''' Returns the page's folder on disk with a trailing directory separator, so a file name can be
+    ''' appended directly.
     ''' </summary>
     Public Shared Function currentPhysicalPath(ByVal Page As Page, ByVal Context As HttpContext) As String
         Try
-            Dim s As String = Context.Server.MapPath(Page.TemplateSourceDirectory) & "\"
+            Dim s As String = Context.Server.MapPath(Page.TemplateSourceDirectory).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar
             Return s
         Catch ex As Exception
             Throw ex
@@ -134,10 +134,8 @@ Public Class Generici
             Dim Contains As New Contains
 
             If Contains.Text(url) Then
-                jumpPage(url)
+                Context.Response.Redirect(url, False)
             End If
-
-            Context.Response.Redirect(url, False)
 
         Catch ex As Exception
             Throw ex

@@ -100,6 +100,7 @@ Public Class Translation
         ' Session is written first because both cultures are built from the value just stored.
         Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo(HttpContext.Current.Session(session_Language).ToString())
         Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo(HttpContext.Current.Session(session_Language).ToString())
+        Return If(currentLanguage = Enums.Language.Italiano, currentLanguage, Enums.Language.English)
 
     End Function
 

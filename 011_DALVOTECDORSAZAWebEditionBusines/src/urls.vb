@@ -6,7 +6,7 @@ Imports System.Web
 
 Imports DALVOTEC.Business.DataBase.Utilities.Formatter
 
-Imports DALVOTEC.Business.DataBase.XML
+Imports DALVOTEC.Business.DataBase.OleDB.XML
 
 Imports DALVOTEC.Web.Caching
 

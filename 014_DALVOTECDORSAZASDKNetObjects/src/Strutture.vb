@@ -3656,7 +3656,7 @@ Public Class Strutture
 
         End Sub
         Public Sub New(IPAddress As String, Port As Single)
-            _IPAddress = New System.Net.IPAddress(CLng(IPAddress))
+            _IPAddress = System.Net.IPAddress.Parse(IPAddress)
             _port = Port
         End Sub
     End Class

@@ -81,7 +81,7 @@ Public Class Magazzino
                 ' If the count is unchanged, no save call is made and the fields stay filled.
                 If articolo._quantita <> NumericUpDown_Quantita.Value Then
                     articolo._quantita = NumericUpDown_Quantita.Value
-                    Dim esito As Boolean = Variabili.WS.set_Articolo(articolo)
+                    Dim esito As Boolean = Variabili.WS.set_Articolo(articolo).Value
 
                     If esito Then
                         ' pulisco i campi

@@ -10,17 +10,21 @@ Public Class ConfigurationFile
 
     ''' <summary>
     ''' The file named by the environment variable DORSAZA_CONFIG; else dorsaza.config beside the
-    ''' SDK's assembly, else in the current directory; where neither exists, the one beside the
-    ''' assembly.
+    ''' SDK's assembly or in the nearest folder above it, else in the current directory; where
+    ''' none exists, the one beside the assembly.
     ''' </summary>
     Public Shared ReadOnly Property DORSAZAConfigDefaultPath() As String
         Get
             Dim fromEnvironment As String = Environment.GetEnvironmentVariable("DORSAZA_CONFIG")
             If Not String.IsNullOrWhiteSpace(fromEnvironment) Then Return fromEnvironment
-            Dim besideAssembly As String = Path.Combine(Path.GetDirectoryName(GetType(ConfigurationFile).Assembly.Location), FileName)
-            Dim inCurrentDirectory As String = Path.Combine(Environment.CurrentDirectory, FileName)
-            If Not File.Exists(besideAssembly) AndAlso File.Exists(inCurrentDirectory) Then Return inCurrentDirectory
-            Return besideAssembly
+            Dim assemblyFolder As String = Path.GetDirectoryName(GetType(ConfigurationFile).Assembly.Location)
+            Dim folder As DirectoryInfo = New DirectoryInfo(assemblyFolder)
+            While folder IsNot Nothing
+                If File.Exists(Path.Combine(folder.FullName, FileName)) Then Return Path.Combine(folder.FullName, FileName)
+                folder = folder.Parent
+            End While
+            If File.Exists(Path.Combine(Environment.CurrentDirectory, FileName)) Then Return Path.Combine(Environment.CurrentDirectory, FileName)
+            Return Path.Combine(assemblyFolder, FileName)
         End Get
     End Property
 

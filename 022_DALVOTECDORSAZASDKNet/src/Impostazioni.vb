@@ -401,6 +401,15 @@ Public Class Impostazioni
             Case Enums.Impostazioni.AbilitaGeneraCodici.ToString.Trim.ToLower
                 defaults = False
 
+            Case Enums.Impostazioni.ModalitaDebug.ToString.Trim.ToLower
+                defaults = False
+
+            Case Enums.Impostazioni.Sounds.ToString.Trim.ToLower
+                defaults = True
+
+            Case Enums.Impostazioni.LogFolder.ToString.Trim.ToLower
+                defaults = String.Empty
+
             Case "Last_Update_Checked_Version".Trim.ToLower
 
                 defaults = Now
@@ -852,7 +861,7 @@ Public Class Impostazioni
                 ' default when the row has no data. A matching value returns early, and Finally
                 ' still logs LeaveMethod. For "cache", Get always returns True, so storing True
                 ' never writes.
-                If Me.[Get](IDIstanza, Setting) = Value Then
+                If Object.Equals(Me.[Get](IDIstanza, Setting), Value) Then
 
                     Return
 
@@ -882,7 +891,7 @@ Public Class Impostazioni
 
             ' OleDb binds "?" parameters by position, so only the order matters here, not the name
             ' @Data. The size is the byte count of the serialized value.
-            Dim queryParameter As New OleDb.OleDbParameter("@Data", OleDb.OleDbType.LongVarBinary, itemBytes.Length, ParameterDirection.Input, False, 0, 0, Nothing, DataRowVersion.Current, itemBytes)
+            Dim queryParameter As IDataParameter = Me.Database.BinaryParameter("@Data", itemBytes)
 
             If SmartInspect.LogEnabled Then SmartInspect.Logger.LogMessage("queryParameter preparato")
 
@@ -949,7 +958,7 @@ Public Class Impostazioni
         Try
 
             Me.Database.Wrapper.LogStatements = False
-            Me.Database.Wrapper.Exists("DELETE FROM [Impostazioni] WHERE [idIstanza] = " & IDIstanza & " and [Setting] = " & Formatter.Convert.[String](Setting))
+            Me.Database.Wrapper.Execute("DELETE FROM [Impostazioni] WHERE [idIstanza] = " & IDIstanza & " and [Setting] = " & Formatter.Convert.[String](Setting))
             Me.Database.Wrapper.LogStatements = True
 
             CacheLocal.DF_cache.delete(Enums.cacheIDs.impostazioni.ToString, compose_cacheID(IDIstanza, Setting))
@@ -1022,7 +1031,7 @@ Public Class Impostazioni
 #Region " System Settings "
 
     ''' <summary>
-    ''' The machine-wide ForceLog flag wins. Otherwise the value comes from the AbilitaGeneraCodici
+    ''' The machine-wide ForceLog flag wins. Otherwise the value comes from the ModalitaDebug
     ''' setting.
     ''' </summary>
     Public ReadOnly Property ModalitaDebug() As Boolean
@@ -1036,7 +1045,7 @@ Public Class Impostazioni
 
             End If
 
-            ModalitaDebug = CBool(Me.[Get](Enums.Impostazioni.AbilitaGeneraCodici))
+            ModalitaDebug = CBool(Me.[Get](Enums.Impostazioni.ModalitaDebug))
 
         End Get
     End Property

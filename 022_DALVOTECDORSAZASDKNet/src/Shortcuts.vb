@@ -12,6 +12,16 @@ Partial Public Class Database
         End Class
     End Class
 
+    ''' <summary>
+    ''' A binary value for the ? of a statement, as the client of this dialect takes it.
+    ''' </summary>
+    Friend Function BinaryParameter(ByVal name As String, ByVal value As Byte()) As IDataParameter
+        If DatabaseType = Business.DataBase.Objects.Enums.SqlSyntax.MySql Then
+            Return New MySql.Data.MySqlClient.MySqlParameter(name, MySql.Data.MySqlClient.MySqlDbType.LongBlob) With {.Value = value}
+        End If
+        Return New OleDb.OleDbParameter(name, OleDb.OleDbType.LongVarBinary, value.Length, ParameterDirection.Input, False, 0, 0, Nothing, DataRowVersion.Current, value)
+    End Function
+
     Friend ReadOnly Property SqlSyntax() As Business.DataBase.Objects.Enums.SqlSyntax
         Get
             Return DatabaseType

@@ -54,7 +54,8 @@ Public Class SoftwareService
 
     ''' <summary>
     ''' Answers one POST of a SOAP envelope: the first element of the Body names the operation.
-    ''' Any error becomes a SOAP fault with status 500, as ASP.NET web services send it.
+    ''' Any error becomes a SOAP fault with status 500, as ASP.NET web services send it (with a
+    ''' detail element: a fault without one would tell of a header error).
     ''' </summary>
     Private Sub Answer(ByVal context As HttpListenerContext)
         If Not context.Request.Url.AbsolutePath.EndsWith("/Software.asmx", StringComparison.OrdinalIgnoreCase) Then
@@ -82,6 +83,7 @@ Public Class SoftwareService
                 w.WriteStartElement("soap", "Fault", SoapNs)
                 w.WriteElementString("faultcode", "soap:Server")
                 w.WriteElementString("faultstring", ex.Message)
+                w.WriteElementString("detail", String.Empty)
                 w.WriteEndElement()
             End Using
         End Try
