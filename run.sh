@@ -72,6 +72,9 @@ case "${1:-test}" in
       sample1)       gui mono 027_WindowsApplicationSample1/src/bin/Debug/WindowsApplication_Sample1.exe ;;
       compact)       gui mono 017_DALVOTECDORSAZACompactAccessData/src/bin/Debug/DALVOTEC.DORSAZA.CompactAccessDatabase.exe "$@" ;;
       ecrexample)    mono examples/EcrExample/bin/Debug/EcrExample.exe ;;
+      softwareservice) mono stubs/SoftwareService/bin/Debug/SoftwareService.exe "$@" ;;
+      notifier)      mono stubs/SoftwareService/bin/Debug/SoftwareService.exe & svc=$!; sleep 2
+                     gui mono 010_DALVOTECDORSAZANotifier/src/bin/Debug/DALVOTEC.DORSAZA.Notifier.exe; kill $svc ;;
       *) echo "unknown program: $name"; exit 2 ;;
     esac ;;
   *) echo "usage: bash run.sh test | start NAME | db"; exit 2 ;;
