@@ -181,6 +181,7 @@ Public Class DF_ECR_Net
         [TREi_Ftp] = 1302
         [TREi_Miami] = 1303
         [TREi_Chicago] = 1304
+        [MP100] = 1400
     End Enum
 
     ''' <summary>

@@ -225,6 +225,8 @@ namespace DF_ECR
         TREi_Miami = 1303,
         
         TREi_Chicago = 1304,
+        
+        MP100 = 1400,
     }
     
     [Guid("BDA3EDE7-7544-4AE2-A09A-2F34250D6721")]
