@@ -75,6 +75,7 @@ case "${1:-test}" in
       softwareservice) mono stubs/SoftwareService/bin/Debug/SoftwareService.exe "$@" ;;
       notifier)      mono stubs/SoftwareService/bin/Debug/SoftwareService.exe & svc=$!; sleep 2
                      gui mono 010_DALVOTECDORSAZANotifier/src/bin/Debug/DALVOTEC.DORSAZA.Notifier.exe; kill $svc ;;
+      website)       mono examples/WebSite/bin/DORSAZA.WebSite.exe "$@" ;;
       *) echo "unknown program: $name"; exit 2 ;;
     esac ;;
   *) echo "usage: bash run.sh test | start NAME | db"; exit 2 ;;

@@ -7,6 +7,7 @@ Imports Xunit
 
 ''' <summary>A copy of examples/WebSite, hosted in-process by Mono's System.Web (SiteHost).</summary>
 Public Class WebSiteFixture
+    Implements IDisposable
     Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "DorsazaWebSite" & Now.Ticks)
     Public ReadOnly Host As SiteHost
 
@@ -19,7 +20,13 @@ Public Class WebSiteFixture
             Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(Folder, relative)))
             IO.File.Copy(file, Path.Combine(Folder, relative))
         Next
+        ' The SDK reads dorsaza.config beside its assembly (the site's bin/; web.config turns shadow copies off).
+        File.WriteAllText(Path.Combine(Folder, "bin", "dorsaza.config"), TestDb.ConnectionString())
         Host = SiteHost.Create(Folder)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(Folder, True)
     End Sub
 End Class
 

@@ -1,7 +1,7 @@
 Imports DALVOTEC.Web.Caching
 
 ''' <summary>
-''' The SDK's one cache (002's DFCache), reached as DF_cache, CacheLocal.DF_cache and
+''' The SDK's one cache (002's DFCache), reached as DF_cache, CacheLocal.DF_cache,
 ''' DF_Caching.DF_cache and Web.DF_Caching.DF_cache.
 ''' </summary>
 Friend Module CacheLocal

@@ -9,21 +9,22 @@ Public Class ConfigurationFile
     Public Const FileName As String = "dorsaza.config"
 
     ''' <summary>
-    ''' The file named by the environment variable DORSAZA_CONFIG; else dorsaza.config beside the
-    ''' SDK's assembly or in the nearest folder above it, else in the current directory; where
-    ''' none exists, the one beside the assembly.
+    ''' The file named by the environment variable DORSAZA_CONFIG; else the nearest dorsaza.config
+    ''' in the folder of the SDK's assembly, of the application or the current directory, or in a
+    ''' folder above them; where there is none, the one beside the assembly.
     ''' </summary>
     Public Shared ReadOnly Property DORSAZAConfigDefaultPath() As String
         Get
             Dim fromEnvironment As String = Environment.GetEnvironmentVariable("DORSAZA_CONFIG")
             If Not String.IsNullOrWhiteSpace(fromEnvironment) Then Return fromEnvironment
-            Dim assemblyFolder As String = Path.GetDirectoryName(GetType(ConfigurationFile).Assembly.Location)
-            Dim folder As DirectoryInfo = New DirectoryInfo(assemblyFolder)
-            While folder IsNot Nothing
-                If File.Exists(Path.Combine(folder.FullName, FileName)) Then Return Path.Combine(folder.FullName, FileName)
-                folder = folder.Parent
-            End While
-            If File.Exists(Path.Combine(Environment.CurrentDirectory, FileName)) Then Return Path.Combine(Environment.CurrentDirectory, FileName)
+            Dim assemblyFolder As String = Path.GetDirectoryName(New Uri(GetType(ConfigurationFile).Assembly.CodeBase).LocalPath)
+            For Each start As String In New String() {assemblyFolder, AppDomain.CurrentDomain.BaseDirectory, Environment.CurrentDirectory}
+                Dim folder As DirectoryInfo = New DirectoryInfo(start)
+                While folder IsNot Nothing
+                    If File.Exists(Path.Combine(folder.FullName, FileName)) Then Return Path.Combine(folder.FullName, FileName)
+                    folder = folder.Parent
+                End While
+            Next
             Return Path.Combine(assemblyFolder, FileName)
         End Get
     End Property

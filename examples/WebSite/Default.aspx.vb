@@ -23,7 +23,7 @@ Public Class DefaultPage
                 Case "fail"
                     Throw New InvalidOperationException("The example page failed on purpose")
                 Case "error"
-                    Result.Text = Server.HtmlEncode(CType(Session("exception"), Exception).Message)
+                    If Session("exception") IsNot Nothing Then Result.Text = Server.HtmlEncode(CType(Session("exception"), Exception).Message)
                 Case "language"
                     Dim language As Enums.Language = Translation.get_CurrentCulture()
                     If Request("set") IsNot Nothing Then language = Translation.set_CurrentCulture(CType([Enum].Parse(GetType(Enums.Language), Request("set")), Enums.Language))
