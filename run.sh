@@ -21,11 +21,11 @@ sql() { mariadb --socket="$SOCK" -uroot "$@"; }
 db_start() {
   if [ ! -d "$DATA/mysql" ]; then
     mkdir -p "$DATA"
-    mariadb-install-db --datadir="$DATA" --user="$(id -un)" --auth-root-authentication-method=socket >/dev/null || exit 1
+    mariadb-install-db --datadir="$DATA" --user="$(id -un)" --lower-case-table-names=1 --auth-root-authentication-method=socket >/dev/null || exit 1
   fi
   if ! sql -e 'select 1' >/dev/null 2>&1; then
     mariadbd --datadir="$DATA" --user="$(id -un)" --port="$PORT" --bind-address=127.0.0.1 --socket="$SOCK" \
-      --pid-file="$DATA/mysqld.pid" --sql-mode=MSSQL --character-set-server=utf8mb4 --log-error="$DATA/mysqld.err" &
+      --pid-file="$DATA/mysqld.pid" --sql-mode=MSSQL --lower-case-table-names=1 --character-set-server=utf8mb4 --log-error="$DATA/mysqld.err" &
     STARTED=1
     for _ in $(seq 60); do sql -e 'select 1' >/dev/null 2>&1 && break; sleep 1; done
   fi
@@ -76,6 +76,9 @@ case "${1:-test}" in
       notifier)      mono stubs/SoftwareService/bin/Debug/SoftwareService.exe & svc=$!; sleep 2
                      gui mono 010_DALVOTECDORSAZANotifier/src/bin/Debug/DALVOTEC.DORSAZA.Notifier.exe; kill $svc ;;
       website)       mono examples/WebSite/bin/DORSAZA.WebSite.exe "$@" ;;
+      dorsazawcf)    mono stubs/DorsazaWcf/bin/Debug/DorsazaWcf.exe "$@" ;;
+      weltavik)      mono stubs/DorsazaWcf/bin/Debug/DorsazaWcf.exe & wcf=$!; sleep 3
+                     WCF_url=http://127.0.0.1:8084/DORSAZA.svc gui mono 018_WeltaVik/src/bin/Debug/WeltaVik.exe; kill $wcf ;;
       *) echo "unknown program: $name"; exit 2 ;;
     esac ;;
   *) echo "usage: bash run.sh test | start NAME | db"; exit 2 ;;

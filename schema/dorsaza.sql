@@ -145,6 +145,9 @@ CREATE TABLE IF NOT EXISTS Magazzino (
   KEY IX_Magazzino_Codice (Codice)
 );
 
+-- LEN of SQL Server and Access, which the warehouse search sends as it is (Magazzino.search2).
+CREATE FUNCTION IF NOT EXISTS LEN(s LONGTEXT) RETURNS INT DETERMINISTIC RETURN CHAR_LENGTH(s);
+
 CREATE TABLE IF NOT EXISTS ScontiQuantita (
   IDScontiQuantita INT NOT NULL AUTO_INCREMENT PRIMARY KEY,
   IDCodice INT NULL,
@@ -380,6 +383,7 @@ CREATE TABLE IF NOT EXISTS `Fatture Dati` (
   Riferimento VARCHAR(255) NULL,
   Causale VARCHAR(100) NULL,
   TipoDocumento VARCHAR(50) NULL,
+  RagioneSociale VARCHAR(255) NULL,
   DestinazioneAggiuntiva_RagioneSociale VARCHAR(255) NULL,
   DestinazioneAggiuntiva_Indirizzo VARCHAR(255) NULL,
   DestinazioneAggiuntiva_Cittá VARCHAR(100) NULL,
@@ -461,6 +465,7 @@ CREATE TABLE IF NOT EXISTS `Fatture Prodotti uscita` (
   data_creazione DATETIME NULL
 );
 
+-- Queue of labels to print (Etichette): Etichetta is the position, a Codice of one TAB a blank label.
 CREATE TABLE IF NOT EXISTS `Stampa Interna` (
   IDEtichetta INT NOT NULL AUTO_INCREMENT PRIMARY KEY,
   Codice VARCHAR(100) NULL,

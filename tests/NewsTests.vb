@@ -71,4 +71,46 @@ Public Class NewsTests
         Dim refusal = Assert.Throws(Of SoapException)(Sub() Call New Gateway().get_EL("dorsaza", "ABCD-1234"))
         Assert.Contains("Licenza non riconosciuta", refusal.Message)
     End Sub
+
+    <Fact>
+    Public Sub SdkWeb_GetNews_ReturnsTheServiceNews()
+        Dim news = New DALVOTEC.DORSAZA.SDK.Net.Web().Get_News()
+        Assert.Equal("Nuova versione", news(0).Titolo)
+        Assert.Equal(4, news.Count)
+    End Sub
+
+    ''' <summary>
+    ''' Only the two current news with a title count; the first one pops up (the next only after 2
+    ''' minutes), and a click on it hands its link to the desktop's opener, here a script that notes it.
+    ''' </summary>
+    <Fact>
+    Public Sub Notifier_DoJob_ShowsTheCurrentNewsAndAClickOpensItsLink()
+        Dim bin = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        Dim opened = Path.Combine(bin, "opened.txt")
+        File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > """ & opened & """" & vbLf)
+        Diagnostics.Process.Start("chmod", "+x """ & Path.Combine(bin, "xdg-open") & """").WaitForExit()
+        Dim path0 = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", bin & IO.Path.PathSeparator & path0)
+        Try
+            Dim messages As New List(Of String)
+            Dim business As New DALVOTEC.DORSAZA.Notifier.Business()
+            AddHandler business.Message, AddressOf messages.Add
+            business.doJob()
+            Assert.Equal({"Trovate 2news"}, messages)
+            Dim popups = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Text IsNot Nothing AndAlso f.Text.Length > 0).ToList()
+            Dim popup = popups.Single(Function(f) f.Text = "Nuova versione")
+            Assert.DoesNotContain(popups, Function(f) f.Text = "Offerta scaduta" OrElse f.Text = "Assistenza")
+
+            GetType(Form).GetMethod("OnMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(popup, {New MouseEventArgs(MouseButtons.Left, 1, 40, 50, 0)})
+            For i = 1 To 50
+                If File.Exists(opened) Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Assert.Equal("https://example.org/nuova", File.ReadAllText(opened).Trim())
+            Assert.True(popup.IsDisposed)
+        Finally
+            Environment.SetEnvironmentVariable("PATH", path0)
+            Directory.Delete(bin, True)
+        End Try
+    End Sub
 End Class

@@ -1466,11 +1466,11 @@ Public Class Strutture
         Private _Porto As String = String.Empty
         Private _Riferimento As String = String.Empty
         ''' <summary>
-        ''' Contratto and Preventivo both start True, and PosizionePagamento starts at
-        ''' Indifferente; a new Documento carries these until they are set.
+        ''' Contratto and Preventivo both start False (a plain document), and PosizionePagamento
+        ''' starts at Indifferente; a new Documento carries these until they are set.
         ''' </summary>
-        Private _Contratto As Boolean = True
-        Private _Preventivo As Boolean = True
+        Private _Contratto As Boolean = False
+        Private _Preventivo As Boolean = False
         Private _PosizionePagamento As Enums.PosizionePagamento = Enums.PosizionePagamento.Indifferente
         Private _DestinatarioPrincipale As New Contatto
         Private _DestinatarioAggiuntivo As New Contatto

@@ -128,7 +128,7 @@ Public Class Banco
             SqlString += Formatter.Convert.Boolean(False) & ","
             SqlString += Formatter.Convert.Boolean(False) & ","
             SqlString += Formatter.Convert.String(marcaProduttrice) & ","
-            SqlString += Classi.Sicurezza.Get_UtenteCorrente.ID
+            SqlString &= Classi.Sicurezza.Get_UtenteCorrente.ID
             SqlString += ")"
 
             scriviNelBanco = Me.Database.Wrapper.Execute(SqlString)
@@ -310,10 +310,10 @@ Public Class Banco
                     ' Each call with both a date and an article also queries Get_DataPrimaVendita.
                     ' Equality is exact, time included, against the earliest Data.
                     If DataBanco <> Get_DataPrimaVendita() Then
-                        SqlString = s.Banco(s.makeToken("", "WHERE DateDiff(" & Formatter.Constants.Day & ", BANCO.DATA , " & Formatter.Convert.Date(DataBanco) & ") = 0 AND Codice = " & Formatter.Convert.String(ArticoloDaCercare) & " OR seriale_codice = " & Formatter.Convert.String(ArticoloDaCercare), "", Primi))
+                        SqlString = s.Banco(s.makeToken("", "WHERE DateDiff(" & Formatter.Constants.Day & ", BANCO.DATA , " & Formatter.Convert.Date(DataBanco) & ") = 0 AND (Codice = " & Formatter.Convert.String(ArticoloDaCercare) & " OR seriale_codice = " & Formatter.Convert.String(ArticoloDaCercare) & ")", "", Primi))
                     Else
                         ' DateDiff(day, Data, X) < 0 keeps lines whose day is after X's day.
-                        SqlString = s.Banco(s.makeToken("", "WHERE DateDiff(" & Formatter.Constants.Day & ", BANCO.DATA , " & Formatter.Convert.Date(DataBanco) & ") < 0 AND Codice = " & Formatter.Convert.String(ArticoloDaCercare) & " OR seriale_codice = " & Formatter.Convert.String(ArticoloDaCercare), "", Primi))
+                        SqlString = s.Banco(s.makeToken("", "WHERE DateDiff(" & Formatter.Constants.Day & ", BANCO.DATA , " & Formatter.Convert.Date(DataBanco) & ") < 0 AND (Codice = " & Formatter.Convert.String(ArticoloDaCercare) & " OR seriale_codice = " & Formatter.Convert.String(ArticoloDaCercare) & ")", "", Primi))
                     End If
                 Else
                     SqlString = s.Banco(s.makeToken("", "WHERE DateDiff(" & Formatter.Constants.Day & ", BANCO.DATA , " & Formatter.Convert.Date(DataBanco) & ") = 0", "", Primi))
@@ -446,7 +446,6 @@ Public Class Banco
 
         Dim toreturn As New List(Of Objects.Strutture.ArticoloBanco)
         Try
-            primi = 3
             toreturn = Me.Get_Banco(String.Empty, Nothing, Formatter.Constants.NullDate(True), String.Empty, primi)
         Catch ex As Exception
             Throw surroundEX(ex, Me.GetType.Name & "." & New System.Diagnostics.StackTrace().GetFrame(0).GetMethod.Name)
@@ -544,7 +543,7 @@ Public Class Banco
         Dim toreturn As Integer = 0
         Try
 
-            Dim o As Object = Me.Database.Wrapper.Get_SingleData("SELECT TOP 1 ID FROM Banco WHERE Causale = " & Formatter.Convert.String(Causale) & " Order By ID DESC")
+            Dim o As Object = Me.Database.Wrapper.Get_SingleData(Sql.PerDialetto("SELECT TOP 1 ID FROM Banco WHERE Causale = " & Formatter.Convert.String(Causale) & " Order By ID DESC", Database.SqlSyntax))
             If Formatter.Contains.Data(o) Then toreturn = CInt(o)
 
         Catch ex As Exception
@@ -632,18 +631,23 @@ Public Class Banco
         Try
 
             Dim SqlString As String = String.Empty
-            SqlString = "select Banco.id FROM Banco FROM Banco WHERE [Codice] = " & Formatter.Convert.String(CodiceArticolo)
-            SqlString = " AND Banco.Reso = " & Formatter.Convert.Boolean(False)
+            SqlString = "select Banco.id FROM Banco WHERE [Codice] = " & Formatter.Convert.String(CodiceArticolo)
+            SqlString += " AND Banco.Reso = " & Formatter.Convert.Boolean(False)
             If Formatter.Contains.Date(DataVenditaInizio) Then
                 If Formatter.Contains.Date(DataVenditaFine) Then
                     SqlString += " AND DateDiff(" & Formatter.Constants.Day & ", BANCO.DATA , " & Formatter.Convert.Date(DataVenditaInizio) & ") <= 0"
                     SqlString += " AND DateDiff(" & Formatter.Constants.Day & ", BANCO.DATA , " & Formatter.Convert.Date(DataVenditaFine) & ") >= 0"
                 Else
                     SqlString += " AND DateDiff(" & Formatter.Constants.Day & ", BANCO.DATA , " & Formatter.Convert.Date(DataVenditaInizio) & ") = 0"
-                    SqlString += "  )"
                 End If
             End If
             SqlString += " ORDER BY Codice ASC , Banco.Data DESC"
+
+            For Each IDArticolo As Integer In Me.Database.Wrapper.Get_RowsID(Sql.PerDialetto(SqlString, Database.SqlSyntax))
+                Dim nuovoArticoloVenduto As Objects.Strutture.ArticoloBanco = Me.get(IDArticolo)
+                toreturn.Add(nuovoArticoloVenduto)
+                COM_Results.Add(nuovoArticoloVenduto)
+            Next
 
         Catch ex As Exception
             Throw surroundEX(ex, Me.GetType.Name & "." & New System.Diagnostics.StackTrace().GetFrame(0).GetMethod.Name)
@@ -704,7 +708,7 @@ Public Class Banco
 
             ' Each ID is loaded again through get(id), which means one more query per line unless
             ' it is cached. The SQL ordering is kept.
-            For Each IDArticolo As Integer In Me.Database.Wrapper.Get_RowsID(SqlString)
+            For Each IDArticolo As Integer In Me.Database.Wrapper.Get_RowsID(Sql.PerDialetto(SqlString, Database.SqlSyntax))
                 Dim nuovoArticoloVenduto As Objects.Strutture.ArticoloBanco = Me.get(IDArticolo)
                 toreturn.Add(nuovoArticoloVenduto)
                 COM_Results.Add(nuovoArticoloVenduto)
@@ -767,7 +771,7 @@ Public Class Banco
             SqlString += " ORDER BY Magazzino.Fornitore ASC , Banco.Data DESC"
 
 
-            For Each IDArticolo As Integer In Me.Database.Wrapper.Get_RowsID(SqlString)
+            For Each IDArticolo As Integer In Me.Database.Wrapper.Get_RowsID(Sql.PerDialetto(SqlString, Database.SqlSyntax))
                 Dim nuovoArticoloVenduto As Objects.Strutture.ArticoloBanco = Me.get(IDArticolo)
                 toReturn.Add(nuovoArticoloVenduto)
                 COM_Results.Add(nuovoArticoloVenduto)
@@ -826,7 +830,7 @@ Public Class Banco
 
             SqlString += " ORDER BY Banco.MarcaProduttrice ASC , Banco.Data DESC"
 
-            For Each IDArticolo As Integer In Me.Database.Wrapper.Get_RowsID(SqlString)
+            For Each IDArticolo As Integer In Me.Database.Wrapper.Get_RowsID(Sql.PerDialetto(SqlString, Database.SqlSyntax))
                 Dim nuovoArticoloVenduto As Objects.Strutture.ArticoloBanco = Me.get(IDArticolo)
                 toreturn.Add(nuovoArticoloVenduto)
                 COM_Results.Add(nuovoArticoloVenduto)
@@ -991,7 +995,7 @@ Public Class Banco
         Try
 
 
-            Dim o As Object = Me.Database.Wrapper.Get_SingleData("select max (ID) as UltimoID FROM [Banco] WHERE Codice = " & Formatter.Convert.String(Codice) & " AND DateDiff(" & Formatter.Constants.Second & ",[Data]," & Formatter.Convert.Date(DataBanco) & ") = 0")
+            Dim o As Object = Me.Database.Wrapper.Get_SingleData(Sql.PerDialetto("select max (ID) as UltimoID FROM [Banco] WHERE Codice = " & Formatter.Convert.String(Codice) & " AND DateDiff(" & Formatter.Constants.Second & ",[Data]," & Formatter.Convert.Date(DataBanco) & ") = 0", Database.SqlSyntax))
 
             If Formatter.Contains.Data(o) Then
                 toreturn = CInt(o)
@@ -1255,7 +1259,7 @@ Public Class Banco
                 SqlString += Formatter.Convert.Boolean(ArticoloInVendita.IsMetaArticolo) & ","
                 SqlString += Formatter.Convert.String(ArticoloInVendita.MarcaProduttrice) & ","
                 SqlString += Formatter.Constants.Date & ","
-                SqlString += Classi.Sicurezza.Get_UtenteCorrente.ID
+                SqlString &= Classi.Sicurezza.Get_UtenteCorrente.ID
                 SqlString += ")"
 
                 ' If the INSERT reports failure, the function ends without recovering the ID or
@@ -1340,8 +1344,8 @@ Public Class Banco
 
     ''' <summary>
     ''' This sums PrezzoFinaleVenditaConIVA as stored for one day, excluding returns. Quantità and
-    ''' Sconto are not applied, and the result is 0 when nothing matches. Only Access and MSSQL
-    ''' syntax are built; any other syntax throws.
+    ''' Sconto are not applied, and the result is 0 when nothing matches. Only Access, MSSQL and
+    ''' MySql syntax are built; any other syntax throws.
     ''' </summary>
     Public Function Get_VendutoGiornaliero(ByVal DataInterrogazioneBanco As DateTime) As Decimal
         If SmartInspect.LogEnabled Then
@@ -1366,6 +1370,12 @@ Public Class Banco
                                 "WHERE Reso = " & Formatter.Convert.Boolean(False) & _
                                 " AND datediff(d, BANCO.DATA , " & Formatter.Convert.Date(DataInterrogazioneBanco) & ") = 0 " & _
                                 "GROUP BY convert (char(10) ,  Banco.Data , 103)"
+                Case SqlSyntax.MySql
+                    SqlString = "SELECT Sum(PrezzofinalevenditaconIVA) AS Fatturato , " & _
+                                "DATE_FORMAT(Banco.Data, '%d/%m/%Y') FROM Banco " & _
+                                "WHERE Reso = " & Formatter.Convert.Boolean(False) & _
+                                " AND DATEDIFF(" & Formatter.Convert.Date(DataInterrogazioneBanco) & ", Banco.Data) = 0 " & _
+                                "GROUP BY DATE_FORMAT(Banco.Data, '%d/%m/%Y')"
                 Case Else
                     Throw New Exception("Tipo dato non definito")
             End Select
@@ -1549,10 +1559,12 @@ Public Class Banco
 
             ' The line is evicted up front. Delete evicts it again after a successful write.
             DF_cache.delete(Enums.cacheIDs.Banco.ToString, IDVendita)
+            ' A blocked or already returned line is refused by Delete before any stock moves.
+            Dim daRendere As Objects.Strutture.ArticoloBanco = Me.get(IDVendita)
+            If daRendere.Bloccato OrElse daRendere.Reso Then Return Me.Delete(IDVendita, Enums.AzioneBanco.Reso)
 
             If Not IsMetaArticolo Then
-                ' Stock, serial and variant movements happen before Delete runs its Bloccato and
-                ' Reso checks. A False from Delete leaves these movements in place.
+                ' Stock, serial and variant movements happen before Delete flags the line.
                 Classi.Magazzino.AggiornaQuantita(Codice, Quantità, Enums.AzioneMagazzino.Carica)
                 ' "Nessuno" is the value written by set and scriviNelBanco for lines with no
                 ' serial, so those lines skip the Identita update.
@@ -1568,6 +1580,9 @@ Public Class Banco
                     If Not Me.Database.Wrapper.Execute(q) Then
                         Return False
                     End If
+                    For Each i As Integer In Me.Database.Wrapper.Get_Rows("SELECT IDidentità FROM Identita WHERE Codice = " & Formatter.Convert.String(Codice) & " AND Seriale_codice = " & Formatter.Convert.String(Seriale))
+                        DF_cache.delete(Enums.cacheIDs.Identita.ToString, i)
+                    Next
                 End If
                 ' CInt rounds to the nearest even number. For example, Quantità 2.5 reloads 2
                 ' variants and 3.5 reloads 4, while the main stock above uses the Single as given.

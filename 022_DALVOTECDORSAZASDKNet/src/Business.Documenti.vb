@@ -20,8 +20,6 @@ Partial Public Class Documenti
                     objARTdoc.NumeroDocumento = Database.Wrapper.Get_SingleData("SELECT Numero FROM [Fatture Dati]  WHERE IDFattura = " & objARTdoc.IDFattura)
                 End If
 
-            End If
-
             If Formatter.Contains.Data(dr("Aggiornato")) = True Then objARTdoc.Aggiornato = CBool(dr("Aggiornato"))
             If Formatter.Contains.Data(dr("Codice")) = True Then objARTdoc.Codice = CStr(dr("Codice"))
             If Formatter.Contains.Data(dr("Descrizione")) = True Then objARTdoc.Descrizione = CStr(dr("Descrizione"))
@@ -43,6 +41,7 @@ Partial Public Class Documenti
 
             If Formatter.Contains.Data(dr("DocumentoRiferimento")) = True Then objARTdoc.DocumentoRiferimento = CStr(dr("DocumentoRiferimento"))
             If Formatter.Contains.Data(dr("data_creazione")) = True Then objARTdoc.DataCreazione = CDate(dr("data_creazione"))
+            End If
 
         Catch ex As Exception
             ' The exception is rethrown wrapped with the class and method name, so nothing is

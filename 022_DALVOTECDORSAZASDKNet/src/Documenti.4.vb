@@ -278,6 +278,7 @@ Inherits Base
                            ' characters and the year the last four.
                            Case DataBaseEnums.SqlSyntax.Access : Query = "SELECT Max(Val((Left(Numero,4)))) AS Ultimo, Val(Right(Numero,4)) AS Anno"
                            Case DataBaseEnums.SqlSyntax.MSSQL : Query = "SELECT Max(convert(int ,(Left(Numero,4)))) AS Ultimo, convert(int ,Right(Numero,4)) AS Anno"
+                           Case DataBaseEnums.SqlSyntax.MySql : Query = "SELECT Max(CAST(Left(Numero,4) AS SIGNED)) AS Ultimo, CAST(Right(Numero,4) AS SIGNED) AS Anno"
                            Case Else
                                Throw New Exception("Tipo dato non definito")
                        End Select
@@ -296,6 +297,10 @@ Inherits Base
                                Query = Query & " and substring ( Numero  , 5 ,1) = '/'"
                                Query = Query & " GROUP BY convert(int ,(Right(Numero,4))), Proprietà"
                                Query = Query & " ORDER BY convert(int ,Right(Numero,4)) DESC"
+                           Case DataBaseEnums.SqlSyntax.MySql
+                               Query = Query & " and substring ( Numero  , 5 ,1) = '/'"
+                               Query = Query & " GROUP BY CAST(Right(Numero,4) AS SIGNED), Proprietà"
+                               Query = Query & " ORDER BY CAST(Right(Numero,4) AS SIGNED) DESC"
                            Case Else
                                Throw New Exception("Tipo dato non definito")
                        End Select
@@ -318,6 +323,7 @@ Inherits Base
                            ' positions 3 to 6.
                            Case DataBaseEnums.SqlSyntax.Access : Query = "SELECT Max(Val((Mid(Numero,3,4)))) AS Ultimo, Val(Right(Numero,4)) AS Anno FROM [Fatture Dati]"
                            Case DataBaseEnums.SqlSyntax.MSSQL : Query = "SELECT Max(convert(int ,(SubString(Numero,3,4)))) AS Ultimo, convert(int ,Right(Numero,4)) AS Anno FROM [Fatture Dati]"
+                           Case DataBaseEnums.SqlSyntax.MySql : Query = "SELECT Max(CAST(SubString(Numero,3,4) AS SIGNED)) AS Ultimo, CAST(Right(Numero,4) AS SIGNED) AS Anno FROM [Fatture Dati]"
                            Case Else
                                Throw New Exception("Tipo dato non definito")
                        End Select
@@ -332,6 +338,10 @@ Inherits Base
                                Query = Query & " and substring ( Numero  , 7 ,1) = '/'"
                                Query = Query & " GROUP BY convert(int ,Right(Numero,4)), Proprietà"
                                Query = Query & " ORDER BY convert(int ,Right(Numero,4)) DESC"
+                           Case DataBaseEnums.SqlSyntax.MySql
+                               Query = Query & " and substring ( Numero  , 7 ,1) = '/'"
+                               Query = Query & " GROUP BY CAST(Right(Numero,4) AS SIGNED), Proprietà"
+                               Query = Query & " ORDER BY CAST(Right(Numero,4) AS SIGNED) DESC"
                            Case Else
                                Throw New Exception("Tipo dato non definito")
                        End Select

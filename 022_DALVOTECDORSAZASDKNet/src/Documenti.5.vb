@@ -51,7 +51,7 @@ Partial Public Class Documenti
                 sql = "UPDATE [Fatture Prodotti ingresso] SET IDFattura = " & articolo.IDFattura & ", Codice = " & DF_DBWrapper.Formatter.Convert.[String](articolo.Codice) & ", Quantità = " & articolo.Quantita & ","
                 sql &= "CN1 = " & DF_DBWrapper.Formatter.Convert.Number(articolo.CN1) & ", CN2 = " & DF_DBWrapper.Formatter.Convert.Number(articolo.CN2) & ", ListinosenzaIVA = " & DF_DBWrapper.Formatter.Convert.Number(articolo.ListinoNoIVA) & ", IVA = " & DF_DBWrapper.Formatter.Convert.Number(articolo.IVA) & ","
                 sql &= "Aggiornato = " & DF_DBWrapper.Formatter.Convert.Boolean(articolo.Aggiornato) & ", Tipo_riga = " & DF_DBWrapper.Formatter.Convert.[String](Costanti.Defaults.TipoRiga(articolo.Tipo_riga)) & ", UnitaMisura1 = " & DF_DBWrapper.Formatter.Convert.[String](articolo.UnitaDiMisura1) & ", UnitaMisura2 = " & DF_DBWrapper.Formatter.Convert.[String](articolo.UnitaDiMisura2)
-                sql &= "WHERE IDProdottoingresso=" & articolo.ID
+                sql &= " WHERE IDProdottoingresso=" & articolo.ID
             End If
 
             ' The cache entry is dropped only after Execute returns. If Execute throws, the cached
@@ -171,7 +171,7 @@ Partial Public Class Documenti
                 sql &= "Sconto = " & DF_DBWrapper.Formatter.Convert.Number(NewArticolo.Sconto) & ", Prezzofinaleivato = " & DF_DBWrapper.Formatter.Convert.Number(NewArticolo.PrezzoFinaleIvato) & ", PrezzoUnitario = " & DF_DBWrapper.Formatter.Convert.Number(NewArticolo.PrezzoUnitario) & ", Aggiornato = " & DF_DBWrapper.Formatter.Convert.Boolean(NewArticolo.Aggiornato) & ", IVA_calcolata = " & DF_DBWrapper.Formatter.Convert.Number(NewArticolo.IVA_calcolata) & ", "
                 sql &= "Prezzofinalenoiva = " & DF_DBWrapper.Formatter.Convert.Number(NewArticolo.PrezzoFinaleNoIva) & ", Tipo_riga = " & DF_DBWrapper.Formatter.Convert.String(Costanti.Defaults.TipoRiga(NewArticolo.Tipo_riga)) & ", IsMetaArticolo = " & DF_DBWrapper.Formatter.Convert.Boolean(NewArticolo.IsMetaArticolo) & " , FidelityAssegnati = " & DF_DBWrapper.Formatter.Convert.Boolean(NewArticolo.FidelityAssegnati) & ", "
                 sql &= "DocumentoRiferimento = " & DF_DBWrapper.Formatter.Convert.String(NewArticolo.DocumentoRiferimento) & ""
-                sql &= "WHERE IDProdottuUscita = " & NewArticolo.ID
+                sql &= " WHERE IDProdottuUscita = " & NewArticolo.ID
             End If
 
             result = Database.Wrapper.Execute(sql)

@@ -49,7 +49,7 @@ Partial Public Class Documenti
             End If
             strSQL = strSQL & " ORDER BY data desc , ora desc"
 
-            Dim dti As DataTable = Me.Database.Wrapper.Get_DataTable(strSQL)
+            Dim dti As DataTable = Me.Database.Wrapper.Get_DataTable(Sql.PerDialetto(strSQL, Database.SqlSyntax))
             Dim dri As DataRow
             Dim doc1 As Documento
 
@@ -134,7 +134,7 @@ Partial Public Class Documenti
         Try
             Dim strSQL As String = "SELECT"
 
-            strSQL = strSQL & " [Fatture Dati].IDFattura as IDDocumento FROM [Fatture Dati] , [Fatture Prodotti uscita] WHERE [Proprietà] = " & Formatter.Convert.String(DocumentoFlusso.eUscita)
+            strSQL = strSQL & " [Fatture Dati].IDFattura as IDDocumento FROM [Fatture Dati] , [Fatture Prodotti uscita] WHERE [Proprietà] = " & Formatter.Convert.String(DocumentoFlusso.eUscita.ToString)
             strSQL = strSQL & " AND Preventivo = " & Formatter.Convert.Boolean(Preventivo) & " AND Contratto = " & Formatter.Convert.Boolean(Contratto)
 
             strSQL = strSQL & " AND [Fatture Prodotti uscita].Aggiornato = " & Formatter.Convert.Boolean(False) & " AND [Fatture Dati].IDFattura = [Fatture Prodotti uscita].IDFattura"
@@ -187,7 +187,9 @@ Partial Public Class Documenti
                     TypeDB = "select * from (SELECT [Fatture Pagamenti].Posizione , [Fatture Dati].Proprietà,[Fatture Dati].IDFattura,[Fatture Pagamenti].IDFatturaPagamento, DATEDIFF('d',Now(),[Fatture Pagamenti].ScadenzaPagamentoFrazionato)       AS [GG mancanti] , [Fatture Pagamenti].ScadenzaPagamentoFrazionato as DataScadenza  FROM [Fatture Dati] , [Fatture Pagamenti] WHERE [Fatture Dati].IDFattura = [Fatture Pagamenti].IDFattura union SELECT [Fatture Dati].Posizione , [Fatture Dati].Proprietà, [Fatture Dati].IDFattura, -1 ,CInt(DateDiff('d',Now(),[Fatture Dati].Scadenza)) AS [GG mancanti], [Fatture Dati].Scadenza as DataScadenza FROM [Fatture Dati]) AS Scadenzario "
                 Case Business.DataBase.Objects.Enums.SqlSyntax.Sql
                     TypeDB = "select * from (SELECT [Fatture Pagamenti].Posizione , [Fatture Dati].Proprietà,[Fatture Dati].IDFattura,[Fatture Pagamenti].IDFatturaPagamento, DATEDIFF(day, GETDATE(), [Fatture Pagamenti].ScadenzaPagamentoFrazionato) AS [GG mancanti] , [Fatture Pagamenti].ScadenzaPagamentoFrazionato as DataScadenza  FROM [Fatture Dati] , [Fatture Pagamenti] WHERE [Fatture Dati].IDFattura = [Fatture Pagamenti].IDFattura union SELECT [Fatture Dati].Posizione , [Fatture Dati].Proprietà, [Fatture Dati].IDFattura , -1 , DATEDIFF(day, GETDATE(), [Fatture Dati].Scadenza) AS [GG mancanti] , [Fatture Dati].Scadenza as DataScadenza FROM [Fatture Dati]) AS Scadenzario "
-                ' Only Access and SQL Server syntax are handled; any other database fails here
+                Case Business.DataBase.Objects.Enums.SqlSyntax.MySql
+                    TypeDB = "select * from (SELECT [Fatture Pagamenti].Posizione , [Fatture Dati].Proprietà,[Fatture Dati].IDFattura,[Fatture Pagamenti].IDFatturaPagamento, DATEDIFF([Fatture Pagamenti].ScadenzaPagamentoFrazionato, NOW()) AS [GG mancanti] , [Fatture Pagamenti].ScadenzaPagamentoFrazionato as DataScadenza  FROM [Fatture Dati] , [Fatture Pagamenti] WHERE [Fatture Dati].IDFattura = [Fatture Pagamenti].IDFattura union SELECT [Fatture Dati].Posizione , [Fatture Dati].Proprietà, [Fatture Dati].IDFattura , -1 , DATEDIFF([Fatture Dati].Scadenza, NOW()) AS [GG mancanti] , [Fatture Dati].Scadenza as DataScadenza FROM [Fatture Dati]) AS Scadenzario "
+                ' Only Access, SQL Server and MySql syntax are handled; any other database fails here
                 ' before a query is run.
                 Case Else
                     Throw New Exception("Tipo dato non definito")

@@ -26,7 +26,7 @@ Partial Public Class Documenti
                 ' A positive idDocumento wins over NumeroDocumento; the number is only
                 ' resolved when no ID was given.
                 If idDocumento <= 0 Then
-                    idDocumento = lookup(NumeroDocumento, Objects.Enums.DocumentoFlusso.Entrata, "", "")
+                    idDocumento = lookup(NumeroDocumento, Objects.Enums.DocumentoFlusso.Uscita, "", "")
                 End If
                 query = query & " WHERE [IDFattura] = " & idDocumento
                 dt = Database.Wrapper.Get_DataTable(query)

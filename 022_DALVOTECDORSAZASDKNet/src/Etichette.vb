@@ -390,7 +390,7 @@ Public Class Etichette
                 sql = "select * from [Stampa Interna] order by etichetta, codice"
             Else
                 sql = "select * from [Stampa Interna] where codice <> " & _
-                        Formatter.Convert.String(vbTab) & _
+                        "'" & vbTab & "'" & _
                       " order by etichetta, codice"
             End If
             Dim menu As DataRowCollection = Database.Wrapper.Get_DataRows(sql)

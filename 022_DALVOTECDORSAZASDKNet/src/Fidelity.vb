@@ -549,11 +549,9 @@ Public Class Fidelity
             If Not row Is Nothing Then
                 If Formatter.Contains.Data(row("IDPuntiFormule")) Then toReturn.ID = System.Convert.ToInt32(row("IDPuntiFormule"))
                 If Formatter.Contains.Data(row("IDPromozione")) Then toReturn.Promozione = Get_Promozione(System.Convert.ToInt32(row("IDPromozione")))
-                ' Da, A and PuntiPerUnita are read as Int16. A stored value above 32767 or
-                ' below -32768 throws OverflowException, which surroundEX wraps.
-                If Formatter.Contains.Data(row("Da")) Then toReturn.Da = System.Convert.ToInt16(row("Da"))
-                If Formatter.Contains.Data(row("A")) Then toReturn.A = System.Convert.ToInt16(row("A"))
-                If Formatter.Contains.Data(row("PuntiPerUnita")) Then toReturn.PuntiPerUnita = System.Convert.ToInt16(row("PuntiPerUnita"))
+                If Formatter.Contains.Data(row("Da")) Then toReturn.Da = System.Convert.ToInt32(row("Da"))
+                If Formatter.Contains.Data(row("A")) Then toReturn.A = System.Convert.ToInt32(row("A"))
+                If Formatter.Contains.Data(row("PuntiPerUnita")) Then toReturn.PuntiPerUnita = System.Convert.ToInt32(row("PuntiPerUnita"))
                 If Formatter.Contains.Data(row("data_creazione")) Then toReturn.DataCreazione = System.Convert.ToDateTime(row("data_creazione"))
             End If
         Catch ex As Exception
@@ -626,7 +624,7 @@ Public Class Fidelity
                 sqlQuery &= " AND IDPromozione <> " & IgnoraPromozione.ID
             End If
 
-            For Each row As System.Data.DataRow In Database.Wrapper.Get_DataRows(sqlQuery)
+            For Each row As System.Data.DataRow In Database.Wrapper.Get_DataRows(Sql.PerDialetto(sqlQuery, Database.SqlSyntax))
                 ' The column value is passed as Object and converted implicitly to the Integer
                 ' parameter.
                 PromozioniSovrapposte.Add(Me.Get_Promozione(row("IDPromozione")))
@@ -863,7 +861,7 @@ Public Class Fidelity
                 Dim sqlQuery As String = "SELECT IDPromozione FROM FidelityPromozioni WHERE FidelityPromozioni.Attiva = " & Formatter.Convert.Boolean(True) & " AND DateDiff(" & Formatter.Constants.Day & ",[datainizio]," & Formatter.Convert.Date(DataRicerca) & ")>=0 AND DateDiff(" & Formatter.Constants.Day & "," & Formatter.Convert.Date(DataRicerca) & ",[datafine])>=0"
                 sqlQuery &= " ORDER BY IDPromozione"
 
-                id = Me.Database.Wrapper.Get_SingleData(sqlQuery)
+                id = Me.Database.Wrapper.Get_SingleData(Sql.PerDialetto(sqlQuery, Database.SqlSyntax))
                 ' When id has no value, or Formatter.Is.Date refuses the date, the empty
                 ' Promozione built above is returned.
                 If id.HasValue Then toReturn = Me.Get_Promozione(id)
@@ -970,13 +968,13 @@ Public Class Fidelity
                         End If
                         sqlQuery &= " ORDER BY FidelityPromozioni.IDPromozione , FidelityPromozioniFormule.IDPuntiFormule"
 
-                        Dim myDataRows As System.Data.DataRowCollection = Me.Database.Wrapper.Get_DataRows(sqlQuery)
-                        ' Formula points are taken only when exactly one formula row matches.
-                        ' With no matching row, PuntiPromozione stays 0.
+                        Dim myDataRows As System.Data.DataRowCollection = Me.Database.Wrapper.Get_DataRows(Sql.PerDialetto(sqlQuery, Database.SqlSyntax))
+                        ' With several matching formula rows the first one (least recent
+                        ' promotion) counts. With no matching row, PuntiPromozione stays 0.
                         If myDataRows.Count > 0 Then
                             If myDataRows.Count > 1 Then
                                 RaiseEvent Message("Ambiguità nella scelta dei punti promozione: sarà scelta la promozione meno recente")
-                            Else
+                            End If
                                 Dim row As System.Data.DataRow = myDataRows.Item(0)
                                 ' PuntiPerUnita times Importo is a Double, and assigning it to
                                 ' the Integer rounds half to even. At 2 points per unit, 12.25
@@ -984,7 +982,6 @@ Public Class Fidelity
                                 ' 26. A product beyond the Integer range throws
                                 ' OverflowException, which surroundEX wraps.
                                 If Formatter.Contains.Data(row("PuntiPerUnita")) Then PuntiPromozione = System.Convert.ToInt32(row("PuntiPerUnita")) * Importo
-                            End If
                         End If
                     End If
                 End If
@@ -1009,18 +1006,16 @@ Public Class Fidelity
                         sqlQuery &= " ORDER BY FidelityPromozioni.IDPromozione, FidelityPromozioniPuntiExtra.IDPuntiExtra"
 
                         Dim myDataRows As System.Data.DataRowCollection = Me.Database.Wrapper.Get_DataRows(sqlQuery)
-                        ' As with formula points, extra points are used only when exactly one
-                        ' row matches.
+                        ' As with formula points, the first matching row counts.
                         If myDataRows.Count > 0 Then
                             If myDataRows.Count > 1 Then
                                 RaiseEvent Message("Ambiguità nella scelta dei punti promozione: sarà scelta la promozione meno recente")
-                            Else
+                            End If
                                 Dim row As System.Data.DataRow = myDataRows.Item(0)
                                 ' Extra points are also multiplied by Importo and rounded like
                                 ' formula points. 5 extra points on an Importo of 3 give 15,
                                 ' and with the default Importo of 0 they give 0.
                                 If Formatter.Contains.Data(row("Punti")) Then PuntiArticoloServizioVariante = System.Convert.ToInt32(row("Punti")) * Importo
-                            End If
                         End If
                     End If
                 End If

@@ -48,7 +48,7 @@ Public Class Giacenze
             ' old go and yesterday's row (1) stays. With 0, today's rows go too. With -1,
             ' every row dated up to tomorrow matches, so today's snapshot is built again in
             ' full.
-            sql.Add("DELETE FROM Giacenze WHERE DateDiff(" & Formatter.Constants.Day & ",[data]," & Formatter.Constants.Date & ") >=" & DeleteGiacenzeDaysAgo)
+            sql.Add(Global.DALVOTEC.DORSAZA.SDK.Net.Sql.PerDialetto("DELETE FROM Giacenze WHERE DateDiff(" & Formatter.Constants.Day & ",[data]," & Formatter.Constants.Date & ") >=" & DeleteGiacenzeDaysAgo, Database.SqlSyntax))
             ' Snapshot rows are tied to items by Codice, not by id. A quantity or minimum
             ' level that differs from Magazzino makes today's row stale.
             sql.Add("DELETE FROM giacenze where idgiacenza in (select idgiacenza FROM giacenze , magazzino where giacenze.Data = " & Formatter.Convert.Date(Date.Now.Date) & " AND magazzino.Codice = giacenze.Codice AND (magazzino.Quantità <> giacenze.Quantità or magazzino.qminima <> giacenze.qminima))")
@@ -97,7 +97,7 @@ Public Class Giacenze
 
         Try
 
-            Dim id As Object = Me.Database.Wrapper.Get_SingleData("SELECT TOP 1 IDGiacenza FROM [Giacenze] WHERE Codice = " & Formatter.Convert.String(Codice) & " AND Data = " & Formatter.Convert.Date(Data))
+            Dim id As Object = Me.Database.Wrapper.Get_SingleData(Global.DALVOTEC.DORSAZA.SDK.Net.Sql.PerDialetto("SELECT TOP 1 IDGiacenza FROM [Giacenze] WHERE Codice = " & Formatter.Convert.String(Codice) & " AND Data = " & Formatter.Convert.Date(Data), Database.SqlSyntax))
             If id IsNot Nothing Then
                 valore = [Get](CType(id, Integer))
             End If

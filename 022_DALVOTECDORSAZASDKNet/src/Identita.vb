@@ -44,7 +44,7 @@ Public Class Identita
 
             ' Rows are deleted one ID at a time through Delete(ID), so the cache entry of each
             ' row is removed as well.
-            For Each id As Integer In MyBase.Database.Wrapper.Get_Rows(_query)
+            For Each id As Integer In MyBase.Database.Wrapper.Get_Rows(Sql.PerDialetto(_query, Database.SqlSyntax))
                 Delete(id)
             Next
 
@@ -131,18 +131,18 @@ Public Class Identita
             End If
 
             ' The same SELECT serves as the IN subquery and, below, as the source of the cache
-            ' entries to drop.
+            ' entries to drop: read before the update, which takes the rows out of it.
             _query &= strSELECTquery & " )"
 
-            MyBase.Database.Wrapper.Execute(_query)
-
             'aggiorno anche la cache:
-            For Each id_da_aggiornare As Integer In MyBase.Database.Wrapper.Get_Rows(strSELECTquery)
+            For Each id_da_aggiornare As Integer In MyBase.Database.Wrapper.Get_Rows(Sql.PerDialetto(strSELECTquery, Database.SqlSyntax))
                 If MyBase.cache Then
                     ' Only positive IDs have cache entries to remove.
                     If id_da_aggiornare > 0 Then DF_cache.delete(cacheIDs.Identita.ToString, id_da_aggiornare)
                 End If
             Next
+
+            Set_Stato_Seriale = MyBase.Database.Wrapper.Execute(Sql.PerDialetto(_query, Database.SqlSyntax))
 
         Catch ex As Exception
             Throw surroundEX(ex, Me.GetType.Name & "." & New System.Diagnostics.StackTrace().GetFrame(0).GetMethod().Name)
@@ -216,7 +216,7 @@ Public Class Identita
             If Formatter.Contains.Text(Taglia) Then query &= " AND Taglia = " & Formatter.Convert.String(Taglia)
             If Formatter.Contains.Text(Colore) Then query &= " AND Colore = " & Formatter.Convert.String(Colore)
 
-            Return [get](MyBase.Database.Wrapper.Get_DataRow(query))
+            Return [get](MyBase.Database.Wrapper.Get_DataRow(Sql.PerDialetto(query, Database.SqlSyntax)))
         Catch ex As Exception
             Throw surroundEX(ex, Me.GetType.Name & "." & New System.Diagnostics.StackTrace().GetFrame(0).GetMethod().Name)
         Finally
@@ -271,7 +271,7 @@ Public Class Identita
 
             If Formatter.Contains.Text(Taglia) Then _query &= " AND Taglia = " & Formatter.Convert.String(Taglia)
             If Formatter.Contains.Text(Colore) Then _query &= " AND Colore = " & Formatter.Convert.String(Colore)
-            Dim tmp As Collections.ArrayList = MyBase.Database.Wrapper.Get_Rows(_query)
+            Dim tmp As Collections.ArrayList = MyBase.Database.Wrapper.Get_Rows(Sql.PerDialetto(_query, Database.SqlSyntax))
             ' With SuppressWarningMessage set, the empty case ends silently. Either way no row
             ' changes.
             If tmp.Count = 0 Then
@@ -649,7 +649,7 @@ Public Class Identita
 
             ' Rows go through get(DataRow), so cached objects come back for IDs already in the
             ' cache. The list and COM_Results hold the same objects in the same order.
-            For Each dr As DataRow In MyBase.Database.Wrapper.Get_DataRows(_Query)
+            For Each dr As DataRow In MyBase.Database.Wrapper.Get_DataRows(Sql.PerDialetto(_Query, Database.SqlSyntax))
                 Dim Identità As Objects.Strutture.Identita = [get](dr)
                 Get_IdentitaALL.Add(Identità)
                 COM_Results.Add(Identità)

@@ -154,6 +154,8 @@ Public Class Lavorativi
                 query &= Formatter.Constants.Date
                 query &= ")"
 
+            Else
+                RaiseEvent Message("Giorno lavorativo già esistente!")
             End If
 
             ' [ INSERT SQL ]
@@ -195,7 +197,7 @@ Public Class Lavorativi
             query = "SELECT DISTINCT [DATA] FROM [GiorniLavorati] ORDER BY [DATA] DESC"
 
             count = 0
-            For Each val As String In Database.Get_Collection_Strings(query, COM_Results)
+            For Each val As String In Database.Get_Collection_Strings(query, New Collection)
                 ' The string is converted to DateTime implicitly. A value that does not parse
                 ' throws and ends in the catch below.
                 giorno = val

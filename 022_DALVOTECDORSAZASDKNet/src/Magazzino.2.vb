@@ -114,7 +114,7 @@ Partial Public Class Magazzino
 
         Try
 
-            For Each dr As System.Data.DataRow In Me.Database.Wrapper.Get_DataRows(sqlString)
+            For Each dr As System.Data.DataRow In Me.Database.Wrapper.Get_DataRows(Sql.PerDialetto(sqlString, Database.SqlSyntax))
 
                 Dim article As Articolo = [Get](dr)
 

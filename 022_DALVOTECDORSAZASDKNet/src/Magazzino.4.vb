@@ -293,7 +293,7 @@ Partial Public Class Magazzino
                 'Elimianto i nascosti nella query da chiamare
                 _mainQuery = "select * FROM [Magazzino]"
                 Dim sqlMaker As New Sql(Database.Wrapper.ConnectionString)
-                ' Only Access and SQL Server are handled; any other database type throws.
+                ' Only Access, SQL Server and MySQL are handled; any other database type throws.
                 Select Case Database.mDBType
                     Case SqlSyntax.Access
                         ' Codes containing a carriage return, chr(13), are left out, and rows
@@ -309,6 +309,12 @@ Partial Public Class Magazzino
                         _conditionQuery = sqlMaker.Magazzino( _
                                                               sqlMaker.makeToken(String.Empty, _
                                                                     "where CHARINDEX(CHAR(13),codice) = 0", _
+                                                                    "codice asc", 0))
+                    Case SqlSyntax.MySql
+                        _mainQuery &= " where LOCATE(CHAR(13),codice) = 0 order by codice asc"
+                        _conditionQuery = sqlMaker.Magazzino( _
+                                                              sqlMaker.makeToken(String.Empty, _
+                                                                    "where LOCATE(CHAR(13),codice) = 0", _
                                                                     "codice asc", 0))
                     Case Else
                         Throw New Exception("Database non consentito")
@@ -356,6 +362,8 @@ Partial Public Class Magazzino
             ' the whole load, and the partial list is not returned.
             For Each myRow In Database.Wrapper.Get_DataRows(SqlString)
                 myArticolo = Me.[Get](myRow)
+                ' The blank placeholder row (code TAB) is no item: Get gives it empty, or cached.
+                If myArticolo.ID = 0 OrElse myArticolo.Codice = vbTab Then Continue For
                 Get_Magazzino.Add(myArticolo)
                 COM_Results.Add(myArticolo)
             Next

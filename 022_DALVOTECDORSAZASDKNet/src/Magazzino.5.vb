@@ -223,7 +223,7 @@ Partial Public Class Magazzino
         Try
             Dim Q_sql As String = "SELECT IDCodice , DataScadenza FROM Magazzino WHERE (((Magazzino.GiorniPreavvisoScadenza)>0) AND ((DateDiff(" & Formatter.Constants.Day & "," & Formatter.Constants.Date & ",Magazzino.DataScadenza))<=[Magazzino].[GiorniPreavvisoScadenza]))"
             Dim ArticoliInScdenza As New List(Of String)
-            For Each dr As DataRow In Database.Wrapper.Get_DataRows(Q_sql)
+            For Each dr As DataRow In Database.Wrapper.Get_DataRows(Sql.PerDialetto(Q_sql, Database.SqlSyntax))
                 If Formatter.Contains.Data(dr.Item("DataScadenza")) AndAlso Formatter.Contains.Date(dr.Item("DataScadenza")) Then
                     ' Only strictly future dates are kept, so an article expiring today or earlier
                     ' is left out.

@@ -327,14 +327,14 @@ Partial Public Class Magazzino
     End Sub
 
     ''' <summary>
-    ''' Looks up by the Codice column. The overload below looks up by IDCodice, the column
-    ''' set_Fornitore fills.
+    ''' Looks up the item's IDCodice by its Codice, as the overload below, the column set_Fornitore
+    ''' fills; the latest row wins.
     ''' </summary>
     Public Function Get_UltimoFornitore(ByVal Codice As String) As String
         If SmartInspect.LogEnabled Then SmartInspect.Logger().EnterMethod(Enums.DORSAZAApplication.DORSAZA_SDK_net.ToString + "." + Me.GetType().Name + "." + New Diagnostics.StackTrace().GetFrame(0).GetMethod().Name)
         Get_UltimoFornitore = String.Empty
         Try
-            Dim ret As String = CStr(Database.Wrapper.Get_SingleData("SELECT TOP 1 RagioneSociale FROM Fornitori WHERE Codice = " + Formatter.Convert.String(Codice)))
+            Dim ret As String = CStr(Database.Wrapper.Get_SingleData(Sql.PerDialetto("SELECT TOP 1 RagioneSociale FROM Fornitori WHERE IDCodice IN (SELECT IDCodice FROM Magazzino WHERE Codice = " + Formatter.Convert.String(Codice) + ") ORDER BY IDFornitore DESC", Database.SqlSyntax)))
 
             ' Returns either a name with text or String.Empty, never Nothing, so callers can call
             ' Trim on it.
@@ -350,7 +350,7 @@ Partial Public Class Magazzino
         If SmartInspect.LogEnabled Then SmartInspect.Logger().EnterMethod(Enums.DORSAZAApplication.DORSAZA_SDK_net.ToString + "." + Me.GetType().Name + "." + New Diagnostics.StackTrace().GetFrame(0).GetMethod().Name)
         Get_UltimoFornitore = String.Empty
         Try
-            Dim ret As String = CStr(Database.Wrapper.Get_SingleData("SELECT TOP 1 RagioneSociale FROM Fornitori WHERE IDCodice = " + CStr(IDCodice)))
+            Dim ret As String = CStr(Database.Wrapper.Get_SingleData(Sql.PerDialetto("SELECT TOP 1 RagioneSociale FROM Fornitori WHERE IDCodice = " + CStr(IDCodice) + " ORDER BY IDFornitore DESC", Database.SqlSyntax)))
 
             If Formatter.Contains.Text(ret) Then Get_UltimoFornitore = ret
         Catch ex As Exception

@@ -30,6 +30,10 @@ Partial Public Class Magazzino
             If Chiamante <> OggettoFoto.ARTICOLO_FotoFront Then Throw New Exception("Chiamante non valido")
             SQL = "UPDATE Magazzino SET FotoBin=? WHERE Codice = ?"
             Dim fileContentAsByteArray = DALVOTEC.Business.Utilities.Security.Encryption.Serialization.File.Byte.Read(FotoFullPath)
+            If MyBase.Database.DatabaseType = DALVOTEC.Business.DataBase.Objects.Enums.SqlSyntax.MySql Then
+                ' MySQL goes through the wrapper's client (one ? parameter: the photo; the code as a literal).
+                MyBase.Database.Wrapper.Execute(SQL.Replace("Codice = ?", "Codice = " & Formatter.Convert.String(Codice)), MyBase.Database.BinaryParameter("@Picture", fileContentAsByteArray))
+            Else
             Dim cn As OleDbConnection = New OleDbConnection(MyBase.Database.Wrapper.ConnectionString)
             Dim cmd As OleDbCommand = New OleDbCommand(SQL, cn)
             ' OleDb binds parameters by position, not by name, so the photo must be added before
@@ -42,6 +46,7 @@ Partial Public Class Magazzino
             cn.Open()
             cmd.ExecuteNonQuery()
             cn.Close()
+            End If
             ' True means the statement ran, not that a row was found, because the affected-row
             ' count is not checked.
             CheckIN_Image = True
@@ -133,7 +138,7 @@ Partial Public Class Magazzino
                 SQL = "SELECT DISTINCT [Codice] FROM [Magazzino] order by Codice"
             End If
             Dim recordValido = 0
-            For Each codice As String In Database.Get_Collection_Strings(SQL, COM_Results)
+            For Each codice As String In Database.Get_Collection_Strings(Global.DALVOTEC.DORSAZA.SDK.Net.Sql.PerDialetto(SQL, Database.SqlSyntax), COM_Results)
                 ' Empty codes and a code made of a single tab are skipped and do not count toward
                 ' the limit.
                 If Formatter.Contains.Text(codice) AndAlso codice <> vbTab Then
@@ -170,11 +175,9 @@ Partial Public Class Magazzino
                 SQL = SQL.Replace("[TOP]", String.Empty)
             End If
             Dim recordValido = 0
-            For Each row As DataRow In Database.Wrapper.Get_DataRows(SQL)
+            For Each row As DataRow In Database.Wrapper.Get_DataRows(Global.DALVOTEC.DORSAZA.SDK.Net.Sql.PerDialetto(SQL, Database.SqlSyntax))
                 Dim oggetto As New Articolo
-                ' Convert.ToInt16 throws an OverflowException for IDs above 32767, and that error
-                ' surfaces wrapped like any other.
-                If Formatter.Contains.Data(row("IDCodice")) Then oggetto.ID = Convert.ToInt16(row("IDCodice"))
+                If Formatter.Contains.Data(row("IDCodice")) Then oggetto.ID = Convert.ToInt32(row("IDCodice"))
                 If Formatter.Contains.Data(row("Codice")) Then oggetto.Codice = Convert.ToString(row("Codice"))
                 If Formatter.Contains.Data(row("DescrizionesuEtichetta")) Then oggetto.Descrizione = Convert.ToString(row("DescrizionesuEtichetta"))
                 If Formatter.Contains.Text(oggetto.Codice) AndAlso oggetto.Codice <> vbTab Then

@@ -103,11 +103,13 @@ Partial Public Class Magazzino
             Select Case Database.DBMS
                 Case Global.DALVOTEC.Business.DataBase.Objects.Enums.SqlSyntax.DBMS_Jet
                     ' Codes are assumed to be "Art" plus a four-character year plus a numeric
-                    ' counter. The query takes the highest counter for each year. Jet and SQL
-                    ' Server need different string functions, and any other DBMS is rejected.
+                    ' counter. The query takes the highest counter for each year. Jet, SQL Server
+                    ' and MySQL need different string functions, and any other DBMS is rejected.
                     Ultimo = "SELECT Max(Val((Right(Codice,4)))) AS Ultimo, mid ( Codice  , 4 ,4) AS Anno from Magazzino where Left(Codice,3) = " + Formatter.Convert.String("Art") + " group by mid ( Codice  , 4 ,4)"
                 Case Global.DALVOTEC.Business.DataBase.Objects.Enums.SqlSyntax.DBMS_SqlClient
                     Ultimo = "SELECT Max(convert(int ,(Right(Codice,4)))) AS Ultimo , substring ( Codice  , 4 ,4) AS Anno from Magazzino where Left(Codice,3) = " + Formatter.Convert.String("Art") + " group by substring ( Codice  , 4 ,4)"
+                Case Global.DALVOTEC.Business.DataBase.Objects.Enums.SqlSyntax.MySql
+                    Ultimo = "SELECT Max(CAST(Right(Codice,4) AS SIGNED)) AS Ultimo , substring ( Codice  , 4 ,4) AS Anno from Magazzino where Left(Codice,3) = " + Formatter.Convert.String("Art") + " group by substring ( Codice  , 4 ,4)"
                 Case Else
                     Throw New Exception("Database non consentito")
             End Select

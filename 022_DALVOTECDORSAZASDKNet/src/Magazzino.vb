@@ -185,11 +185,12 @@ Partial Public Class Magazzino
 
           ' If the scanned barcode is already taken, the first 12 digits are kept and the last
           ' digit is tried from 0 to 9. For example, "800123456789" & i gives "8001234567890" up
-          ' to "8001234567899", and the first free one is used.
-          If Exists_EAN13(EAN13) Then
+          ' to "8001234567899", and the first free one is used. The exclusion "*" looks the code
+          ' up in the table (a scale code alone would count as taken) among the other items.
+          If Exists_EAN13(EAN13, "*") Then
             Dim trovatoLibero As Boolean = False
             For i As Integer = 0 To 9
-              If Classi.Magazzino.Exists_EAN13(EAN13.Substring(0, 12) & i) = False Then
+              If Classi.Magazzino.Exists_EAN13(EAN13.Substring(0, 12) & i, "*") = False Then
                 [Get].EAN13 = EAN13.Substring(0, 12) & i
                 trovatoLibero = True
                 Exit For
@@ -282,7 +283,7 @@ Partial Public Class Magazzino
         ' A lone TAB as codice is searched as the exact Codice value, and all other criteria are
         ' ignored.
         If codice = Chr(9) Then ' TAB
-          WHERE_CUSTOM &= " OR Codice = " & Formatter.Convert.String(codice)
+          WHERE_CUSTOM &= " OR Codice = '" & codice & "'"
         Else
 
           If Formatter.Contains.Text(codice) Then WHERE_CUSTOM &= " OR Codice = " & Formatter.Convert.String(codice)
@@ -303,7 +304,7 @@ Partial Public Class Magazzino
 
       End If
 
-      Dim dt As DataTable = Me.Database.Wrapper.Get_DataTable(Sql)
+      Dim dt As DataTable = Me.Database.Wrapper.Get_DataTable(Global.DALVOTEC.DORSAZA.SDK.Net.Sql.PerDialetto(Sql, Database.SqlSyntax))
       If SmartInspect.LogEnabled Then SmartInspect.Logger.LogDataTable(dt)
 
       For Each dr As DataRow In Me.Database.Wrapper.Get_DataRows(dt)

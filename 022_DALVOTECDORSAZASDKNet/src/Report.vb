@@ -510,9 +510,8 @@ Public Class Report
 
                     Dim m = New DALVOTEC.DORSAZA.SDK.Net.Etichette
                     Dim list = m.Get_Etichette
-                    ' "DORSAZA" itself ends in "X", so Replace swaps both letters: x = 3 looks up
-                    ' the key "ZENDEVE3_modello_etichette_3", and x = 10 looks up
-                    ' "ZENDEVE10_modello_etichette_10". The settings entries must use these names.
+                    ' Replace swaps the final "X": x = 3 looks up the key
+                    ' "DORSAZA_modello_etichette_3", and x = 10 "DORSAZA_modello_etichette_10".
                     WinForms.Etichette(report:=Report.Get_ReportName("DORSAZA_modello_etichette_X".Replace("X", x.ToString())), azione:=Action.Show, etichette:=list)
 
                 Catch ex As Exception
@@ -675,9 +674,9 @@ Public Class Report
                 Try
 
                     Dim i = New DALVOTEC.DORSAZA.SDK.Net.Identita
-                    ' The result of Get_IdentitaALL with these fixed arguments is printed with the
-                    ' "Varianti" template.
-                    Dim list = i.Get_IdentitaALL(Nothing, "", "", "", "", "", False, -1, False, True)
+                    ' The variants whose item code starts with wildcards (all when empty), as
+                    ' Magazzino's wildcards, are printed with the "Varianti" template.
+                    Dim list = i.Get_IdentitaALL(Nothing, "", "", wildcards, "", "", False, -1, True, False)
                     WinForms.Identita(report:=Get_ReportName("Varianti"), azione:=Action.Show, identita:=list)
 
                 Catch ex As Exception

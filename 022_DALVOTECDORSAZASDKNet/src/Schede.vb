@@ -251,9 +251,7 @@ Public Class Schede
 
         Try
             If Me.Exists(NumeroScheda) Then
-                ' Convert.ToInt16 throws for IDScheda values above 32767, and the exception is
-                ' rethrown wrapped by surroundEX.
-                toReturn = Me.Get(Convert.ToInt16(Database.Wrapper.Get_SingleData("SELECT IDScheda FROM [Elenco Schede] WHERE N_scheda = " & Formatter.Convert.String(NumeroScheda))))
+                toReturn = Me.Get(Convert.ToInt32(Database.Wrapper.Get_SingleData("SELECT IDScheda FROM [Elenco Schede] WHERE N_scheda = " & Formatter.Convert.String(NumeroScheda))))
             End If
         Catch ex As Exception
             Throw surroundEX(ex, Me.GetType.Name & "." & New StackTrace().GetFrame(0).GetMethod.Name)
@@ -289,11 +287,11 @@ Public Class Schede
             If Not (dr Is Nothing) Then
                 If SmartInspect.LogEnabled Then SmartInspect.Logger.LogInt("ID", toReturn.ID)
 
-                If Formatter.Contains.Data(dr("IDScheda")) Then toReturn.ID = Convert.ToInt16(dr("IDScheda"))
+                If Formatter.Contains.Data(dr("IDScheda")) Then toReturn.ID = Convert.ToInt32(dr("IDScheda"))
                 If Formatter.Contains.Data(dr("N_scheda")) Then toReturn.Numero = Convert.ToString(dr("N_scheda"))
                 ' Each row triggers further lookups for the customer and the user, so listing many
                 ' cards costs extra calls per row.
-                If Formatter.Contains.Data(dr("IDContatto")) Then toReturn.Cliente = Classi.Anagrafica.Get(Convert.ToInt16(dr("IDContatto")))
+                If Formatter.Contains.Data(dr("IDContatto")) Then toReturn.Cliente = Classi.Anagrafica.Get(Convert.ToInt32(dr("IDContatto")))
                 If Formatter.Contains.Data(dr("Data_apertura")) Then toReturn.DataApertura = Convert.ToDateTime(dr("Data_apertura"))
                 If Formatter.Contains.Data(dr("Data_chiusura")) Then toReturn.DataChiusura = Convert.ToDateTime(dr("Data_chiusura"))
                 If Formatter.Contains.Data(dr("Stato")) Then toReturn.Stato = Convert.ToString(dr("Stato"))
@@ -462,8 +460,7 @@ Public Class Schede
         Return toReturn
     End Function
     ''' <summary>
-    ''' Maps a payment row. The amount is read as Decimal, and IDAcconto and IDScheda go through
-    ''' Int16, which limits them to 32767.
+    ''' Maps a payment row. The amount is read as Decimal.
     ''' </summary>
     Private Function Get_Acconto(ByVal dr As DataRow) As Acconto
         If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(Objects.Enums.DORSAZAApplication.DALVOTEC_DORSAZA.ToString & "." & Me.GetType.Name & "." & New StackTrace().GetFrame(0).GetMethod.Name)
@@ -473,8 +470,8 @@ Public Class Schede
             If Not (dr Is Nothing) Then
                 If SmartInspect.LogEnabled Then SmartInspect.Logger.LogInt("ID", toReturn.ID)
 
-                If Formatter.Contains.Data(dr("IDAcconto")) Then toReturn.ID = Convert.ToInt16(dr("IDAcconto"))
-                If Formatter.Contains.Data(dr("IDScheda")) Then toReturn.IDScheda = Convert.ToInt16(dr("IDScheda"))
+                If Formatter.Contains.Data(dr("IDAcconto")) Then toReturn.ID = Convert.ToInt32(dr("IDAcconto"))
+                If Formatter.Contains.Data(dr("IDScheda")) Then toReturn.IDScheda = Convert.ToInt32(dr("IDScheda"))
                 If Formatter.Contains.Data(dr("Data_acconto")) Then toReturn.Data = Convert.ToDateTime(dr("Data_acconto"))
                 If Formatter.Contains.Data(dr("Acconto")) Then toReturn.Acconto = Convert.ToDecimal(dr("Acconto"))
                 If Formatter.Contains.Data(dr("Note")) Then toReturn.Note = Convert.ToString(dr("Note"))
@@ -534,8 +531,8 @@ Public Class Schede
     ''' <summary>
     ''' Returns the highest card sequence number used in the current year, or 0 if that year has no
     ''' SC cards yet. For "SC0042/yyyy" it reads characters 3 to 6 ("0042", so 42) as the sequence
-    ''' and the last four characters as the year. Only Access and SQL Server syntax is built here;
-    ''' any other database throws.
+    ''' and the last four characters as the year. Only Access, SQL Server and MySql syntax is built
+    ''' here; any other database throws.
     ''' </summary>
     Private Function Get_Max() As Integer
         If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(Objects.Enums.DORSAZAApplication.DALVOTEC_DORSAZA.ToString & "." & Me.GetType.Name & "." & New StackTrace().GetFrame(0).GetMethod.Name)
@@ -557,6 +554,11 @@ Public Class Schede
                     SQL &= " FROM [Elenco schede]"
                     SQL &= " WHERE Left(N_scheda,2)='SC' AND convert(int ,Right(N_scheda,4)) = " & DateTime.Now.ToString("yyyy")
                     SQL &= " GROUP BY convert(int ,Right(N_scheda,4))"
+                Case SqlSyntax.MySql
+                    SQL = "SELECT Max(CAST(SubString(N_scheda,3,4) AS INT)) AS Ultimo, CAST(Right(N_scheda,4) AS INT) AS anno"
+                    SQL &= " FROM [Elenco Schede]"
+                    SQL &= " WHERE Left(N_scheda,2)='SC' AND CAST(Right(N_scheda,4) AS INT) = " & DateTime.Now.ToString("yyyy")
+                    SQL &= " GROUP BY CAST(Right(N_scheda,4) AS INT)"
                 Case Else
                     Throw New Exception("Database non consentito")
             End Select

@@ -1,5 +1,6 @@
 Imports DALVOTEC.Business.DataBase.Objects.Enums
 Imports DALVOTEC.Business.DataBase.Utilities
+Imports System.Text.RegularExpressions
 
 ''' <summary>
 ''' gestisce la costruzione dinamica di stringhe di interrogazione sql al db
@@ -43,6 +44,8 @@ Friend Class Sql
 				strVar = " Banco.Codice, Descrizione, Banco.Quantità, PrezzofinalevenditaconIVA, Sconto, Banco.IVA, Seriale_codice, Causale, Banco.Data, format(Banco.Data,'dd/mm/yyyy') as DataSemplice, Banco.[Note], Banco.Taglia, Banco.Colore, Bloccato, Tipo_riga, ID, RagioneSociale, PartitaIVA, (ListinoIVATO*Banco.Quantità) AS Costo, (PrezzofinalevenditaconIVA-(ListinoIVATO*Banco.Quantità)) AS Ricavo, TipoPagamento , ListinoIVATO , FidelityAssegnati , Reso , ResoData , format(Banco.ResoData,'dd/mm/yyyy') as ResoDataSemplice, ProvenienteDaDocumento , ProvenienteIDFattura , MetaArticolo , Banco.MarcaProduttrice , Banco.Sessione, Banco.IDUser"
 			Case SqlSyntax.SqlServer
 				strVar = " Banco.Codice, Descrizione, Banco.Quantità, PrezzofinalevenditaconIVA, Sconto, Banco.IVA, Seriale_codice, Causale, Banco.Data, cast(day(Banco.Data) as nvarchar) + '/' + cast(month(Banco.Data) as nvarchar) + '/' + cast(year(Banco.Data) as nvarchar) as DataSemplice, Banco.[Note], Banco.Taglia, Banco.Colore, Bloccato, Tipo_riga, ID, RagioneSociale, PartitaIVA, (ListinoIVATO*Banco.Quantità) AS Costo, (PrezzofinalevenditaconIVA-(ListinoIVATO*Banco.Quantità)) AS Ricavo, TipoPagamento , ListinoIVATO , FidelityAssegnati , Reso , ResoData , cast(day(ResoData) as nvarchar) + '/' + cast(month(ResoData) as nvarchar) + '/' + cast(year(Banco.ResoData) as nvarchar) as ResoDataSemplice, ProvenienteDaDocumento , ProvenienteIDFattura , MetaArticolo , Banco.MarcaProduttrice , Banco.Sessione , Banco.IDUser"
+			Case SqlSyntax.MySql
+				strVar = " Banco.Codice, Descrizione, Banco.Quantità, PrezzofinalevenditaconIVA, Sconto, Banco.IVA, Seriale_codice, Causale, Banco.Data, DATE_FORMAT(Banco.Data,'%d/%m/%Y') as DataSemplice, Banco.[Note], Banco.Taglia, Banco.Colore, Bloccato, Tipo_riga, ID, RagioneSociale, PartitaIVA, (ListinoIVATO*Banco.Quantità) AS Costo, (PrezzofinalevenditaconIVA-(ListinoIVATO*Banco.Quantità)) AS Ricavo, TipoPagamento , ListinoIVATO , FidelityAssegnati , Reso , ResoData , DATE_FORMAT(Banco.ResoData,'%d/%m/%Y') as ResoDataSemplice, ProvenienteDaDocumento , ProvenienteIDFattura , MetaArticolo , Banco.MarcaProduttrice , Banco.Sessione , Banco.IDUser"
 			Case Else
 				Throw New Exception("Tipo dato non definito")
 		End Select
@@ -200,14 +203,14 @@ Friend Class Sql
 			FinalString = Replace(FinalString, Costanti.SqlTokens_TOP, String.Empty)
 		End If
 		'Where
-		Tokens.Common.Where = Replace(UCase(Tokens.Common.Where), "WHERE ", String.Empty)
+		Tokens.Common.Where = Replace(Tokens.Common.Where, "WHERE ", String.Empty, Compare:=CompareMethod.Text)
 		If Formatter.Contains.Text(Tokens.Common.Where) Then
 			FinalString = Replace(FinalString, Costanti.SqlTokens_WHERE, "WHERE " & Tokens.Common.Where)
 		Else
 			FinalString = Replace(FinalString, Costanti.SqlTokens_WHERE, String.Empty)
 		End If
 		'OrderBy
-		Tokens.Common.OrderBy = Replace(UCase(Tokens.Common.OrderBy), "ORDER BY ", String.Empty)
+		Tokens.Common.OrderBy = Replace(Tokens.Common.OrderBy, "ORDER BY ", String.Empty, Compare:=CompareMethod.Text)
 		If Formatter.Contains.Text(Tokens.Common.OrderBy) Then
 			FinalString = Replace(FinalString, Costanti.SqlTokens_ORDERBY, "ORDER BY " & Tokens.Common.OrderBy)
 		Else
@@ -215,9 +218,40 @@ Friend Class Sql
 		End If
 		'Doppio spazio compare
 		FinalString = Trim(Replace(FinalString, "  ", " "))
+		FinalString = PerDialetto(FinalString, Database.SqlSyntax)
 
 
 		Return FinalString
+	End Function
+
+	''' <summary>
+	''' The T-SQL that MariaDB lacks, rewritten for the MySql dialect (other dialects get the text as
+	''' it is): DateDiff(DAY, a, b) becomes DATEDIFF(b, a) (day boundaries, as in SQL Server), another
+	''' interval TIMESTAMPDIFF(interval, a, b), and SELECT [DISTINCT] TOP n a final LIMIT n (inside
+	''' parentheses, e.g. IN (SELECT TOP n ...), a derived table, since MariaDB takes no LIMIT there).
+	''' </summary>
+	Friend Shared Function PerDialetto(ByVal sqlString As String, ByVal syntax As SqlSyntax) As String
+		If syntax <> SqlSyntax.MySql Then Return sqlString
+		Const arg As String = "\s*((?:[^,()]|\([^()]*\))+?)\s*"
+		sqlString = Regex.Replace(sqlString, "DateDiff\(\s*'?DAY'?\s*," & arg & "," & arg & "\)", "DATEDIFF($2, $1)", RegexOptions.IgnoreCase)
+		sqlString = Regex.Replace(sqlString, "DateDiff\(\s*'?(\w+)'?\s*," & arg & "," & arg & "\)", "TIMESTAMPDIFF($1, $2, $3)", RegexOptions.IgnoreCase)
+		Const topPattern As String = "(^\s*|\(\s*)SELECT\s+(DISTINCT\s+)?TOP\s+(\d+)\s"
+		Dim top As Match = Regex.Match(sqlString, topPattern, RegexOptions.IgnoreCase)
+		While top.Success
+			Dim annidata As Boolean = top.Groups(1).Value.Trim = "("
+			Dim inizio As Integer = top.Index + top.Length, fine As Integer = sqlString.Length, livello As Integer = 0
+			If annidata Then
+				For fine = inizio To sqlString.Length - 1
+					If sqlString(fine) = "("c Then livello += 1
+					If sqlString(fine) = ")"c Then livello -= 1 : If livello < 0 Then Exit For
+				Next
+			End If
+			Dim corpo As String = "SELECT " & top.Groups(2).Value & sqlString.Substring(inizio, fine - inizio).TrimEnd & " LIMIT " & top.Groups(3).Value
+			If annidata Then corpo = "SELECT * FROM (" & corpo & ") AS T_TOP" & top.Index
+			sqlString = sqlString.Substring(0, top.Index) & top.Groups(1).Value & corpo & sqlString.Substring(fine)
+			top = Regex.Match(sqlString, topPattern, RegexOptions.IgnoreCase)
+		End While
+		Return sqlString
 	End Function
 
 	''' <summary>

@@ -332,9 +332,9 @@ Public Class Banco
     End Function
 
     Public Function get_CountOfVendite() As Integer
-        Dim feedBack As Boolean = False
+        Dim feedBack As Integer = 0
         Try
-            feedBack = Me.dorsaza_Banco.Get_CountOfVendite <> 0
+            feedBack = Me.dorsaza_Banco.Get_CountOfVendite
         Catch ex As Exception
             sendException2COM(ex, Me)
         End Try

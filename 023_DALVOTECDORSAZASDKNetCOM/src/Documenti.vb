@@ -22,7 +22,7 @@ Public Class Documenti
     ''' a connection string. The ConnectionString setter replaces it later.
     ''' </summary>
     Public Sub New()
-        Me.dorsaza_Documenti = New DORSAZA.SDK.Net.Documenti
+        Me.dorsaza_Documenti = New DALVOTEC.DORSAZA.SDK.Net.Documenti
     End Sub
 
 #Region " Events "
@@ -39,13 +39,13 @@ Public Class Documenti
     ''' </summary>
     Private Sub sendException2COM(ByVal ex As Exception, ByVal [class] As Object)
         ' OccuredOn is the local time the event is raised, not the time the exception was thrown.
-        RaiseEvent [Exception](ex.Message, ex.StackTrace, Now, ex.Source, SDK.Net.Funzioni.Get_ClassName([class]), CStr(ex.Data("ex_Routine")), String.Empty, CStr(ex.Data("ex_ConnectionString")), CStr(ex.Data("ex_LastSql")))
+        RaiseEvent [Exception](ex.Message, ex.StackTrace, Now, ex.Source, Funzioni.Get_ClassName([class]), CStr(ex.Data("ex_Routine")), String.Empty, CStr(ex.Data("ex_ConnectionString")), CStr(ex.Data("ex_LastSql")))
     End Sub
 
 #End Region
 #Region " Private Variables "
 
-    Private WithEvents dorsaza_Documenti As DORSAZA.SDK.Net.Documenti = Nothing
+    Private WithEvents dorsaza_Documenti As DALVOTEC.DORSAZA.SDK.Net.Documenti = Nothing
 
 #End Region
 	'****************************************************************
@@ -74,7 +74,7 @@ Public Class Documenti
             ' This builds a new inner instance, so settings made on the old one, such as Cache,
             ' are not carried over. Set Cache after the connection string. Because the field is
             ' WithEvents, the Message handler moves to the new instance automatically.
-            If isOK.Text(Value) Then dorsaza_Documenti = New DORSAZA.SDK.Net.Documenti(Value)
+            If isOK.Text(Value) Then dorsaza_Documenti = New DALVOTEC.DORSAZA.SDK.Net.Documenti(Value)
         End Set
     End Property
 
@@ -109,8 +109,8 @@ Public Class Documenti
     ''' <summary>
     ''' If the inner Get throws, the freshly built empty Documento is returned, not Nothing.
     ''' </summary>
-    Public Function [get](ByVal id As Integer) As DORSAZA.SDK.Net.Objects.Strutture.Documento
-        Dim _documento As New DORSAZA.SDK.Net.Objects.Strutture.Documento
+    Public Function [get](ByVal id As Integer) As DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture.Documento
+        Dim _documento As New DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture.Documento
         Try
             _documento = Me.dorsaza_Documenti.Get(id)
         Catch ex As Exception
@@ -118,8 +118,8 @@ Public Class Documenti
         End Try
         Return _documento
     End Function
-    Public Function [get](ByVal Numero As String, ByVal Proprieta As SDK.Net.Objects.Enums.DocumentoFlusso, Optional ByVal RagioneSociale As String = "", Optional ByVal PartitaIVA As String = "") As DORSAZA.SDK.Net.Objects.Strutture.Documento
-        Dim _documento As New DORSAZA.SDK.Net.Objects.Strutture.Documento
+    Public Function [get](ByVal Numero As String, ByVal Proprieta As SDK.Net.Objects.Enums.DocumentoFlusso, Optional ByVal RagioneSociale As String = "", Optional ByVal PartitaIVA As String = "") As DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture.Documento
+        Dim _documento As New DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture.Documento
         Try
             _documento = dorsaza_Documenti.Get(Numero, Proprieta, RagioneSociale, PartitaIVA)
         Catch ex As Exception
@@ -165,13 +165,13 @@ Public Class Documenti
     ''' A Nothing document raises a NullReferenceException inside the Try, which is reported and
     ''' returns False.
     ''' </summary>
-    Public Function [set](ByVal DocumentoDaSalvare As DORSAZA.SDK.Net.Objects.Strutture.Documento, ByVal creaAnagraficaAutomaticamente As Boolean) As Boolean
+    Public Function [set](ByVal DocumentoDaSalvare As DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture.Documento, ByVal creaAnagraficaAutomaticamente As Boolean) As Boolean
         Dim ret As Boolean = False
         Try
             'lavoro per VB
             If Not DocumentoDaSalvare.Pagamenti_Collection Is Nothing Then
                 If DocumentoDaSalvare.Pagamenti_Collection.Count > 0 AndAlso DocumentoDaSalvare.Pagamenti.Count = 0 Then
-                    For Each _pagamento As DORSAZA.SDK.Net.Objects.Strutture.Documento.DocumentoPagamento In DocumentoDaSalvare.Pagamenti_Collection
+                    For Each _pagamento As DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture.Documento.DocumentoPagamento In DocumentoDaSalvare.Pagamenti_Collection
                         DocumentoDaSalvare.Pagamenti.Add(_pagamento)
                     Next
                 End If
@@ -183,7 +183,7 @@ Public Class Documenti
         End Try
         Return ret
     End Function
-    Public Function set_ArticoloUscita(ByVal NewArticolo As DORSAZA.SDK.Net.Objects.Strutture.Documento.ArticoloInDocumentoUscita) As Boolean
+    Public Function set_ArticoloUscita(ByVal NewArticolo As DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture.Documento.ArticoloInDocumentoUscita) As Boolean
         Dim ret As Boolean = False
         Try
             ret = dorsaza_Documenti.Set_ArticoloUscita(NewArticolo)
@@ -192,7 +192,7 @@ Public Class Documenti
         End Try
         Return ret
     End Function
-    Public Function set_Articoloingresso(ByVal NewArticolo As DORSAZA.SDK.Net.Objects.Strutture.Documento.ArticoloInDocumentoIngresso) As Boolean
+    Public Function set_Articoloingresso(ByVal NewArticolo As DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture.Documento.ArticoloInDocumentoIngresso) As Boolean
         Dim ret As Boolean = False
         Try
             ret = dorsaza_Documenti.Set_ArticoloIngresso(NewArticolo)
@@ -290,8 +290,8 @@ Public Class Documenti
     ''' <summary>
     ''' If the inner call throws, a new empty DocumentoPagamento is returned, not Nothing.
     ''' </summary>
-    Public Function get_Pagamento(ByVal id As Integer) As DORSAZA.SDK.Net.Objects.Strutture.Documento.DocumentoPagamento
-        Dim _pagamento As New DORSAZA.SDK.Net.Objects.Strutture.Documento.DocumentoPagamento
+    Public Function get_Pagamento(ByVal id As Integer) As DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture.Documento.DocumentoPagamento
+        Dim _pagamento As New DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture.Documento.DocumentoPagamento
         Try
             _pagamento = dorsaza_Documenti.Get_Pagamento(id)
         Catch ex As Exception
@@ -307,8 +307,8 @@ Public Class Documenti
     ''' <summary>
     ''' If the inner call throws, a new empty article structure is returned, not Nothing.
     ''' </summary>
-    Public Function get_ArticoloInIngresso(ByVal IDArticolo As Integer) As DORSAZA.SDK.Net.Objects.Strutture.Documento.ArticoloInDocumentoIngresso
-        Dim _articolo As New DORSAZA.SDK.Net.Objects.Strutture.Documento.ArticoloInDocumentoIngresso
+    Public Function get_ArticoloInIngresso(ByVal IDArticolo As Integer) As DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture.Documento.ArticoloInDocumentoIngresso
+        Dim _articolo As New DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture.Documento.ArticoloInDocumentoIngresso
         Try
             _articolo = dorsaza_Documenti.Get_ArticoloInIngresso(IDArticolo)
         Catch ex As Exception
@@ -316,8 +316,8 @@ Public Class Documenti
         End Try
         Return _articolo
     End Function
-    Public Function get_ArticoloInUscita(ByVal IDArticolo As Integer) As DORSAZA.SDK.Net.Objects.Strutture.Documento.ArticoloInDocumentoUscita
-        Dim _articolo As New DORSAZA.SDK.Net.Objects.Strutture.Documento.ArticoloInDocumentoUscita
+    Public Function get_ArticoloInUscita(ByVal IDArticolo As Integer) As DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture.Documento.ArticoloInDocumentoUscita
+        Dim _articolo As New DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture.Documento.ArticoloInDocumentoUscita
         Try
             _articolo = dorsaza_Documenti.Get_ArticoloInUscita(IDArticolo)
         Catch ex As Exception
@@ -539,7 +539,7 @@ Public Class Documenti
     ''' </summary>
     Public Sub set_StoriaArticolo(ByVal IDDocumentoIngresso As Integer, ByVal Codice As String)
         Try
-            dorsaza_Documenti.set_StoriaArticolo(IDDocumentoIngresso, Codice)
+            dorsaza_Documenti.StoriaArticolo(IDDocumentoIngresso) = Codice
         Catch ex As Exception
             sendException2COM(ex, Me)
         End Try

@@ -45,7 +45,7 @@ Public Class Encryption
 
 #Region "Private Proprieties"
 
-    Private dorsaza_Encryption As DORSAZA.SDK.Net.Encryption = New DORSAZA.SDK.Net.Encryption
+    Private dorsaza_Encryption As DALVOTEC.DORSAZA.SDK.Net.Encryption = New DALVOTEC.DORSAZA.SDK.Net.Encryption
 
 #End Region
 
@@ -64,7 +64,7 @@ Public Class Encryption
         Try
             If passCode <> "<COM_PASSCODE>" Then Throw New Exception("Pass code errato")
 
-            Encrypt = dorsaza_Encryption.Encrypt(DataToEncrypt, "<NET_PASSCODE>")
+            Encrypt = dorsaza_Encryption.Encrypt(DataToEncrypt, "PASS_CODE_PLACEHOLDER")
 
         Catch ex As Exception
             RaiseEvent Exception(ex.Message, ex.StackTrace, Now, ex.Source, Get_ClassName(Me), New StackTrace().GetFrame(0).GetMethod().Name, String.Empty, String.Empty)
@@ -84,7 +84,7 @@ Public Class Encryption
         Try
             If passCode <> "<COM_PASSCODE>" Then Throw New Exception("Pass code errato")
 
-            Decrypt = dorsaza_Encryption.Decrypt(DataToDecrypt, "")
+            Decrypt = dorsaza_Encryption.Decrypt(DataToDecrypt, "PASS_CODE_PLACEHOLDER")
 
         Catch ex As Exception
             RaiseEvent Exception(ex.Message, ex.StackTrace, Now, ex.Source, Get_ClassName(Me), New StackTrace().GetFrame(0).GetMethod().Name, String.Empty, String.Empty)

@@ -67,6 +67,7 @@ Public Class Etichettatrici_Brother
             Dim Etich As New Etichettatrici.Brother
             Etich.Stampa(lblFile, idEtichetta)
         Catch ex As Exception
+            sendException2COM(ex, Me)
         End Try
     End Sub
 
@@ -90,6 +91,7 @@ Public Class Etichettatrici_Brother
                 Stampanti.Add(Stamp)
             Next
         Catch ex As Exception
+            sendException2COM(ex, Me)
         End Try
     End Function
 

@@ -62,6 +62,7 @@ Public Class Etichettatrici_Dymo
             Dim Etich As New Etichettatrici.Dymo_SDK
             Count = Etich.Count
         Catch ex As Exception
+            sendException2COM(ex, Me)
         End Try
     End Function
 
@@ -89,6 +90,7 @@ Public Class Etichettatrici_Dymo
                 Stampanti.Add(Stamp)
             Next
         Catch ex As Exception
+            sendException2COM(ex, Me)
         End Try
     End Function
 

@@ -46,14 +46,14 @@ Public Class Etichette
 
 #Region "Properties"
 
-    Private WithEvents dorsaza_Etichette As DORSAZA.SDK.Net.Etichette = Nothing
+    Private WithEvents dorsaza_Etichette As DALVOTEC.DORSAZA.SDK.Net.Etichette = Nothing
 
 #End Region
 
 #Region "Constructor"
 
     Public Sub New()
-        dorsaza_Etichette = New DORSAZA.SDK.Net.Etichette
+        dorsaza_Etichette = New DALVOTEC.DORSAZA.SDK.Net.Etichette
     End Sub
 
 #End Region
@@ -72,7 +72,7 @@ Public Class Etichette
 
         Set(ByVal value As String)
             If CType(dorsaza_Etichette, Base).Formatter.Contains.Text(value) Then
-                dorsaza_Etichette = New DORSAZA.SDK.Net.Etichette(value)
+                dorsaza_Etichette = New DALVOTEC.DORSAZA.SDK.Net.Etichette(value)
             End If
         End Set
     End Property

@@ -20,7 +20,7 @@ Public Class Fidelity
         MyBase.New()
         ' Uses the parameterless constructor. Setting ConnectionString later replaces this
         ' instance.
-        dorsaza_Fidelity = New DORSAZA.SDK.Net.Fidelity
+        dorsaza_Fidelity = New DALVOTEC.DORSAZA.SDK.Net.Fidelity
 
     End Sub
 
@@ -54,7 +54,7 @@ Public Class Fidelity
     ''' the ConnectionString setter swaps the instance, the Message handler moves to the new
     ''' object and the old one stops forwarding.
     ''' </summary>
-    Private WithEvents dorsaza_Fidelity As DORSAZA.SDK.Net.Fidelity
+    Private WithEvents dorsaza_Fidelity As DALVOTEC.DORSAZA.SDK.Net.Fidelity
 
 #Region "Property"
 
@@ -77,7 +77,7 @@ Public Class Fidelity
             ' held by the instance, so a Cache value set before this point belongs to the
             ' discarded object.
             If dorsaza_Fidelity.Formatter.Contains.Text(value) Then _
-                dorsaza_Fidelity = New DORSAZA.SDK.Net.Fidelity(value)
+                dorsaza_Fidelity = New DALVOTEC.DORSAZA.SDK.Net.Fidelity(value)
 
         End Set
     End Property
@@ -720,7 +720,7 @@ Public Class Fidelity
     ''' </summary>
     Public Function get_PuntiCalcolati( _
                             ByVal IDPromozione As Integer, _
-                            Optional ByVal Importo As Integer = 0, _
+                            Optional ByVal Importo As Double = 0, _
                             Optional ByVal DataCalcolo As Date = Nothing, _
                             Optional ByVal SoloPromozioniAttive As Boolean = True, _
                             Optional ByVal IncludiPuntiPromozioni As Boolean = True, _

@@ -97,7 +97,7 @@ Public Class Impostazioni
         Dim Res As Boolean = False
 
         Try
-            dorsaza_Impostazioni.UltimoProdottoCercato = ID
+            dorsaza_Impostazioni.set_UltimoProdottoCercato(ID)
         Catch ex As Exception
             sendException2COM(ex, Me)
         End Try

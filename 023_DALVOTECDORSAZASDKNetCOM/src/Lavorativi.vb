@@ -108,6 +108,7 @@ Public Class Lavorativi
     Public Function Delete(Giorno As Date) As Boolean
         Try
             dorsaza_Lavorativi.Delete(Giorno)
+            Return True
         Catch ex As Exception
             sendException2COM(ex, Me)
         End Try

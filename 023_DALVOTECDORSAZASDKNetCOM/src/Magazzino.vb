@@ -392,10 +392,7 @@ Imports Gurock.SmartInspect
     Public Function get_Articoli(ByVal soloCodiciDescrizioni As Boolean) As Collection
         Dim toRet As New Collection
         Try
-            ' CStr turns the flag into the text "True" or "False", and that text goes to the same
-            ' callee as the wildcard overload. So get_Articoli(True) makes exactly the same call
-            ' as get_Articoli("True").
-            dorsaza_Magazzino.Get_Articoli(CStr(soloCodiciDescrizioni), toRet)
+            dorsaza_Magazzino.Get_Articoli(soloCodiciDescrizioni, 0, toRet)
         Catch ex As Exception
             sendException2COM(ex, Me)
         End Try

@@ -226,7 +226,7 @@ Public Class Report 'tutti i metodi pubblici sono nell'interfaccia (automatica)
     Public Sub Magazzino_print_MagazzinoConPrezzi(Optional ByVal wildcards As String = "")
 
         Try
-            Reports.Magazzino.print_MagazzinoCategorie(wildcards)
+            Reports.Magazzino.print_MagazzinoConPrezzi(wildcards)
         Catch ex As Exception
             sendException2COM(ex, Me)
         End Try

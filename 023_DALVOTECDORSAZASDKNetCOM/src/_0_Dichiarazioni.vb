@@ -145,7 +145,7 @@ Public Class Servizi
 
 #Region "Gestione eventi trasmessi dalle classi .NET DORSAZA.SDK"
 
-    Private Sub Servizi_Message(ByVal Message As String) Handles Me.Message
+    Private Sub Servizi_Message(ByVal Message As String) Handles dorsaza_Servizi.Message
         RaiseEvent Message(Message)
     End Sub
 
@@ -323,7 +323,7 @@ Public Class Schede
     ''' <summary> Cancella velocemente tutti gli articoli dal DB. </summary>
     Public Sub delete_articoli()
         Try
-            dorsaza_Schede.Delete_ALL()
+            dorsaza_Schede.Delete_Articoli()
         Catch ex As Exception
             sendException2COM(ex, Me)
         End Try

@@ -20,7 +20,7 @@ Module ExcelExample
         ' import options, import.
         Click("Button_Import_Magazzino_PrepareWS")
         Dim sheet = addIn.Application.ActiveWorkbook.Worksheets(1)
-        Dim items = {New Object() {"ESEMPIO-1", 5, 1, "Maglia di cotone", "girocollo", "Dalvo", "Uomo", "Maglieria", "800123456789", "Negozio", "", 22, 10, 20, "PZ", "S", "importata da Excel"},
+        Dim items = {New Object() {"ESEMPIO-1", 5, 1, "Maglia di cotone", "girocollo", "Dalvo", "Uomo", "Maglieria", "801234567890", "Negozio", "", 22, 10, 20, "PZ", "S", "importata da Excel"},
                      New Object() {"ESEMPIO-2", 3, 0, "Sciarpa di lana", "", "Dalvo", "Donna", "Accessori", "", "Negozio", "Lanificio Esempio", 22, 8, 15, "PZ", "S", ""}}
         For r = 0 To 1
             For c = 0 To 16
