@@ -79,6 +79,11 @@ case "${1:-test}" in
       dorsazawcf)    mono stubs/DorsazaWcf/bin/Debug/DorsazaWcf.exe "$@" ;;
       weltavik)      mono stubs/DorsazaWcf/bin/Debug/DorsazaWcf.exe & wcf=$!; sleep 3
                      WCF_url=http://127.0.0.1:8084/DORSAZA.svc gui mono 018_WeltaVik/src/bin/Debug/WeltaVik.exe; kill $wcf ;;
+      eliminazero)   gui mono 009_EliminaArticoliQuantitaZeroMagaz/src/bin/Debug/EliminaArticoliQuantitaZeroMagazzino.exe ;;
+      panel)         gui mono 013_DALVOTECDORSAZAPannelloDiControl/src/bin/Debug/DALVOTEC.DORSAZA.PannelloDiControllo.DORSAZA.exe ;;
+      dbpanel)       gui mono 020_DALVOTECDORSAZAPannelloDiControl/src/bin/Debug/DALVOTEC.DORSAZA.PannelloDiControllo.Database.exe ;;
+      excel)         gui mono examples/ExcelExample/bin/Debug/ExcelExample.exe "$@" ;;
+      comexample)    mono examples/ComExample/bin/Debug/ComExample.exe ;;
       *) echo "unknown program: $name"; exit 2 ;;
     esac ;;
   *) echo "usage: bash run.sh test | start NAME | db"; exit 2 ;;

@@ -79,6 +79,7 @@ Public Class ComTests
         Dim mag = Com(Of C.Magazzino)()
         Item(mag, numero)
         docs.set_StoriaArticolo(saved.ID, numero)
+        mag.Cache_Clear()
         Assert.Equal(numero, mag.get(numero).Storia.Single().Documento.Numero)
         Assert.Empty(faults)
     End Sub
@@ -139,7 +140,7 @@ Public Class ComTests
         Dim id As Integer = Com(Of C.Istanza)().get_IstanzaLocaleID()
         settings.set(id, "ReportName", "Magazzino Con Prezzi," & template.Replace("/", "\")) ' "/" parts the entries
         settings.Cache_Clear()
-        Com(Of C.Report)().Magazzino_print_MagazzinoConPrezzi()
+        Com(Of C.Report)().Magazzino_print_MagazzinoConPrezzi("COMT")
         Assert.Empty(faults)
         Dim viewer = System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form)().Single(Function(f) f.Text = "Preview - ConPrezzi")
         viewer.Close()

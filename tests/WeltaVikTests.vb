@@ -13,18 +13,21 @@ Imports S = DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture
 Public Class WeltaVikFixture
     Implements IDisposable
     Public Const Url As String = "http://127.0.0.1:8085/DORSAZA.svc"
-    Private ReadOnly host As ServiceHost
+    Private ReadOnly host As Process
 
     Public Sub New()
         Dim magazzino As New Magazzino(TestDb.ConnectionString())
         Assert.True(magazzino.Set(New S.Articolo With {.Codice = "WV-001", .Descrizione = "Vite M4", .Quantita = 5}))
         Assert.True(magazzino.Set(New S.Articolo With {.Codice = "WV-002", .Descrizione = "Dado M4", .Quantita = 7}))
-        host = New Stubs.DorsazaWcf.ALCA(magazzino).Avvia(Url)
+        ' In a process of its own, as it runs: Mono's service host leaves a finished TransactionScope
+        ' on the threads that served it, which would break the SDK's later connections here.
+        host = Process.Start(New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DorsazaWcf.exe") & """ " & Url) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        host.StandardOutput.ReadLine()
         Environment.SetEnvironmentVariable("WCF_url", Url)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        host.Close()
+        host.Kill()
     End Sub
 End Class
 

@@ -952,8 +952,12 @@ Public Class Formatter
                     End If
                 End If
 
-                ' 1753-01-01 is rejected at any time of day, whatever the syntax.
+                ' 1753-01-01 (SQL Server) and 1000-01-01 (MySQL) are rejected at any time of day,
+                ' whatever the syntax.
                 If dateValue.Year = 1753 AndAlso dateValue.Month = 1 AndAlso dateValue.Day = 1 Then
+                    Return False
+                End If
+                If dateValue.Year = 1000 AndAlso dateValue.Month = 1 AndAlso dateValue.Day = 1 Then
                     Return False
                 End If
 

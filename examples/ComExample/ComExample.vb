@@ -16,14 +16,14 @@ Module ComExample
         Dim lav As Object = CreateObject("DALVOTEC.DORSAZA.SDK.Net.COM.Lavorativi")
         Magazzino = mag : Banco = ban : Lavorativi = lav
 
-        If Not mag.exists("ESEMPIO1") Then
+        If Not mag.exists("ESEMPIOCOM") Then
             Dim art As Object = mag.get_ArticoloVuoto()
-            art.Codice = "ESEMPIO1" : art.Descrizione = "Penna a sfera" : art.Quantita = 10 : art.PubblicoIVA = 1.5 : art.IVA = 22
+            art.Codice = "ESEMPIOCOM" : art.Descrizione = "Penna a sfera" : art.Quantita = 10 : art.PubblicoIVA = 1.5 : art.IVA = 22
             Console.WriteLine("Articolo salvato: " & mag.set(art))
         End If
-        Dim vendita As New ArticoloBanco With {.Codice = "ESEMPIO1", .Quantita = 1, .PrezzoFinaleVenditaIvato = 1.5, .IVA = 22, .Causale = "Vendita", .DataVendita = Now}
+        Dim vendita As New ArticoloBanco With {.Codice = "ESEMPIOCOM", .Quantita = 1, .PrezzoFinaleVenditaIvato = 1.5, .IVA = 22, .Causale = "Vendita", .DataVendita = Now}
         Console.WriteLine("Venduto: " & ban.Vendita(vendita) & ", vendite al banco: " & ban.get_CountOfVendite())
-        For Each a As Object In mag.get_Articoli("ESEMPIO")
+        For Each a As Object In mag.get_Articoli("ESEMPIOCOM")
             Console.WriteLine("Articolo " & a.Codice & " " & a.Descrizione & ": quantità " & a.Quantita)
         Next
 
