@@ -19,6 +19,12 @@ Public Class SoftwareServiceFixture
     Private ReadOnly webConfigSystem As Object
 
     Public Sub New()
+        ' Mono's first SOAP proxy puts System.Web's configuration system in place, which in xunit's
+        ' AppDomain (no entry assembly) no longer reads this assembly's appSettings: the client one
+        ' goes back while these tests run.
+        Call New Gateway().Source.ToString()
+        webConfigSystem = configSystem.GetValue(Nothing)
+        configSystem.SetValue(Nothing, Activator.CreateInstance(GetType(ConfigurationManager).Assembly.GetType("System.Configuration.ClientConfigurationSystem"), True))
         Dim data = <software>
                        <program name="dorsaza" version="5.1.0.0">
                            <news><Titolo>Nuova versione</Titolo><Contenuto>Etichette migliorate</Contenuto><Link>https://example.org/nuova</Link><Scadenza>2099-12-31</Scadenza></news>
@@ -30,12 +36,6 @@ Public Class SoftwareServiceFixture
         data.Save(dataFile)
         service = New Stubs.SoftwareService(ConfigurationManager.AppSettings("webServiceRoot"), dataFile)
         service.Start()
-        ' Mono's first SOAP proxy puts System.Web's configuration system in place, which in xunit's
-        ' AppDomain (no entry assembly) no longer reads this assembly's appSettings: the client one
-        ' goes back while these tests run.
-        Call New Gateway().Source.ToString()
-        webConfigSystem = configSystem.GetValue(Nothing)
-        configSystem.SetValue(Nothing, Activator.CreateInstance(GetType(ConfigurationManager).Assembly.GetType("System.Configuration.ClientConfigurationSystem"), True))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
