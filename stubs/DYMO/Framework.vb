@@ -1,10 +1,8 @@
 ' Stand-in for the DYMO Label Framework (DYMO.Label.Framework.dll, the DYMO label printer SDK): only
 ' what DALVOTEC.DORSAZA.SDK.Net calls. Plain device stand-in: the printers are the names listed in the
 ' environment variable DORSAZA_DYMO_PRINTERS (separated by ";"; unset: one "DYMO LabelWriter 450"),
-' a label is a .label XML file whose ObjectInfo elements hold the named objects, and printing appends
-' one line per label to "<printer name>.txt" in the folder DORSAZA_PRINTER_OUT (unset: the temp folder's
-' "dorsaza-printers"): time, label file, then name=text of each object (\ tab CR LF written as \\ \t \r \n).
-Imports System.IO
+' a label is a .label XML file whose ObjectInfo elements hold the named objects, and printing records
+' one line per label (RecordingPrinter.vb).
 Imports System.Xml.Linq
 
 Namespace DYMO.Label.Framework
@@ -115,14 +113,7 @@ Namespace DYMO.Label.Framework
 
         Public Sub Print(printer As IPrinter) Implements ILabel.Print
             If printer Is Nothing Then Throw New ArgumentNullException(NameOf(printer))
-            Dim line As String = Now.ToString("yyyy-MM-dd HH:mm:ss") & vbTab & _file
-            For Each o As KeyValuePair(Of String, String) In _objects
-                line &= vbTab & o.Key & "=" & o.Value.Replace("\", "\\").Replace(vbTab, "\t").Replace(vbCr, "\r").Replace(vbLf, "\n")
-            Next
-            Dim folder As String = If(Environment.GetEnvironmentVariable("DORSAZA_PRINTER_OUT"), Path.Combine(Path.GetTempPath(), "dorsaza-printers"))
-            Directory.CreateDirectory(folder)
-            Dim fileName As String = String.Concat(printer.Name.Select(Function(c) If(Path.GetInvalidFileNameChars.Contains(c), "_"c, c)))
-            File.AppendAllText(Path.Combine(folder, fileName & ".txt"), line & Environment.NewLine)
+            Record(printer.Name, {LabelLine(_file, _objects)})
         End Sub
 
         Public Sub Print(printer As IPrinter, printParams As IPrintParams) Implements ILabel.Print

@@ -123,12 +123,6 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
-        Friend ReadOnly Property FirstRow As Integer
-            Get
-                Return r1
-            End Get
-        End Property
-
         Friend ReadOnly Property LastRow As Integer
             Get
                 Return r2
@@ -194,11 +188,11 @@ Namespace Microsoft.Office.Interop.Excel
         Public Property Color As Object
             Get
                 Dim v As Object = Nothing
-                Return If(range.Owner.RowColors.TryGetValue(range.FirstRow, v), v, 0)
+                Return If(range.Owner.RowColors.TryGetValue(range.Row, v), v, 0)
             End Get
             Set(value As Object)
                 If Not range.IsWholeRows Then Throw New NotSupportedException("Excel stand-in: font colour only on whole rows")
-                For r As Integer = range.FirstRow To range.LastRow
+                For r As Integer = range.Row To range.LastRow
                     range.Owner.RowColors(r) = value
                 Next
             End Set

@@ -4,9 +4,7 @@
 ' the environment variable DORSAZA_BROTHER_PRINTERS (separated by ";"; unset: one "Brother QL-700").
 ' A template is an .lbx file (zip with label.xml) or a plain XML file, root element "document"; its
 ' objects are the elements with an objectName attribute (starting text: a "data" child). A document
-' prints on the first printer: one line per copy appended to "<printer name>.txt" in the folder
-' DORSAZA_PRINTER_OUT (unset: the temp folder's "dorsaza-printers"): time, template, then name=text of
-' each object (\ tab CR LF written as \\ \t \r \n).
+' prints on the first printer, which records one line per copy (../DYMO/RecordingPrinter.vb).
 Imports System.IO
 Imports System.IO.Compression
 Imports System.Runtime.InteropServices
@@ -105,10 +103,7 @@ Namespace bpac
         ''' <summary>Inside StartPrint/EndPrint the copies wait for EndPrint; otherwise they print at once.</summary>
         Public Function PrintOut(copyCount As Integer, options As PrintOptionConstants) As Boolean Implements Document.PrintOut
             If _objects Is Nothing Then Return False
-            Dim line As String = Now.ToString("yyyy-MM-dd HH:mm:ss") & vbTab & _file
-            For Each o As LabelObject In _objects
-                line &= vbTab & o.Name & "=" & If(o.Text, "").Replace("\", "\\").Replace(vbTab, "\t").Replace(vbCr, "\r").Replace(vbLf, "\n")
-            Next
+            Dim line As String = LabelLine(_file, _objects.Select(Function(o) New KeyValuePair(Of String, String)(o.Name, o.Text)))
             Dim lines As List(Of String) = If(_job, New List(Of String))
             lines.AddRange(Enumerable.Repeat(line, copyCount))
             Return _job IsNot Nothing OrElse Send(lines)
@@ -130,10 +125,7 @@ Namespace bpac
         Private Shared Function Send(lines As List(Of String)) As Boolean
             Dim printers As String() = CType(New PrinterClass().GetInstalledPrinters(), String())
             If printers.Length = 0 Then Return False
-            Dim folder As String = If(Environment.GetEnvironmentVariable("DORSAZA_PRINTER_OUT"), Path.Combine(Path.GetTempPath(), "dorsaza-printers"))
-            Directory.CreateDirectory(folder)
-            Dim fileName As String = String.Concat(printers(0).Select(Function(c) If(Path.GetInvalidFileNameChars.Contains(c), "_"c, c)))
-            File.AppendAllLines(Path.Combine(folder, fileName & ".txt"), lines)
+            Record(printers(0), lines)
             Return True
         End Function
     End Class

@@ -17,7 +17,8 @@ Namespace Utilities.Internals.BaseClasses
         Public Shared Function DataAggiornamentoDati() As String
             Dim Data As String = String.Empty
             For Each k As Integer In [Enum].GetValues(GetType(Types.Kind))
-                If FunctionsShared.AggiornamentoDati(k) > Data Then Data = FunctionsShared.AggiornamentoDati(k)
+                Dim DataKind As String = FunctionsShared.AggiornamentoDati(k)
+                If DataKind > Data Then Data = DataKind
             Next
             If Data.Length = 0 Then Return "Dati non presenti"
             Return Data
