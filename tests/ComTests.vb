@@ -167,8 +167,7 @@ Public Class ComTests
     <Fact>
     Public Sub Servizi_GetAndExists()
         Dim code As String = "S" & Guid.NewGuid.ToString("N").Substring(0, 6)
-        Dim db As New DALVOTEC.DORSAZA.SDK.Net.Servizi
-        db.Database.Wrapper.Execute("INSERT INTO Servizi (Codice_Servizio, Descrizione, PubblicosenzaIVA, IVA) VALUES ('" & code & "', 'Riparazione', 12.5, 22)")
+        Query("INSERT INTO Servizi (Codice_Servizio, Descrizione, PubblicosenzaIVA, IVA) VALUES (@p0, 'Riparazione', 12.5, 22)", code)
         Dim servizi = Com(Of C.Servizi)()
         Assert.True(servizi.exists(code))
         Assert.Equal("Riparazione", servizi.get(code).Descrizione)

@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Reflection
-Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>017 CompactAccessData: compacts an Access file keeping a dated backup (JRO stand-in).</summary>
@@ -10,20 +9,8 @@ Public Class CompactTests
 
     ''' <summary>The inner routine of Main (Main itself waits 10 seconds when given the file).</summary>
     Private Shared Sub Compact(file As String)
-        Try
-            Program.GetMethod("CompactRepairDatabase_Access", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, {file})
-        Catch ex As TargetInvocationException
-            Throw ex.InnerException
-        End Try
+        CallHidden(Program, "CompactRepairDatabase_Access", file)
     End Sub
-
-    Private Shared Function NewFile(name As String, data As Byte()) As String
-        Dim dir = Path.Combine(Path.GetTempPath(), "compact-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(dir)
-        Dim file = Path.Combine(dir, name)
-        IO.File.WriteAllBytes(file, data)
-        Return file
-    End Function
 
     <Fact>
     Public Sub CompactsTheFileKeepingADatedBackup()
@@ -44,22 +31,7 @@ Public Class CompactTests
     <Fact>
     Public Sub NoFileChosenGivesItsMessage()
         ' Cancels the file dialog and notes the text of the message box (Mono keeps it in msgbox_text).
-        Dim seen As New List(Of String)
-        Dim before = Application.OpenForms.Cast(Of Form)().ToList()
-        Dim closer As EventHandler =
-            Sub(s, e)
-                For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible AndAlso Not x.InvokeRequired AndAlso Not before.Contains(x)).ToList()
-                    Dim text = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                    seen.Add(If(text Is Nothing, f.Text, CStr(text.GetValue(f))))
-                    f.Close()
-                Next
-            End Sub
-        AddHandler Application.Idle, closer
-        Try
-            Program.GetMethod("Main", BindingFlags.Public Or BindingFlags.Static).Invoke(Nothing, {New String() {}})
-        Finally
-            RemoveHandler Application.Idle, closer
-        End Try
+        Dim seen = CloseWindows(Sub() CallHidden(Program, "Main", New Object() {New String() {}}), Function(f) If(MessageText(f), f.Text))
         Assert.Equal({"Cerca il database Access", "Nessun database Access selezionato"}, seen)
     End Sub
 

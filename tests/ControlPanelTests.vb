@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports DALVOTEC.Business
 Imports DALVOTEC.Business.DataBase.OleDB
@@ -18,41 +17,9 @@ Public Class ControlPanelTests
         Return CType(form.Controls.Find(name, True).Single(), T)
     End Function
 
-    ''' <summary>Runs the action, closing each message box it opens (Mono keeps the text in msgbox_text); returns their texts.</summary>
-    Private Shared Function Messages(action As Action) As List(Of String)
-        Dim seen As New List(Of String)
-        Dim closer As EventHandler =
-            Sub(s, e)
-                For Each f In Application.OpenForms.Cast(Of Form)().ToList()
-                    Dim text = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                    If text IsNot Nothing Then seen.Add(CStr(text.GetValue(f))) : f.Close()
-                Next
-            End Sub
-        AddHandler Application.Idle, closer
-        Try
-            action()
-        Finally
-            RemoveHandler Application.Idle, closer
-        End Try
-        Return seen
-    End Function
-
     Private Shared Function Setting020(name As String) As Object
         Dim settings As Type = GetType(DbPanel.Form_Principale).Assembly.GetType("DALVOTEC.DORSAZA.PannelloDiControllo.Database.My.MySettings")
         Return settings.GetProperty(name).GetValue(settings.GetProperty("Default").GetValue(Nothing))
-    End Function
-
-    Private Shared Function TempFile(name As String) As String
-        Dim dir As String = Path.Combine(Path.GetTempPath(), "panel-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(dir)
-        File.WriteAllText(Path.Combine(dir, name), "x")
-        Return Path.Combine(dir, name)
-    End Function
-
-    Private Shared Function MariaDb() As Wrapper
-        Dim w As New Wrapper(TestDb.ConnectionString())
-        w.Database = DALVOTEC.Business.DataBase.Objects.Enums.SqlSyntax.MySql
-        Return w
     End Function
 
     Private Shared Sub Click(form As Form, button As String)
@@ -72,7 +39,7 @@ Public Class ControlPanelTests
         Find(Of TextBox)(panel, "RadMaskedEditBox_IVA").Text = iva
         panel.Close()
 
-        Dim db As Wrapper = MariaDb()
+        Dim db As Wrapper = NewWrapper()
         Assert.True(db.exists_Row("SELECT [ID] FROM [Impostazioni] WHERE [Setting] = 'ScontoQuantita'"))
         panel = New Panel.Principale
         panel.Show()
@@ -83,7 +50,7 @@ Public Class ControlPanelTests
 
     <Fact>
     Public Sub ScalePrefix013_CountsTheItemsStartingWithIt()
-        Dim db As Wrapper = MariaDb()
+        Dim db As Wrapper = NewWrapper()
         db.execute("DELETE FROM [Magazzino] WHERE [Codice] = 'bilancia-test'; INSERT INTO [Magazzino] ([Codice], [EAN13]) VALUES ('bilancia-test', '2900000000001')", False)
         Dim tecnico As Integer = New DALVOTEC.DORSAZA.SDK.Net.Magazzino().Get_ArticoloTecnico.ID
         Dim expected As Object = db.get_SingleData("SELECT COUNT([IDCodice]) FROM [Magazzino] WHERE [EAN13] LIKE '2%' AND [IDCodice] <> " & tecnico)
@@ -111,12 +78,12 @@ Public Class ControlPanelTests
 
     <Fact>
     Public Sub ConfigPath020_IsRememberedForTheNextOpening()
-        Dim config As String = TempFile("dorsaza.config")
+        Dim config As String = NewFile("dorsaza.config", "x")
         Dim panel As New DbPanel.Form_Principale
         panel.Show()
         Dim box As TextBox = Find(Of TextBox)(panel, "RadTextBox_Path")
         box.Text = config
-        GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, {New KeyEventArgs(Keys.G)})
+        CallHidden(box, "OnKeyUp", New KeyEventArgs(Keys.G))
         panel.Dispose()
         panel = New DbPanel.Form_Principale
         panel.Show()
@@ -131,7 +98,7 @@ Public Class ControlPanelTests
         dialog.Show()
         Find(Of TextBox)(dialog, "RadTextBox_Path").Text = Path.Combine(Path.GetTempPath(), "manca.mdb")
         Dim missing As List(Of String) = Messages(Sub() Click(dialog, "RadButton_Test"))
-        Find(Of TextBox)(dialog, "RadTextBox_Path").Text = TempFile("negozio.mdb")
+        Find(Of TextBox)(dialog, "RadTextBox_Path").Text = NewFile("negozio.mdb", "x")
         Dim seen As List(Of String) = Messages(Sub()
                                                           Click(dialog, "RadButton_Test")
                                                           Click(dialog, "RadButton_OK")

@@ -59,12 +59,6 @@ End Class
 ''' <summary>024 Wrapper and MegaTransaction on the MariaDB of the run script.</summary>
 Public Class WrapperTests
 
-    Private Shared Function NewWrapper() As Wrapper
-        Dim w As New Wrapper(TestDb.ConnectionString())
-        w.Database = Formatter.SqlSyntax.MySql
-        Return w
-    End Function
-
     Private Shared Function Scratch(table As String) As Wrapper
         Dim w As Wrapper = NewWrapper()
         w.execute("CREATE TABLE IF NOT EXISTS [" & table & "] ([id] INT AUTO_INCREMENT PRIMARY KEY, [name] VARCHAR(50)); DELETE FROM [" & table & "]", False)
@@ -129,11 +123,7 @@ End Class
 Public Class XmlTests
 
     Private Shared Function WriteXml(name As String) As String
-        Dim dir As String = Path.Combine(Path.GetTempPath(), "DorsazaXml")
-        Directory.CreateDirectory(dir)
-        Dim file As String = Path.Combine(dir, name)
-        IO.File.WriteAllText(file, "<listino><articolo><codice>AB</codice><prezzo>3</prezzo></articolo><articolo><codice>cd</codice><prezzo>4</prezzo></articolo><articolo><codice>ab</codice><prezzo>5</prezzo></articolo></listino>")
-        Return file
+        Return NewFile(name, "<listino><articolo><codice>AB</codice><prezzo>3</prezzo></articolo><articolo><codice>cd</codice><prezzo>4</prezzo></articolo><articolo><codice>ab</codice><prezzo>5</prezzo></articolo></listino>")
     End Function
 
     <Fact>
@@ -198,7 +188,7 @@ Public Class DFCacheTests
         cache.ConnectionString = TestDb.ConnectionString()
         cache.deleteALL()
         cache.set("Users", "7", New List(Of String) From {"a", "b"})
-        Dim w As New Wrapper(TestDb.ConnectionString()) With {.Database = Formatter.SqlSyntax.MySql}
+        Dim w As Wrapper = NewWrapper()
         Assert.True(w.exists_Row("SELECT [id] FROM [dalvotecCache] WHERE [id] = 'users.users.7'"))
         Assert.Equal({"a", "b"}, DirectCast(cache.get("Users", "7"), List(Of String)))
         Exercise(cache)
@@ -213,8 +203,7 @@ Public Class SecurityTests
     <Fact>
     Public Sub Serialization_FileAndMemory_RoundTrip()
         Dim data As New List(Of Integer) From {1, 2, 3}
-        Dim file As String = Path.Combine(Path.GetTempPath(), "dorsaza_ser_" & Now.Ticks, "list.bin")
-        Directory.CreateDirectory(Path.GetDirectoryName(file))
+        Dim file As String = Path.Combine(NewFolder(), "list.bin")
         Dim ser As New Encryption.Serialization.File
         ser.Do(file, data)
         Assert.Equal(data, DirectCast(ser.UnDo(file), List(Of Integer)))

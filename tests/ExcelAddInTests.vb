@@ -32,20 +32,8 @@ Public Class ExcelAddInTests
 
     ''' <summary>A user's click; each message box shown meanwhile is read into messages and closed.</summary>
     Private Sub Click(name As String)
-        Dim closer As EventHandler =
-            Sub(s, e)
-                For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
-                    messages.Add(CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)))
-                    box.Close()
-                Next
-            End Sub
-        AddHandler Application.Idle, closer
-        Try
-            Dim c = Control(name)
-            If TypeOf c Is RibbonCheckBox Then CType(c, RibbonCheckBox).PerformClick() Else CType(c, RibbonButton).PerformClick()
-        Finally
-            RemoveHandler Application.Idle, closer
-        End Try
+        Dim c = Control(name)
+        messages.AddRange(TestForms.Messages(Sub() If TypeOf c Is RibbonCheckBox Then CType(c, RibbonCheckBox).PerformClick() Else CType(c, RibbonButton).PerformClick()))
     End Sub
 
     ''' <summary>The shown form of that name (earlier tests' ribbons keep theirs hidden), after its pending events ran.</summary>

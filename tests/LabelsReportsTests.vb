@@ -9,7 +9,7 @@ Public Class LabelsReportsTests
     Private ReadOnly cs As String = TestDb.ConnectionString()
     ' Codes of this run, so that rows of other runs and tests do not count.
     Private ReadOnly k As String = Guid.NewGuid.ToString("N").Substring(0, 8)
-    Private ReadOnly dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "dorsaza-lr-" & k)).FullName
+    Private ReadOnly dir As String = NewFolder()
 
     Private Function NuovoArticolo(ByVal codice As String, Optional ByVal marca As String = "", Optional ByVal fornitore As String = "") As Boolean
         Return New Magazzino(cs).Set(New Strutture.Articolo With {.Codice = codice, .Descrizione = "Articolo " & codice, .Quantita = 10, .IVA = 22, .ListinoNoIVA = 5D,

@@ -85,7 +85,7 @@ Public Class NewsTests
     ''' </summary>
     <Fact>
     Public Sub Notifier_DoJob_ShowsTheCurrentNewsAndAClickOpensItsLink()
-        Dim bin = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        Dim bin = NewFolder()
         Dim opened = Path.Combine(bin, "opened.txt")
         File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > """ & opened & """" & vbLf)
         Diagnostics.Process.Start("chmod", "+x """ & Path.Combine(bin, "xdg-open") & """").WaitForExit()
@@ -101,7 +101,7 @@ Public Class NewsTests
             Dim popup = popups.Single(Function(f) f.Text = "Nuova versione")
             Assert.DoesNotContain(popups, Function(f) f.Text = "Offerta scaduta" OrElse f.Text = "Assistenza")
 
-            GetType(Form).GetMethod("OnMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(popup, {New MouseEventArgs(MouseButtons.Left, 1, 40, 50, 0)})
+            CallHidden(popup, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 40, 50, 0))
             For i = 1 To 50
                 If File.Exists(opened) Then Exit For
                 Threading.Thread.Sleep(100)

@@ -112,7 +112,7 @@ Public Class SdkCoreTests
     Public Sub Services_GetAndExists()
         Dim code As String = "S" & Guid.NewGuid.ToString("N").Substring(0, 6)
         Dim servizi As New Servizi(cs)
-        servizi.Database.Wrapper.Execute("INSERT INTO Servizi (Codice_Servizio, Descrizione, PubblicosenzaIVA, IVA) VALUES ('" & code & "', 'Riparazione', 12.5, 22)")
+        Query("INSERT INTO Servizi (Codice_Servizio, Descrizione, PubblicosenzaIVA, IVA) VALUES (@p0, 'Riparazione', 12.5, 22)", code)
         Assert.True(servizi.Exists(code))
         Dim s As S.Servizio = servizi.get(code)
         Assert.Equal("Riparazione", s.Descrizione)

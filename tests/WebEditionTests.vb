@@ -2,7 +2,6 @@ Imports System.IO
 Imports System.Text
 Imports System.Text.RegularExpressions
 Imports DORSAZA.WebSite
-Imports MySql.Data.MySqlClient
 Imports Xunit
 
 ''' <summary>A copy of examples/WebSite, hosted in-process by Mono's System.Web (SiteHost).</summary>
@@ -106,13 +105,7 @@ Public Class WebEditionTests
 
     <Fact>
     Public Sub LogIn_KnownUser_WrongPasswordGoesToLogInFailed()
-        Using connection As New MySqlConnection(TestDb.ConnectionString())
-            connection.Open()
-            Dim command As New MySqlCommand("DELETE FROM Sicurezza WHERE Utente = @u; INSERT INTO Sicurezza (Utente, Password, Abilitato) VALUES (@u, @p, 1)", connection)
-            command.Parameters.AddWithValue("@u", "web_tester")
-            command.Parameters.AddWithValue("@p", "Segreta.1")
-            command.ExecuteNonQuery()
-        End Using
+        Query("DELETE FROM Sicurezza WHERE Utente = @p0; INSERT INTO Sicurezza (Utente, Password, Abilitato) VALUES (@p0, @p1, 1)", "web_tester", "Segreta.1")
         Dim reply As Reply = Ask("/Default.aspx", "job=login&user=web_tester&password=Segreta.1")
         Assert.Equal(200, reply.Status)
         Assert.Contains("Welcome web_tester", reply.Text)

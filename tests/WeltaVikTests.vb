@@ -2,7 +2,6 @@ Imports System.Reflection
 Imports System.ServiceModel
 Imports System.Windows.Forms
 Imports DALVOTEC.DORSAZA.SDK.Net
-Imports MySql.Data.MySqlClient
 Imports Xunit
 Imports S = DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture
 
@@ -39,46 +38,11 @@ Public Class WeltaVikTests
         Return CType(form.GetType().GetProperty(nome, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form), T)
     End Function
 
-    Private Shared Sub Chiama(form As Form, nome As String, ParamArray args As Object())
-        Try
-            form.GetType().GetMethod(nome, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, args)
-        Catch ex As TargetInvocationException
-            Throw ex.InnerException
-        End Try
-    End Sub
-
-    ''' <summary>Runs azione and gives the text of the message box it shows (which it closes).</summary>
-    Private Shared Function Messaggio(azione As Action) As String
-        Dim testo As String = Nothing
-        Dim t As New Timer With {.Interval = 200}
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms
-                                   If f.GetType().Name.Contains("MessageBox") Then
-                                       testo = CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
-                                       f.Close()
-                                       t.Stop()
-                                       Exit For
-                                   End If
-                               Next
-                           End Sub
-        t.Start()
-        azione()
-        t.Stop()
-        Return testo
-    End Function
-
-    Private Shared Function QuantitaNelDatabase(codice As String) As Integer
-        Using c As New MySqlConnection(TestDb.ConnectionString()), cmd As New MySqlCommand("SELECT Quantità FROM Magazzino WHERE Codice = @c", c)
-            cmd.Parameters.AddWithValue("@c", codice)
-            c.Open()
-            Return CInt(cmd.ExecuteScalar())
-        End Using
-    End Function
 
     <Fact>
     Public Sub Menu_EnablesMagazzinoWhenTheServiceAnswers()
         Using menu As New WeltaVik.Menu
-            Chiama(menu, "checkCollegamento")
+            CallHidden(menu, "checkCollegamento")
             Assert.True(Campo(Of MenuItem)(menu, "MenuItem_Magazzino").Enabled)
             Assert.Equal("Collegamento WCF riuscito", Campo(Of StatusBar)(menu, "StatusBar_Main").Text)
         End Using
@@ -89,7 +53,7 @@ Public Class WeltaVikTests
         WeltaVik.Variabili.WS.Url = "http://127.0.0.1:1/DORSAZA.svc"
         Try
             Using menu As New WeltaVik.Menu
-                Chiama(menu, "checkCollegamento")
+                CallHidden(menu, "checkCollegamento")
                 Assert.False(Campo(Of MenuItem)(menu, "MenuItem_Magazzino").Enabled)
                 Assert.Equal("Collegamento WCF fallito: " & WeltaVikFixture.Url, Campo(Of StatusBar)(menu, "StatusBar_Main").Text)
             End Using
@@ -101,7 +65,7 @@ Public Class WeltaVikTests
     <Fact>
     Public Sub Magazzino_FindsAnItemByCode()
         Using form As New WeltaVik.Magazzino
-            Chiama(form, "search", "WV-002")
+            CallHidden(form, "search", "WV-002")
             Assert.Equal("WV-002", Campo(Of TextBox)(form, "TextBox_Codice").Text)
             Assert.Equal("Dado M4", Campo(Of TextBox)(form, "TextBox_Descrizione").Text)
             Assert.Equal(7D, Campo(Of NumericUpDown)(form, "NumericUpDown_Quantita").Value)
@@ -111,19 +75,19 @@ Public Class WeltaVikTests
     <Fact>
     Public Sub Magazzino_SavesTheNewQuantityInTheDatabase()
         Using form As New WeltaVik.Magazzino
-            Chiama(form, "search", "WV-001")
+            CallHidden(form, "search", "WV-001")
             Campo(Of NumericUpDown)(form, "NumericUpDown_Quantita").Value = 42
-            Chiama(form, "MenuItem_Salva_Click", Nothing, EventArgs.Empty)
+            CallHidden(form, "MenuItem_Salva_Click", Nothing, EventArgs.Empty)
             Assert.Equal("", Campo(Of TextBox)(form, "TextBox_Codice").Text)
         End Using
-        Assert.Equal(42, QuantitaNelDatabase("WV-001"))
+        Assert.Equal(42, CInt(Query("SELECT Quantità FROM Magazzino WHERE Codice = @p0", "WV-001")))
     End Sub
 
     <Fact>
     Public Sub Magazzino_ListsTheCodesAndPicksOne()
         Using form As New WeltaVik.Magazzino
             form.Show()
-            Chiama(form, "PictureBox_ComboBox_Click", Nothing, EventArgs.Empty)
+            CallHidden(form, "PictureBox_ComboBox_Click", Nothing, EventArgs.Empty)
             Dim combo = Campo(Of ComboBox)(form, "ComboBox_Codici")
             Assert.Contains("WV-001", combo.Items.Cast(Of String)())
             combo.SelectedItem = "WV-002"
@@ -134,7 +98,7 @@ Public Class WeltaVikTests
     <Fact>
     Public Sub Magazzino_UnknownCodeGivesTheProgramsMessage()
         Using form As New WeltaVik.Magazzino
-            Assert.Equal("Articolo non trovato", Messaggio(Sub() Chiama(form, "search", "WV-NESSUNO")))
+            Assert.Equal("Articolo non trovato", Assert.Single(Messages(Sub() CallHidden(form, "search", "WV-NESSUNO"))))
             Assert.False(Campo(Of MenuItem)(form, "MenuItem_Salva").Enabled)
         End Using
     End Sub
