@@ -661,13 +661,14 @@ Partial Public Class DFCache
                             myWrapper.execute("delete from [" & TableName & "] where [id] = " & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert().String(calculate_object_name_fullPath(cacheID, id)))
                             Dim b() As Byte = Nothing
                             DALVOTEC.Business.Utilities.Security.Encryption.Serialization.Memory.Do(itm, b)
+                            Dim insertSql As String = "INSERT INTO [" & TableName & "] ([id] , [value]) VALUES (" & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert().String(calculate_object_name_fullPath(cacheID, id)) & ",?)"
                             ' The MySQL client takes the same statement through the wrapper, with a
                             ' MySQL parameter in place of the OLE DB one.
                             If myWrapper.Database = DALVOTEC.Business.DataBase.Utilities.Formatter.SqlSyntax.MySql Then
-                                myWrapper.execute("INSERT INTO [" & TableName & "] ([id] , [value]) VALUES (" & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert().String(calculate_object_name_fullPath(cacheID, id)) & ",?)", New MySql.Data.MySqlClient.MySqlParameter("@Data", b))
+                                myWrapper.execute(insertSql, New MySql.Data.MySqlClient.MySqlParameter("@Data", b))
                             Else
                             Dim cn As New OleDbConnection(Me.ConnectionString)
-                            Dim cmd As New OleDbCommand("INSERT INTO [" & TableName & "] ([id] , [value]) VALUES (" & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert().String(calculate_object_name_fullPath(cacheID, id)) & ",?)", cn)
+                            Dim cmd As New OleDbCommand(insertSql, cn)
                             ' The serialized item is passed as a binary parameter. Only the id is
                             ' concatenated into the SQL text.
                             Dim p As New OleDbParameter("@Data", OleDb.OleDbType.LongVarBinary, b.Length, ParameterDirection.Input, False, 0, 0, Nothing, DataRowVersion.Current, b)
