@@ -1,6 +1,9 @@
 Imports System.IO
 Imports Gurock.SmartInspect
 
+' The COM facade (023) names its classes in its Exception events through Funzioni.Get_ClassName.
+<Assembly: Runtime.CompilerServices.InternalsVisibleTo("DALVOTEC.DORSAZA.SDK.Net.COM")>
+
 ''' <summary>
 ''' Base of the SDK's data classes: one Database (Wrapper) per object, the Formatter helpers of its
 ''' SQL dialect, the cache switch and the error wrapping. The constructors set the connection string
@@ -9,7 +12,7 @@ Imports Gurock.SmartInspect
 Public Class Base
 
     Private ReadOnly _database As New Database
-    Private _formatter As New FormatterShortcuts(String.Empty)
+    Private ReadOnly _formatter As FormatterShortcuts
     Private _cache As Boolean = True
 
     ''' <summary>
@@ -28,7 +31,7 @@ Public Class Base
 
     Public Sub New(ByVal connectionString As String)
         _database.set_ConnectionString(connectionString)
-        _formatter = New FormatterShortcuts(connectionString)
+        _formatter = New FormatterShortcuts(_database.DatabaseType)
         Classi.set_local_calls(connectionString)
     End Sub
 
@@ -111,7 +114,7 @@ Public Class Base
 End Class
 
 ''' <summary>
-''' The Formatter helpers of one SQL dialect, picked from the connection string.
+''' The Formatter helpers of one SQL dialect (the one Database picked from the connection string).
 ''' </summary>
 Public Class FormatterShortcuts
     Public ReadOnly Contains As Business.DataBase.Utilities.Formatter.Contains
@@ -121,8 +124,7 @@ Public Class FormatterShortcuts
     Public ReadOnly [Is] As Business.DataBase.Utilities.Formatter.Is
     Public ReadOnly [Nothing] As Business.DataBase.Utilities.Formatter.Nothing
 
-    Public Sub New(ByVal connectionString As String)
-        Dim dialect As Business.DataBase.Objects.Enums.SqlSyntax = Business.DataBase.Utilities.Helper.Database(connectionString)
+    Public Sub New(ByVal dialect As Business.DataBase.Objects.Enums.SqlSyntax)
         Contains = New Business.DataBase.Utilities.Formatter.Contains
         Convert = New Business.DataBase.Utilities.Formatter.Convert(dialect)
         Converter = New Business.DataBase.Utilities.Formatter.Converter(dialect)

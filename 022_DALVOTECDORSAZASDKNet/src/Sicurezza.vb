@@ -69,24 +69,19 @@ Public Class Sicurezza
         Dim item As New Utente
         If row Is Nothing Then Return item
         item.ID = Convert.ToInt32(row("ID"))
-        item.User = text(row("Utente"))
-        item.Password = text(row("Password"))
-        item.Codice = text(row("Codice"))
-        item.Matricola = text(row("Matricola"))
-        item.Note = text(row("Note"))
+        item.User = Convert.ToString(row("Utente"))
+        item.Password = Convert.ToString(row("Password"))
+        item.Codice = Convert.ToString(row("Codice"))
+        item.Matricola = Convert.ToString(row("Matricola"))
+        item.Note = Convert.ToString(row("Note"))
         item.Abilitato = Formatter.Contains.Data(row("Abilitato")) AndAlso Convert.ToBoolean(row("Abilitato"))
-        item.NumeroTelefono = text(row("NumeroTelefono"))
-        item.IndirizzoPostaElettronica = text(row("IndirizzoPostaElettronica"))
-        item.Cognome = text(row("Cognome"))
-        item.Nome = text(row("Nome"))
+        item.NumeroTelefono = Convert.ToString(row("NumeroTelefono"))
+        item.IndirizzoPostaElettronica = Convert.ToString(row("IndirizzoPostaElettronica"))
+        item.Cognome = Convert.ToString(row("Cognome"))
+        item.Nome = Convert.ToString(row("Nome"))
         If Formatter.Contains.Data(row("Scadenza")) Then item.Scadenza = Convert.ToDateTime(row("Scadenza"))
         If Formatter.Contains.Data(row("data_creazione")) Then item.DataCreazione = Convert.ToDateTime(row("data_creazione"))
         Return item
-    End Function
-
-    Private Shared Function text(ByVal value As Object) As String
-        If value Is Nothing OrElse IsDBNull(value) Then Return String.Empty
-        Return Convert.ToString(value)
     End Function
 
     ''' <summary>

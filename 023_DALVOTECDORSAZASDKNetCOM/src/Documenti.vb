@@ -39,7 +39,7 @@ Public Class Documenti
     ''' </summary>
     Private Sub sendException2COM(ByVal ex As Exception, ByVal [class] As Object)
         ' OccuredOn is the local time the event is raised, not the time the exception was thrown.
-        RaiseEvent [Exception](ex.Message, ex.StackTrace, Now, ex.Source, Funzioni.Get_ClassName([class]), CStr(ex.Data("ex_Routine")), String.Empty, CStr(ex.Data("ex_ConnectionString")), CStr(ex.Data("ex_LastSql")))
+        RaiseEvent [Exception](ex.Message, ex.StackTrace, Now, ex.Source, SDK.Net.Funzioni.Get_ClassName([class]), CStr(ex.Data("ex_Routine")), String.Empty, CStr(ex.Data("ex_ConnectionString")), CStr(ex.Data("ex_LastSql")))
     End Sub
 
 #End Region
