@@ -191,6 +191,8 @@ Public Class DFCacheTests
         Dim w As Wrapper = NewWrapper()
         Assert.True(w.exists_Row("SELECT [id] FROM [dalvotecCache] WHERE [id] = 'users.users.7'"))
         Assert.Equal({"a", "b"}, DirectCast(cache.get("Users", "7"), List(Of String)))
+        cache.deleteStartsWith("users.")
+        Assert.False(w.exists_Row("SELECT [id] FROM [dalvotecCache] WHERE [id] = 'users.users.7'"))
         Exercise(cache)
         Assert.False(w.exists_Row("SELECT [id] FROM [dalvotecCache]"))
     End Sub

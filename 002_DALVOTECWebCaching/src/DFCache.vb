@@ -661,14 +661,13 @@ Partial Public Class DFCache
                             myWrapper.execute("delete from [" & TableName & "] where [id] = " & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert().String(calculate_object_name_fullPath(cacheID, id)))
                             Dim b() As Byte = Nothing
                             DALVOTEC.Business.Utilities.Security.Encryption.Serialization.Memory.Do(itm, b)
-                            Dim insertSql As String = "INSERT INTO [" & TableName & "] ([id] , [value]) VALUES (" & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert().String(calculate_object_name_fullPath(cacheID, id)) & ",?)"
-                            ' The MySQL client takes the same statement through the wrapper, with a
-                            ' MySQL parameter in place of the OLE DB one.
+                            ' The MySQL client takes the row through the wrapper, the id and the item
+                            ' bound in order.
                             If myWrapper.Database = DALVOTEC.Business.DataBase.Utilities.Formatter.SqlSyntax.MySql Then
-                                myWrapper.execute(insertSql, New MySql.Data.MySqlClient.MySqlParameter("@Data", b))
+                                myWrapper.execute("INSERT INTO [" & TableName & "] ([id] , [value]) VALUES (?,?)", myWrapper.Parameter("@id", calculate_object_name_fullPath(cacheID, id)), myWrapper.Parameter("@Data", b))
                             Else
                             Dim cn As New OleDbConnection(Me.ConnectionString)
-                            Dim cmd As New OleDbCommand(insertSql, cn)
+                            Dim cmd As New OleDbCommand("INSERT INTO [" & TableName & "] ([id] , [value]) VALUES (" & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert().String(calculate_object_name_fullPath(cacheID, id)) & ",?)", cn)
                             ' The serialized item is passed as a binary parameter. Only the id is
                             ' concatenated into the SQL text.
                             Dim p As New OleDbParameter("@Data", OleDb.OleDbType.LongVarBinary, b.Length, ParameterDirection.Input, False, 0, 0, Nothing, DataRowVersion.Current, b)
@@ -886,7 +885,7 @@ Partial Public Class DFCache
                             For Each ppln As Pipeline In New ArrayList(pHandler.Pipelines.Values)
                                 For Each key As String In New ArrayList(ppln.Items.Keys)
                                     If key.StartsWith([typeOf]) Then
-                                        myWrapper.execute("delete from [" & TableName & "] where [id] = " & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert().String(calculate_object_name(ppln.cacheID, key)))
+                                        myWrapper.execute("delete from [" & TableName & "] where [id] = ?", myWrapper.Parameter("@id", calculate_object_name(ppln.cacheID, key)))
                                         ppln.Items.Remove(key)
                                     End If
                                 Next

@@ -1356,6 +1356,7 @@ Public Class Banco
         Try
 
             Dim SqlString As String = String.Empty
+            Dim parametri As New List(Of IDataParameter)
             Select Case Database.Syntax
                 Case SqlSyntax.Access
                     SqlString = "SELECT Sum(PrezzofinalevenditaconIVA) AS Fatturato FROM Banco WHERE"
@@ -1374,13 +1375,14 @@ Public Class Banco
                     SqlString = "SELECT Sum(PrezzofinalevenditaconIVA) AS Fatturato , " & _
                                 "DATE_FORMAT(Banco.Data, '%d/%m/%Y') FROM Banco " & _
                                 "WHERE Reso = " & Formatter.Convert.Boolean(False) & _
-                                " AND DATEDIFF(" & Formatter.Convert.Date(DataInterrogazioneBanco) & ", Banco.Data) = 0 " & _
+                                " AND DATEDIFF(?, Banco.Data) = 0 " & _
                                 "GROUP BY DATE_FORMAT(Banco.Data, '%d/%m/%Y')"
+                    parametri.Add(Me.Database.Wrapper.Parameter("@Data", DataInterrogazioneBanco))
                 Case Else
                     Throw New Exception("Tipo dato non definito")
             End Select
 
-            Dim o As Object = Me.Database.Wrapper.Get_SingleData(SqlString)
+            Dim o As Object = Me.Database.Wrapper.Get_SingleData(SqlString, parametri.ToArray)
             If Formatter.Contains.Data(o) Then toreturn = CDec(o)
 
         Catch ex As Exception
@@ -1580,7 +1582,7 @@ Public Class Banco
                     If Not Me.Database.Wrapper.Execute(q) Then
                         Return False
                     End If
-                    For Each i As Integer In Me.Database.Wrapper.Get_Rows("SELECT IDidentità FROM Identita WHERE Codice = " & Formatter.Convert.String(Codice) & " AND Seriale_codice = " & Formatter.Convert.String(Seriale))
+                    For Each i As Integer In Me.Database.Wrapper.Get_Rows("SELECT IDidentità FROM Identita WHERE Codice = ? AND Seriale_codice = ?", Me.Database.Wrapper.Parameter("@Codice", Codice), Me.Database.Wrapper.Parameter("@Seriale", Seriale))
                         DF_cache.delete(Enums.cacheIDs.Identita.ToString, i)
                     Next
                 End If

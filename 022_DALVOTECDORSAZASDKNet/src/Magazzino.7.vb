@@ -31,8 +31,8 @@ Partial Public Class Magazzino
             SQL = "UPDATE Magazzino SET FotoBin=? WHERE Codice = ?"
             Dim fileContentAsByteArray = DALVOTEC.Business.Utilities.Security.Encryption.Serialization.File.Byte.Read(FotoFullPath)
             If MyBase.Database.DatabaseType = DALVOTEC.Business.DataBase.Objects.Enums.SqlSyntax.MySql Then
-                ' MySQL goes through the wrapper's client (one ? parameter: the photo; the code as a literal).
-                MyBase.Database.Wrapper.Execute(SQL.Replace("Codice = ?", "Codice = " & Formatter.Convert.String(Codice)), MyBase.Database.BinaryParameter("@Picture", fileContentAsByteArray))
+                ' MySQL goes through the wrapper's client, the photo and the code bound in order.
+                MyBase.Database.Wrapper.Execute(SQL, MyBase.Database.BinaryParameter("@Picture", fileContentAsByteArray), MyBase.Database.Wrapper.Parameter("@Codice", Codice))
             Else
             Dim cn As OleDbConnection = New OleDbConnection(MyBase.Database.Wrapper.ConnectionString)
             Dim cmd As OleDbCommand = New OleDbCommand(SQL, cn)

@@ -19,36 +19,69 @@ Namespace OleDB
         End Function
 
         ''' <summary>
-        ''' Runs one statement with one parameter in a transaction, the shape used for binary
-        ''' values: "INSERT ... VALUES (..., ?)". Under MySql the parameter's name and value go to
-        ''' the MySQL client, which binds ? by position as OLE DB does; otherwise the parameter
-        ''' must be an OleDbParameter.
+        ''' Runs one statement whose ? marks take the parameters in order, in a transaction:
+        ''' "INSERT ... VALUES (..., ?)". Under MySql the parameters' names and values go to the
+        ''' MySQL client, which binds ? by position as OLE DB does; otherwise they must be
+        ''' OleDbParameters (see Parameter).
         ''' </summary>
-        Public Function execute(ByVal sqlString As String, ByVal parameter As System.Data.IDataParameter) As Boolean
-            If Database = Formatter.SqlSyntax.MySql Then
-                Me.ConnectionString = create_ConnectionString(ConnectionString)
-                Dim connection As MySql.Data.MySqlClient.MySqlConnection = get_NewConnection(PoolAutoIncrease)
-                If connection Is Nothing Then Return False
-                Dim transaction As MySql.Data.MySqlClient.MySqlTransaction = connection.BeginTransaction(IsolationLevel.ReadCommitted)
-                Try
-                    _lastSqlStatementExecuted = sqlString
-                    doLog(sqlString)
-                    Using command As New MySql.Data.MySqlClient.MySqlCommand(sqlString, connection, transaction)
-                        command.Parameters.AddWithValue(parameter.ParameterName, parameter.Value)
-                        command.ExecuteNonQuery()
-                    End Using
-                    transaction.Commit()
-                    Return True
-                Catch ex As Exception
-                    transaction.Rollback()
-                    Throw
-                Finally
-                    closeConnection(connection)
-                End Try
-            End If
-            Dim parameters As New Generic.List(Of System.Data.OleDb.OleDbParameter)
-            parameters.Add(CType(parameter, System.Data.OleDb.OleDbParameter))
-            Return executeStatements(FunctionsShared.get_SqlSlots(sqlString), 0, True, False, String.Empty, parameters)
+        Public Function execute(ByVal sqlString As String, ByVal ParamArray parameters() As System.Data.IDataParameter) As Boolean
+            If Database = Formatter.SqlSyntax.MySql Then Return executeStatements_MySql(FunctionsShared.get_SqlSlots(sqlString), 0, True, False, String.Empty, parameters)
+            Dim oleDbParameters As New Generic.List(Of System.Data.OleDb.OleDbParameter)
+            For Each parameter As System.Data.IDataParameter In parameters
+                oleDbParameters.Add(CType(parameter, System.Data.OleDb.OleDbParameter))
+            Next
+            Return executeStatements(FunctionsShared.get_SqlSlots(sqlString), 0, True, False, String.Empty, oleDbParameters)
+        End Function
+
+        ''' <summary>
+        ''' A value for a ? of a statement, as the client of this Database takes it.
+        ''' </summary>
+        Public Function Parameter(ByVal name As String, ByVal value As Object) As System.Data.IDataParameter
+            If Database = Formatter.SqlSyntax.MySql Then Return New MySql.Data.MySqlClient.MySqlParameter(name, If(value, DBNull.Value))
+            Return New System.Data.OleDb.OleDbParameter(name, If(value, DBNull.Value))
+        End Function
+
+        ''' <summary>
+        ''' The rows of a query whose ? marks take the parameters in order (see Parameter).
+        ''' </summary>
+        Public Function get_DataTable(ByVal sqlString As String, ByVal ParamArray parameters() As System.Data.IDataParameter) As DataTable
+            Dim connection As System.Data.IDbConnection = get_NewConnection(PoolAutoIncrease)
+            If connection Is Nothing Then Return Nothing
+            _lastSqlStatementExecuted = sqlString
+            doLog(sqlString)
+            Try
+                Using command As System.Data.IDbCommand = connection.CreateCommand()
+                    command.CommandText = sqlString
+                    For Each parameter As System.Data.IDataParameter In parameters
+                        command.Parameters.Add(parameter)
+                    Next
+                    Dim table As New DataTable
+                    table.Load(command.ExecuteReader())
+                    Return table
+                End Using
+            Finally
+                closeConnection(connection)
+            End Try
+        End Function
+
+        ''' <summary>
+        ''' The first column's values of a query with parameters, as get_Rows gives them.
+        ''' </summary>
+        Public Function get_Rows(ByVal sqlString As String, ByVal ParamArray parameters() As System.Data.IDataParameter) As ArrayList
+            Dim rows As New ArrayList
+            For Each row As DataRow In get_DataTable(sqlString, parameters).Rows
+                If Formatter.Contains.AnyData(row.Item(0)) Then rows.Add(row.Item(0))
+            Next
+            Return rows
+        End Function
+
+        ''' <summary>
+        ''' The first column of the first row of a query with parameters; Nothing without rows.
+        ''' </summary>
+        Public Function get_SingleData(ByVal sqlString As String, ByVal ParamArray parameters() As System.Data.IDataParameter) As Object
+            Dim table As DataTable = get_DataTable(sqlString, parameters)
+            If table.Rows.Count = 0 Then Return Nothing
+            Return table.Rows(0).Item(0)
         End Function
 
 #Region "Members the SDK (022) calls"

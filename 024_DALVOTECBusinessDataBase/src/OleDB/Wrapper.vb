@@ -788,7 +788,7 @@ Public Class Wrapper
             Throw ex
         End Try
     End Function
-    Private Function executeStatements_MySql(ByVal sqlSlots As Generic.List(Of String), ByRef RowsAffected As Int32, ByVal UseTransaction As Boolean, ByVal ReturnsIdentity As Boolean, ByRef Identity As String, ByVal parameters As Generic.List(Of System.Data.OleDb.OleDbParameter)) As Boolean
+    Private Function executeStatements_MySql(ByVal sqlSlots As Generic.List(Of String), ByRef RowsAffected As Int32, ByVal UseTransaction As Boolean, ByVal ReturnsIdentity As Boolean, ByRef Identity As String, ByVal parameters As Generic.IEnumerable(Of System.Data.IDataParameter)) As Boolean
         _lastSqlStatementExecuted = String.Empty
         Const DBMS_sqlString = "executeStatements"
         If sqlSlots IsNot Nothing AndAlso sqlSlots.Count > 0 Then
@@ -816,7 +816,7 @@ Public Class Wrapper
                                     doLog(sqlstat)
                                     Dim Sqlcmd As New MySql.Data.MySqlClient.MySqlCommand(sqlSlot, LocalConnection)
                                     Sqlcmd.Transaction = localtransaction
-                                    For Each parm As System.Data.OleDb.OleDbParameter In parameters
+                                    For Each parm As System.Data.IDataParameter In parameters
                                         Sqlcmd.Parameters.AddWithValue(parm.ParameterName, parm.Value)
                                     Next
                                     If Not ReturnsIdentity Then
