@@ -64,6 +64,17 @@ Public Class ControlPanelTests
     End Sub
 
     <Fact>
+    Public Sub StockHistory013_ButtonRecordsTodaysQuantities()
+        Query("DELETE FROM Giacenze WHERE Codice = @p0; DELETE FROM Magazzino WHERE Codice = @p0; INSERT INTO Magazzino (Codice, Quantità) VALUES (@p0, 4)", "storico-test")
+        Dim panel As New Panel.Principale
+        panel.Show()
+        Find(Of TabControl)(panel, "RadTabStrip_Principale").SelectedIndex = 2
+        Click(panel, "RadButton_AggiornaGiacenze")
+        panel.Close()
+        Assert.Equal(4, CInt(Query("SELECT Quantità FROM Giacenze WHERE Codice = @p0 AND Data = @p1", "storico-test", Today)))
+    End Sub
+
+    <Fact>
     Public Sub Ecr013_ListsTheModelsWithPictureAndSetup()
         Dim models As List(Of DF_ECR_Net.ECR) = New DF_ECR_Net().ECRModels.ToList()
         Dim ecr As New Panel.PannelloDiControlloECR

@@ -165,6 +165,29 @@ Public Class MiniOfficeTests
         Assert.True(Chiuso)
     End Sub
 
+    ''' <summary>The sample's Codice Fiscale button, its prompts answered with this date and birthplace code.</summary>
+    Private Shared Function SampleCodiceFiscale(nascita As String, comune As String) As String
+        Dim risposte As New Dictionary(Of String, String) From {{"Data di nascita?", nascita}, {"Codice del comune di nascita?", comune}}
+        Using F As New WindowsApplication_Sample1.Form1
+            F.Show()
+            CloseWindows(Sub() CallHidden(F, "Button_CodiceFiscale_Click", Nothing, EventArgs.Empty),
+                         Function(box)
+                             Dim risposta As String = Nothing
+                             If risposte.TryGetValue(box.Controls.OfType(Of Label).First().Text, risposta) Then box.Controls.OfType(Of TextBox).First().Text = risposta
+                             box.DialogResult = DialogResult.OK
+                             Return Nothing
+                         End Function)
+            Return F.Controls.Find("TextBox_results", True)(0).Text
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub Sample_CodiceFiscale_GivesTheCodeOrSaysWhyNot()
+        Assert.Matches("^RSSMRA92L23H501. ", SampleCodiceFiscale("23/07/1992", "H501"))
+        Assert.Equal("Data di nascita non valida (gg/mm/aaaa): 31/02/1992", SampleCodiceFiscale("31/02/1992", "H501"))
+        Assert.StartsWith("Object reference not set to an instance of an object", SampleCodiceFiscale("23/07/1992", ""))
+    End Sub
+
     <Fact>
     Public Sub Sample_Starts_InDemo()
         Using F As New WindowsApplication_Sample1.Form1

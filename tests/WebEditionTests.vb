@@ -100,7 +100,7 @@ Public Class WebEditionTests
         Assert.Equal("~/x.aspx", Result("/Default.aspx?job=drive&where=~/x.aspx"))
         Assert.Equal("Italiano it", Result("/Default.aspx?job=language&set=Italiano"))
         Assert.Contains("<span id=""prefix"">it</span>", Ask("/Default.aspx").Text)
-        Assert.Equal("~/it/x.aspx", Result("/Default.aspx?job=drive&where=~/x.aspx"))
+        Assert.Equal("~/x.aspx", Result("/Default.aspx?job=drive&where=~/x.aspx"))
     End Sub
 
     <Fact>

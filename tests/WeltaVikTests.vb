@@ -73,6 +73,21 @@ Public Class WeltaVikTests
     End Sub
 
     <Fact>
+    Public Sub Magazzino_ShowsTheStockNowInTheDatabase_BelowZeroOrAbove100()
+        Using form As New WeltaVik.Magazzino
+            Try
+                For Each q As Integer In {-2, 150}
+                    Query("UPDATE Magazzino SET Quantità = @p0 WHERE Codice = @p1", q, "WV-002")
+                    CallHidden(form, "search", "WV-002")
+                    Assert.Equal(CDec(q), Campo(Of NumericUpDown)(form, "NumericUpDown_Quantita").Value)
+                Next
+            Finally
+                Query("UPDATE Magazzino SET Quantità = 7 WHERE Codice = @p0", "WV-002")
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Magazzino_SavesTheNewQuantityInTheDatabase()
         Using form As New WeltaVik.Magazzino
             CallHidden(form, "search", "WV-001")

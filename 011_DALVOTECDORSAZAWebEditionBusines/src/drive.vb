@@ -16,7 +16,7 @@ Public Class drive
 
             Try
 
-                Dim urlLanguageDependent As String = "~/it/" & where.TrimStart("~"c, "/"c)
+                Dim urlLanguageDependent As String = where
                 Dim urlLanguageIndipendent As String = where
 
                 Select Case DALVOTEC.DORSAZA.WebEdition.BusinessLayer.Translation.get_CurrentCulture()

@@ -160,6 +160,10 @@ Partial Public Class Principale
         PannelloDiControlloECR.Show()
     End Sub
 
+    Private Sub RadButton_AggiornaGiacenze_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadButton_AggiornaGiacenze.Click
+        Call New Giacenze().Update()
+    End Sub
+
 #End Region
 
 #End Region

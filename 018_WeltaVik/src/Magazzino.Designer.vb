@@ -106,6 +106,8 @@ Partial Class Magazzino
         'NumericUpDown_Quantita
         '
         Me.NumericUpDown_Quantita.Location = New System.Drawing.Point(73, 92)
+        Me.NumericUpDown_Quantita.Maximum = New Decimal(New Integer() {2147483647, 0, 0, 0})
+        Me.NumericUpDown_Quantita.Minimum = New Decimal(New Integer() {-2147483648, 0, 0, -2147483648})
         Me.NumericUpDown_Quantita.Name = "NumericUpDown_Quantita"
         Me.NumericUpDown_Quantita.Size = New System.Drawing.Size(100, 22)
         Me.NumericUpDown_Quantita.TabIndex = 7

@@ -219,13 +219,21 @@ Public Class Form1
         DA.Cognome = InputBox("Cognome?", , "Rossi")
         DA.Nome = InputBox("Nome?", , "Mario")
         Dim Nascita As String = InputBox("Data di nascita?", , "01/01/1980")
-        If Not IsDate(Nascita) Then Return
-        DA.DataNascita = CDate(Nascita)
+        If Not Date.TryParse(Nascita, Globalization.CultureInfo.GetCultureInfo("it-IT"), Globalization.DateTimeStyles.None, DA.DataNascita) Then
+            TextBox_results.Text = "Data di nascita non valida (gg/mm/aaaa): " & Nascita
+            Return
+        End If
         DA.Sesso = If(InputBox("Sesso (M/F)?", , "M").ToUpper = "F", Business.DF_MiniOffice.CodiceFiscale.Sesso.Femmina, Business.DF_MiniOffice.CodiceFiscale.Sesso.Maschio)
         DA.LuogoNascita = New Business.DF_MiniOffice.Utilities.Types.ComuneCodiceFiscale
         DA.LuogoNascita.CodiceComune = InputBox("Codice del comune di nascita?", , "H501")
 
-        Dim CF As String = Business.DF_MiniOffice.CodiceFiscale.CodiceFiscale.CodiceFiscale(DA)
+        Dim CF As String
+        Try
+            CF = Business.DF_MiniOffice.CodiceFiscale.CodiceFiscale.CodiceFiscale(DA)
+        Catch ex As Exception
+            TextBox_results.Text = ex.Message
+            Return
+        End Try
         Dim Verifica As New Business.DF_MiniOffice.CodiceFiscale.CodiceFiscale
 
         TextBox_results.Clear()

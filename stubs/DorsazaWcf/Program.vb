@@ -4,7 +4,7 @@
 Module Program
     Sub Main(ByVal args As String())
         Dim url As String = If(args.Length > 0, args(0), "http://127.0.0.1:8084/DORSAZA.svc")
-        Call New ALCA(New DALVOTEC.DORSAZA.SDK.Net.Magazzino()).Avvia(url)
+        Call New ALCA(New DALVOTEC.DORSAZA.SDK.Net.Magazzino() With {.Cache = False}).Avvia(url)
         Console.WriteLine("DORSAZA WCF (IALCA): " & url)
         Threading.Thread.Sleep(Threading.Timeout.Infinite)
     End Sub
