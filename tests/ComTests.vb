@@ -10,6 +10,7 @@ Public Class ComTests
 
     Private ReadOnly faults As New List(Of String)
     Private ReadOnly messages As New List(Of String)
+    Private ReadOnly details As New List(Of String)
 
     ''' <summary>A COM class with its Exception and Message events handled, as a client's event sink.</summary>
     Private Function Com(Of T As New)() As T
@@ -22,6 +23,7 @@ Public Class ComTests
         Return o
     End Function
     Public Sub OnException(m As String, st As String, d As Date, src As String, cls As String, r As String, a As String, cs As String, sql As String)
+        details.Add(r & " | " & cs & " | " & sql)
         OnException8(m, st, d, src, cls, r, a, cs)
     End Sub
     Public Sub OnException8(m As String, st As String, d As Date, src As String, cls As String, r As String, a As String, cs As String)
@@ -53,6 +55,8 @@ Public Class ComTests
         ' True asks for codes and descriptions of every item, not for items matching "True"
         Dim codes As Collection = mag.get_Articoli(True)
         Assert.Contains(codes.Cast(Of S.Articolo)(), Function(x) x.Codice = "COMT1")
+        Dim codici As Collection = mag.get_Codici()
+        Assert.Equal(1, codici.Cast(Of String)().Count(Function(c) c = "COMT1"))
     End Sub
 
     <Fact>
@@ -90,6 +94,8 @@ Public Class ComTests
         Dim nome As String = "COM " & Guid.NewGuid.ToString("N").Substring(0, 6)
         Assert.True(fid.set_Promozione(New S.Fidelity.Promozione With {.Nome = nome, .DataInizio = Today.AddDays(-1), .DataFine = Today.AddDays(1), .Attiva = True}))
         Dim promo As Integer = fid.get_Promozioni().Cast(Of S.Fidelity.Promozione)().First(Function(p) p.Nome = nome).ID
+        Assert.Equal(CInt(Query("SELECT COUNT(*) FROM FidelityPromozioni")), fid.get_CountOfPromozioni())
+        Assert.Equal(CInt(Query("SELECT COUNT(*) FROM FidelityPromozioni WHERE Attiva = 1")), fid.get_CountOfPromozioniAttive())
         Assert.True(fid.set_Formula(New S.Fidelity.PromozioniFormula With {.Promozione = fid.get_Promozione(promo), .Da = 0, .A = 100, .PuntiPerUnita = 2}))
         Assert.Equal(25, fid.get_PuntiCalcolati(promo, 12.4, Today)) ' 2 x 12.40, not 2 x 12
         Dim anagrafica As New DALVOTEC.DORSAZA.SDK.Net.Anagrafica
@@ -172,6 +178,11 @@ Public Class ComTests
         Assert.True(servizi.exists(code))
         Assert.Equal("Riparazione", servizi.get(code).Descrizione)
         Assert.Empty(faults)
+        ' information_schema opens for any user and holds no Servizi: the statement itself fails
+        Dim wrong As String = TestDb.ConnectionString().Replace("Database=DORSAZA", "Database=information_schema")
+        servizi.ConnectionString = wrong
+        Assert.False(servizi.exists(code))
+        Assert.Equal({"Servizi.Exists | " & wrong & " | SELECT IDServizio FROM [Servizi] WHERE [Codice_servizio] = '" & code & "'"}, details)
     End Sub
 
     <Fact>

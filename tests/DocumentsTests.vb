@@ -91,6 +91,7 @@ Public Class DocumentsTests
         Assert.True(doc.Set(Nuovo(ddt, Enums.DocumentoFlusso.Uscita, "DDT", "Cliente " & k)))
         Dim idDdt As Integer = doc.Get(ddt, Enums.DocumentoFlusso.Uscita).ID
         Assert.True(doc.Copia_Documento(idPr, idDdt))
+        Assert.Equal(5, doc.Get(idDdt).ArticoliUscita.Single.Quantita)
         doc.set_CopiaArticoli(idPr, idDdt, Enums.DocumentoFlusso.Uscita, False)
         Assert.Equal({"", pr}, doc.Get(idDdt).ArticoliUscita.Select(Function(a) a.DocumentoRiferimento).OrderBy(Function(x) x))
 

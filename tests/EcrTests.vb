@@ -76,11 +76,19 @@ Public Class EcrTests
         SetUp.ECRModel = DF_ECR_Net.ECRModel.SAREMA_Extra_XonXoff
         SetUp.COM.Port = DF_ECR_Net.COMPort.COM3
         SetUp.ECRDetails.XonXoff.Tenders.Tender1 = "CONTANTI"
+        SetUp.ECRDetails.RCH_Onda.Tenders.Tender2 = "BANCOMAT"
+        SetUp.ECRDetails.RCH_Onda.PLU.PLU1 = 10
+        SetUp.ECRDetails.DataProcess.PLU.PLU2 = 5
+        SetUp.ECRDetails.DataProcess.pathFpConnector = "C:\FpConnector"
         ECR.set_ECRSetup(SetUp)
 
         Dim Back = ECR.get_ECRSetup()
         Assert.Equal(DF_ECR_Net.COMPort.COM3, Back.COM.Port)
         Assert.Equal("CONTANTI", Back.ECRDetails.XonXoff.Tenders.Tender1)
+        Assert.Equal("BANCOMAT", Back.ECRDetails.RCH_Onda.Tenders.Tender2)
+        Assert.Equal(10, Back.ECRDetails.RCH_Onda.PLU.PLU1)
+        Assert.Equal(5, Back.ECRDetails.DataProcess.PLU.PLU2)
+        Assert.Equal("C:\FpConnector", Back.ECRDetails.DataProcess.pathFpConnector)
         Assert.Equal({"SetUp SAREMA_Extra_XonXoff su COM3 9600 bps, 8 bit dati, parità 3, 1 bit di stop"}, Seen)
         Assert.Equal("SAREMA_Extra_XonXoff: 9600 bps, 8 bit dati, nessuna parità, 1 bit di stop, handshake XON/XOFF", ECR.ECR_SetUpSuggested)
         Assert.Equal("SIM-600 1.0", ECR.ECR_Firmware)

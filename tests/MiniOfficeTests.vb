@@ -20,9 +20,11 @@ Public Class MiniOfficeTests
     End Sub
 
     <Fact>
-    Public Sub CodiceFiscale_LetterInDigitPosition_IsRefused()
-        ' V is the right check letter for these 15 characters; the B stands where a digit must.
-        Assert.False(New CodiceFiscale.CodiceFiscale().check("RSSMRA8BA01H501V"))
+    Public Sub CodiceFiscale_Omocodia_LettersInDigitPositions_AreAccepted()
+        ' Omocodia: letters stand for digits (U = 8, P = 3, V = 9) and the check letter counts them.
+        Dim Verifica As New CodiceFiscale.CodiceFiscale
+        Assert.True(Verifica.check("SPSGNR75S05F83VK"))
+        Assert.True(Verifica.check("SPSGNR75S05FUPVT"))
     End Sub
 
     <Fact>

@@ -902,6 +902,23 @@ Public Class DF_ECR_Net
                 .ECRDetails.XonXoff.Tenders.Tender1 = Info.ECRDetails.XonXoff.Tenders.Tender1
                 .ECRDetails.XonXoff.Tenders.Tender2 = Info.ECRDetails.XonXoff.Tenders.Tender2
                 .ECRDetails.XonXoff.Tenders.Tender3 = Info.ECRDetails.XonXoff.Tenders.Tender3
+                .ECRDetails.RCH_Onda.plu.PLU1 = Info.ECRDetails.RCH_Onda.PLU.PLU1
+                .ECRDetails.RCH_Onda.plu.PLU2 = Info.ECRDetails.RCH_Onda.PLU.PLU2
+                .ECRDetails.RCH_Onda.plu.PLU3 = Info.ECRDetails.RCH_Onda.PLU.PLU3
+                .ECRDetails.RCH_Onda.Tenders.Tender1 = Info.ECRDetails.RCH_Onda.Tenders.Tender1
+                .ECRDetails.RCH_Onda.Tenders.Tender2 = Info.ECRDetails.RCH_Onda.Tenders.Tender2
+                .ECRDetails.RCH_Onda.Tenders.Tender3 = Info.ECRDetails.RCH_Onda.Tenders.Tender3
+                .ECRDetails.DataProcess.plu.PLU1 = Info.ECRDetails.DataProcess.PLU.PLU1
+                .ECRDetails.DataProcess.plu.PLU2 = Info.ECRDetails.DataProcess.PLU.PLU2
+                .ECRDetails.DataProcess.plu.PLU3 = Info.ECRDetails.DataProcess.PLU.PLU3
+                .ECRDetails.DataProcess.plu.PLU4 = Info.ECRDetails.DataProcess.PLU.PLU4
+                .ECRDetails.DataProcess.plu.PLU5 = Info.ECRDetails.DataProcess.PLU.PLU5
+                .ECRDetails.DataProcess.plu.PLU6 = Info.ECRDetails.DataProcess.PLU.PLU6
+                .ECRDetails.DataProcess.plu.PLU7 = Info.ECRDetails.DataProcess.PLU.PLU7
+                .ECRDetails.DataProcess.plu.PLU8 = Info.ECRDetails.DataProcess.PLU.PLU8
+                .ECRDetails.DataProcess.plu.PLU9 = Info.ECRDetails.DataProcess.PLU.PLU9
+                .ECRDetails.DataProcess.plu.PLU10 = Info.ECRDetails.DataProcess.PLU.PLU10
+                .ECRDetails.DataProcess.pathFpConnector = Info.ECRDetails.DataProcess.pathFpConnector
             End With
             Return vb6SetUp
 

@@ -101,11 +101,15 @@ Public Class Base
 
     ''' <summary>
     ''' Wraps an error with the routine it passed through ("Class.Method" as Source), records it
-    ''' in the error stack (Errors) and logs it. The caller throws the result.
+    ''' in the error stack (Errors) and logs it. The caller throws the result. Data keys ex_Routine,
+    ''' ex_ConnectionString and ex_LastSql give 023's Exception events their details.
     ''' </summary>
     Friend Function surroundEX(ByVal ex As Exception, ByVal routine As String) As Exception
         Dim result As New Exception(ex.Message, ex)
         result.Source = routine
+        result.Data("ex_Routine") = routine
+        result.Data("ex_ConnectionString") = Database.Wrapper.ConnectionString
+        result.Data("ex_LastSql") = Database.Wrapper.LastSqlStatementExecuted
         DF_Errors.Set_CurrentError(result)
         If SmartInspect.LogEnabled Then SmartInspect.Logger.LogException(result)
         Return result

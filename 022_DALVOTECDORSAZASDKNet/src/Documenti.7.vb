@@ -66,7 +66,7 @@ Partial Public Class Documenti
         Copia_Documento = False
         Try
             ' Without a known current user, nothing is written. The caller gets False and a
-            ' MessageEvent instead of an exception.
+            ' Message event instead of an exception.
             If Classi.Sicurezza.Exists_Utente(Classi.Sicurezza.Get_UtenteCorrente.ID) = False Then
                 If SmartInspect.LogEnabled Then SmartInspect.Logger.LogWarning("Nessun utente definito")
                 RaiseEvent Message("Nessun utente definito") : Return False
@@ -89,6 +89,7 @@ Partial Public Class Documenti
             query = query & " WHERE ((([Fatture Prodotti uscita].IDFattura)=" & IDDocumentoCorrente & "));"
 
             Copia_Documento = Database.Wrapper.Execute(query)
+            DF_cache.delete(Objects.Enums.cacheIDs.Documenti.ToString, IDDocumentoDestinazione)
 
 
         Catch ex As Exception

@@ -138,7 +138,7 @@ Partial Public Class Magazzino
                 SQL = "SELECT DISTINCT [Codice] FROM [Magazzino] order by Codice"
             End If
             Dim recordValido = 0
-            For Each codice As String In Database.Get_Collection_Strings(Global.DALVOTEC.DORSAZA.SDK.Net.Sql.PerDialetto(SQL, Database.SqlSyntax), COM_Results)
+            For Each codice As String In Database.Get_Collection_Strings(Global.DALVOTEC.DORSAZA.SDK.Net.Sql.PerDialetto(SQL, Database.SqlSyntax), New Collection)
                 ' Empty codes and a code made of a single tab are skipped and do not count toward
                 ' the limit.
                 If Formatter.Contains.Text(codice) AndAlso codice <> vbTab Then

@@ -522,7 +522,7 @@ Public Class Fidelity
         Dim ret As Integer = 0
         Try
 
-            dorsaza_Fidelity.Get_CountOfPromozioni()
+            ret = dorsaza_Fidelity.Get_CountOfPromozioni()
 
         Catch ex As Exception
 
@@ -537,7 +537,7 @@ Public Class Fidelity
         Dim ret As Integer = 0
         Try
 
-            dorsaza_Fidelity.Get_CountOfPromozioniAttive()
+            ret = dorsaza_Fidelity.Get_CountOfPromozioniAttive()
 
         Catch ex As Exception
 

@@ -616,7 +616,7 @@ Public Class CodiceFiscale
                     ' Positions 7-8 hold the year, 10-11 the day and 13-15 the last three
                     ' characters of the town code.
                     Case Is = 7, 8, 10, 11, 13, 14, 15 'Punti che devono essere Numerici
-                        If Not Carattere Like "[0-9]" Then
+                        If Val(Carattere) < 0 Or Val(Carattere) > 9 Then
                             Return (False)
                         End If
                     Case Is = 16 'Ultimo carattere facoltativamente posso trovare una lettera
