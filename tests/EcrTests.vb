@@ -47,6 +47,20 @@ Public Class EcrTests
     End Sub
 
     <Fact>
+    Public Sub Print_Bill_TakesAnExactPayment_InCentsHalvesAwayFromZero()
+        Dim Bill As New DF_ECR_Net.Bill
+        Bill.Items.Add(Item("C3", "Sale", 1, 0.1D))
+        Bill.Items.Add(Item("D4", "Pepe", 1, 0.2D))
+        Bill.Items.Add(Item("A1", "Penne", 2, 7.35D, 5))
+        Bill.BillPayment.Payed = 14.27D
+        Bill.BillPayment.PaymentType = "CONTANTI"
+
+        Assert.True(ECR.Print_Bill(Bill))
+        Assert.Contains("Printing   2 x 7.35  sconto 5%  IVA 21%  13.97", Seen)
+        Assert.Equal({"Printing TOTALE 14.27", "Printing CONTANTI 14.27", "Printing RESTO 0.00", "GrandTotal 14.27", "Change 0"}, Seen.Skip(7))
+    End Sub
+
+    <Fact>
     Public Sub Print_Bill_ReportsAnEmptyOrUnpaidBill()
         Dim Unpaid As New DF_ECR_Net.Bill
         Unpaid.Items.Add(Item("A1", "Penne", 2, 1.5D))

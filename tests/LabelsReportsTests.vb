@@ -35,7 +35,7 @@ Public Class LabelsReportsTests
         Dim spostata As Integer = et.Set_PosizioneEtichetta(4, Enums.PosizioneEtichetta.Indietro)
         Assert.Equal({"1A", "2", "3B", "4A"}, Coda(et))
         Assert.Equal("B" & k, et.Get(spostata).Codice)
-        ' Blank labels (Codice TAB) are left out on request: the filter compared with '' and kept them.
+        ' Blank labels (Codice TAB) are left out on request.
         Assert.Equal({"A", "B", "A"}, et.Get_Etichette(Nothing, True).Select(Function(e) e.Codice.Replace(k, "")))
 
         et.Delete(et.Get_Etichette()(1).ID)
@@ -139,7 +139,7 @@ Public Class LabelsReportsTests
             Assert.Equal({"R" & k}, articoli(Mostrato(voce.Value, "Magazzino", Sub() metodo.Invoke(Nothing, {"R" & k}))))
         Next
         Assert.Equal({"R" & k}, articoli(Mostrato("Globale", "Magazzino", Sub() Report.Reports.Magazzino.print_Globale("SELECT * FROM Magazzino WHERE Codice = 'R" & k & "'"))))
-        ' Identita.print took every variant, whatever its wildcards.
+        ' Identita.print takes only the variants whose item code starts with its wildcards.
         Assert.Equal({"R" & k & " XL"}, Mostrato("Varianti", "Identita", Sub() Report.Reports.Identita.print("R" & k)).Righe.Cast(Of Strutture.Identita).
                      Select(Function(i) i.CodiceMagazzino & " " & i.Taglia.Taglia))
 

@@ -125,25 +125,26 @@ Public Class SimulatedMain
 
     ''' <summary>
     ''' Prints a receipt: per item its code and descriptions, then quantity x unit price (SubTotal),
-    ''' the discount in percent, the VAT rate and the line amount; then the total, the payment and
-    ''' the change. A bill without items, or paid less than its total, is refused with an error.
+    ''' the discount in percent, the VAT rate and the line amount, in cents rounded half away from
+    ''' zero; then the total, the payment and the change. A bill without items, or paid less than
+    ''' its total, is refused with an error.
     ''' </summary>
     Public Function Print_Bill(ByRef Bill_ToPrint As Bill) As Boolean Implements _Main.Print_Bill
         Dim Lines As New List(Of String)
-        Dim Total As Double
+        Dim Total As Decimal
         If Bill_ToPrint.Items Is Nothing OrElse Bill_ToPrint.Items.Count() = 0 Then
             RaiseEvent Errors(Source, Time, "Scontrino vuoto: nessun articolo da stampare")
             Return False
         End If
         For Each Item As item In Bill_ToPrint.Items
-            Dim Amount = Math.Round(Item.Quantity * Item.SubTotal * (1 - Item.Discount / 100), 2)
+            Dim Amount = Math.Round(Item.Quantity * CDec(Item.SubTotal) * (1 - CDec(Item.Discount) / 100), 2, MidpointRounding.AwayFromZero)
             Total += Amount
             Lines.Add(String.Join(" ", Item.ItemCode, Item.description.Description_1, Item.description.Description_2).Trim)
             Dim Discount = If(Item.Discount <> 0, "  sconto " & Item.Discount.ToString(CultureInfo.InvariantCulture) & "%", "")
             Lines.Add(String.Format(CultureInfo.InvariantCulture, "  {0} x {1:0.00}{2}  IVA {3}%  {4:0.00}",
                                     Item.Quantity, Item.SubTotal, Discount, Item.TAX, Amount))
         Next
-        Dim Payed = Bill_ToPrint.BillPayment.Payed
+        Dim Payed = CDec(Bill_ToPrint.BillPayment.Payed)
         If Payed < Total Then
             RaiseEvent Errors(Source, Time, String.Format(CultureInfo.InvariantCulture, "Pagamento mancante: pagato {0:0.00} su {1:0.00}", Payed, Total))
             Return False
@@ -157,7 +158,7 @@ Public Class SimulatedMain
             RaiseEvent Printing(Source, Time, Line)
         Next
         RaiseEvent GrandTotal(Source, Time, Total)
-        RaiseEvent Change(Source, Time, Math.Round(Payed - Total, 2))
+        RaiseEvent Change(Source, Time, Payed - Total)
         Return True
     End Function
 

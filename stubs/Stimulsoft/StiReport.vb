@@ -65,7 +65,7 @@ Namespace Stimulsoft.Report
 
         ''' <summary>Prints the report's texts and data rows, as lines, on the chosen or default printer.</summary>
         Public Sub Print(showPrintDialog As Boolean)
-            Dim lines = TextLines()
+            Dim lines = PrintLines()
             Dim index = 0
             Using document As New System.Drawing.Printing.PrintDocument With {.DocumentName = ReportName}
                 AddHandler document.PrintPage,
@@ -91,6 +91,21 @@ Namespace Stimulsoft.Report
         ''' <summary>The report's components, one "name: text" line each.</summary>
         Friend Function TextLines() As List(Of String)
             Return Components.Select(Function(c) c.Name & ": " & If(TryCast(c, StiText)?.Text.Value, "")).ToList()
+        End Function
+
+        ''' <summary>The lines Print prints: the texts, then each RegData source as the viewer's grid shows it: its name, the column headers and one line per row, the cells parted by " | ".</summary>
+        Friend Function PrintLines() As List(Of String)
+            Dim lines = TextLines()
+            For Each source In Data
+                Dim rows = TryCast(System.Windows.Forms.ListBindingHelper.GetList(AsList(source.Value)), IList)
+                Dim columns = System.Windows.Forms.ListBindingHelper.GetListItemProperties(rows).Cast(Of System.ComponentModel.PropertyDescriptor).Where(Function(c) c.IsBrowsable).ToList()
+                lines.Add(source.Key)
+                lines.Add(String.Join(" | ", columns.Select(Function(c) c.DisplayName)))
+                For Each row In If(rows, {})
+                    lines.Add(String.Join(" | ", columns.Select(Function(c) c.Converter.ConvertToString(c.GetValue(row)))))
+                Next
+            Next
+            Return lines
         End Function
 
         ''' <summary>A registered value as a list a grid can show (a single object becomes a one-row list).</summary>

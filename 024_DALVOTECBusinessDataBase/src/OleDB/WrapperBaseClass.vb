@@ -24,7 +24,9 @@ Namespace OleDB
         End Property
 
         ''' <summary>
-        ''' True hands OLE DB connections out of the internal pool (df_ConnectionPooler).
+        ''' Read for OLE DB only. df_ConnectionPooler records the connection string and PoolMaxPools
+        ''' but holds no connections: with True, connections are left open on close, and a request
+        ''' for one calls get_Connection again, without end.
         ''' </summary>
         Public Property PoolUseDFPoolManager() As Boolean
             Get
