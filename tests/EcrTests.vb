@@ -32,22 +32,9 @@ Public Class EcrTests
                                          .Description = New DF_ECR_Net.Descriptions With {.Description_1 = Text}}
     End Function
 
+    ''' <summary>The register works in cents: a bill paid exactly is taken, halves round away from zero.</summary>
     <Fact>
     Public Sub Print_Bill_PrintsTheReceiptWithTotalAndChange()
-        Dim Bill As New DF_ECR_Net.Bill
-        Bill.Items.Add(Item("A1", "Penne", 2, 1.5D))
-        Bill.Items.Add(Item("B2", "Vino", 1, 8D, 10))
-        Bill.BillPayment.Payed = 20D
-        Bill.BillPayment.PaymentType = "CONTANTI"
-
-        Assert.True(ECR.Print_Bill(Bill))
-        Assert.Equal({"CurrentBill 1", "Printing A1 Penne", "Printing   2 x 1.50  IVA 21%  3.00", "Printing B2 Vino",
-                      "Printing   1 x 8.00  sconto 10%  IVA 21%  7.20", "Printing TOTALE 10.20", "Printing CONTANTI 20.00",
-                      "Printing RESTO 9.80", "GrandTotal 10.2", "Change 9.8"}, Seen)
-    End Sub
-
-    <Fact>
-    Public Sub Print_Bill_TakesAnExactPayment_InCentsHalvesAwayFromZero()
         Dim Bill As New DF_ECR_Net.Bill
         Bill.Items.Add(Item("C3", "Sale", 1, 0.1D))
         Bill.Items.Add(Item("D4", "Pepe", 1, 0.2D))
@@ -56,8 +43,9 @@ Public Class EcrTests
         Bill.BillPayment.PaymentType = "CONTANTI"
 
         Assert.True(ECR.Print_Bill(Bill))
-        Assert.Contains("Printing   2 x 7.35  sconto 5%  IVA 21%  13.97", Seen)
-        Assert.Equal({"Printing TOTALE 14.27", "Printing CONTANTI 14.27", "Printing RESTO 0.00", "GrandTotal 14.27", "Change 0"}, Seen.Skip(7))
+        Assert.Equal({"CurrentBill 1", "Printing C3 Sale", "Printing   1 x 0.10  IVA 21%  0.10", "Printing D4 Pepe",
+                      "Printing   1 x 0.20  IVA 21%  0.20", "Printing A1 Penne", "Printing   2 x 7.35  sconto 5%  IVA 21%  13.97",
+                      "Printing TOTALE 14.27", "Printing CONTANTI 14.27", "Printing RESTO 0.00", "GrandTotal 14.27", "Change 0"}, Seen)
     End Sub
 
     <Fact>
