@@ -54,7 +54,7 @@ Public Class WarehouseTests
         Assert.NotEmpty(mag.Get_Articoli(True, 2))
     End Sub
 
-    ''' <summary>The supplier history was read by a column never written, and not the latest row.</summary>
+    ''' <summary>The supplier history was read by a column never written, and not the latest row; a backslash in a text was dropped on MariaDB.</summary>
     <Fact>
     Public Sub Magazzino_SavesUpdatesAndDeletesItems()
         Dim mag As New Magazzino(cs)
@@ -64,9 +64,9 @@ Public Class WarehouseTests
         a.Fornitore.RagioneSociale = "Primo" & k : a.Foto = foto : a.CategoriaMerceologica = "Cat" & k
         Assert.True(mag.Set(a))
         Dim salvato = mag.Get("S'" & k, "", "", "")
-        salvato.Descrizione = "Cambiata" : salvato.Fornitore.RagioneSociale = "Secondo" & k
+        salvato.Descrizione = "Tubo 3\4 zincato\" : salvato.Fornitore.RagioneSociale = "Secondo" & k
         Assert.True(mag.Set(salvato))
-        Assert.Equal("Cambiata", mag.Get("S'" & k, "", "", "").Descrizione)
+        Assert.Equal("Tubo 3\4 zincato\", mag.Get("S'" & k, "", "", "").Descrizione)
         Assert.Equal(1, mag.Get_Magazzino().Where(Function(x) x.Codice = "S'" & k).Count)
         Assert.Equal("Secondo" & k, mag.Get_UltimoFornitore("S'" & k))
         Assert.Equal("Secondo" & k, mag.Get_UltimoFornitore(salvato.ID))

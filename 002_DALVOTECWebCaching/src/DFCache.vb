@@ -658,7 +658,7 @@ Partial Public Class DFCache
                         If Not directWrite Then
                             ' The old row is removed before the insert, so each full-path id has
                             ' at most one row.
-                            myWrapper.execute("delete from [" & TableName & "] where [id] = " & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert().String(calculate_object_name_fullPath(cacheID, id)))
+                            myWrapper.execute("delete from [" & TableName & "] where [id] = " & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert(myWrapper.Database).String(calculate_object_name_fullPath(cacheID, id)))
                             Dim b() As Byte = Nothing
                             DALVOTEC.Business.Utilities.Security.Encryption.Serialization.Memory.Do(itm, b)
                             ' The MySQL client takes the row through the wrapper, the id and the item
@@ -726,7 +726,7 @@ Partial Public Class DFCache
                         itm = CType(pln.Items(calculate_object_name(cacheID, id)), Item)
                     Case Store.Database
                         Try
-                            Dim dr As DataRow = myWrapper.get_DataRow("SELECT [value] FROM [" & TableName & "] WHERE [id] = " & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert().String(calculate_object_name_fullPath(cacheID, id)))
+                            Dim dr As DataRow = myWrapper.get_DataRow("SELECT [value] FROM [" & TableName & "] WHERE [id] = " & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert(myWrapper.Database).String(calculate_object_name_fullPath(cacheID, id)))
                             If Not dr Is Nothing Then
                                 If DALVOTEC.Business.DataBase.Utilities.Formatter.Contains.AnyData(dr("value")) Then
                                     itm = CType(Dalvotec.Business.Utilities.Security.Encryption.Serialization.Memory.UnDo(dr("value")), Item)
@@ -740,7 +740,7 @@ Partial Public Class DFCache
         Else
             If Repository = Store.Database Then
                 Try
-                    Dim dr As DataRow = myWrapper.get_DataRow("SELECT [value] FROM [" & TableName & "] WHERE [id] = " & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert().String(calculate_object_name_fullPath(cacheID, id)))
+                    Dim dr As DataRow = myWrapper.get_DataRow("SELECT [value] FROM [" & TableName & "] WHERE [id] = " & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert(myWrapper.Database).String(calculate_object_name_fullPath(cacheID, id)))
                     If Not dr Is Nothing Then
                         If DALVOTEC.Business.DataBase.Utilities.Formatter.Contains.AnyData(dr("value")) Then
                             itm = CType(Dalvotec.Business.Utilities.Security.Encryption.Serialization.Memory.UnDo(dr("value")), Item)
@@ -801,7 +801,7 @@ Partial Public Class DFCache
                 'do nothing
             Case Store.Database
                 Try
-                    myWrapper.execute("delete from [" & TableName & "] where [id] = " & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert().String(calculate_object_name_fullPath(cacheID, id)))
+                    myWrapper.execute("delete from [" & TableName & "] where [id] = " & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert(myWrapper.Database).String(calculate_object_name_fullPath(cacheID, id)))
                 Catch ex As Exception
                     Throw ex
                 End Try
@@ -938,7 +938,7 @@ Partial Public Class DFCache
                     Case Store.Database
                         Try
                             For Each key As String In ppln_Items_id
-                                myWrapper.execute("delete from [" & TableName & "] where [id] = " & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert().String(key))
+                                myWrapper.execute("delete from [" & TableName & "] where [id] = " & New DALVOTEC.Business.DataBase.Utilities.Formatter.Convert(myWrapper.Database).String(key))
                             Next
                         Catch ex As Exception
                             Throw ex

@@ -620,6 +620,8 @@ Public Class Formatter
                     Value = StringToDoubleCommaChecked(Value)
                 End If
                 result = Value
+                ' MySQL and MariaDB also read a backslash as an escape: doubled, it is stored as typed.
+                If MyBase.Database = SqlSyntax.MySql Then result = result.Replace("\", "\\")
             Else
                 result = String.Empty
             End If

@@ -334,7 +334,7 @@ Partial Public Class Magazzino
         If SmartInspect.LogEnabled Then SmartInspect.Logger().EnterMethod(Enums.DORSAZAApplication.DORSAZA_SDK_net.ToString + "." + Me.GetType().Name + "." + New Diagnostics.StackTrace().GetFrame(0).GetMethod().Name)
         Get_UltimoFornitore = String.Empty
         Try
-            Dim ret As String = CStr(Database.Wrapper.Get_SingleData(Sql.PerDialetto("SELECT TOP 1 RagioneSociale FROM Fornitori WHERE IDCodice IN (SELECT IDCodice FROM Magazzino WHERE Codice = " + Formatter.Convert.String(Codice) + ") ORDER BY IDFornitore DESC", Database.SqlSyntax)))
+            Dim ret As String = CStr(Database.Wrapper.Get_SingleData(Sql.PerDialetto("SELECT TOP 1 RagioneSociale FROM Fornitori WHERE IDCodice IN (SELECT IDCodice FROM Magazzino WHERE Codice = ?) ORDER BY IDFornitore DESC", Database.SqlSyntax), Database.Wrapper.Parameter("@Codice", Codice)))
 
             ' Returns either a name with text or String.Empty, never Nothing, so callers can call
             ' Trim on it.
