@@ -420,9 +420,11 @@ Partial Public Class DFCache
         _timeOutScale = TimeOutScale
         ' The shared handler is created only once. Later constructors reuse it and overwrite its
         ' prefix only when one is given.
-        If pHandler Is Nothing Then
-            pHandler = New PipelineHandler()
-        End If
+        SyncLock GetType(DFCache)
+            If pHandler Is Nothing Then
+                pHandler = New PipelineHandler()
+            End If
+        End SyncLock
         If DALVOTEC.Business.DataBase.Utilities.Formatter.Contains.AnyText(Prefix) Then
             Me.Prefix = Prefix
         End If
@@ -650,9 +652,10 @@ Partial Public Class DFCache
             Dim itm As New Item(calculate_object_name(cacheID, id), [object], calculateTime)
             Select Case Repository
                 Case Store.RAM
-                    ' Add throws ArgumentException if the key is already present. With directWrite
-                    ' False, the earlier delete removes it first.
-                    pln.Items.Add(calculate_object_name(cacheID, id), itm)
+                    ' Assigning through the indexer replaces any entry already under the key,
+                    ' including one holding Nothing, which exists reports as absent, so the
+                    ' delete above was skipped.
+                    pln.Items(calculate_object_name(cacheID, id)) = itm
                 Case Store.Database
                     Try
                         If Not directWrite Then
@@ -672,14 +675,17 @@ Partial Public Class DFCache
                             ' concatenated into the SQL text.
                             Dim p As New OleDbParameter("@Data", OleDb.OleDbType.LongVarBinary, b.Length, ParameterDirection.Input, False, 0, 0, Nothing, DataRowVersion.Current, b)
                             cmd.Parameters.Add(p)
-                            cn.Open()
-                            cmd.ExecuteNonQuery()
-                            cn.Close()
+                            Try
+                                cn.Open()
+                                cmd.ExecuteNonQuery()
+                            Finally
+                                cn.Close()
+                            End Try
                             End If
                         End If
                         ' In Database mode the pipeline keeps only the key, with Nothing as its
                         ' value. The serialized Item lives in the table row.
-                        pln.Items.Add(calculate_object_name(cacheID, id), Nothing)
+                        pln.Items(calculate_object_name(cacheID, id)) = Nothing
                     Catch ex As Exception
                         Throw ex
                     End Try
@@ -718,9 +724,9 @@ Partial Public Class DFCache
         Dim pln As Pipeline = get_RightPipeline(cacheID, id)
         Dim itm As Item = Nothing
         If Not pln Is Nothing Then
-            ' A pipeline just created by get_RightPipeline has no items, so nothing is read and
-            ' the result is Nothing.
-            If pln.Items.Count > 0 Then
+            ' In RAM mode a pipeline just created by get_RightPipeline has no items, so nothing is
+            ' read and the result is Nothing. Database mode always reads the table.
+            If pln.Items.Count > 0 OrElse Repository = Store.Database Then
                 Select Case Repository
                     Case Store.RAM
                         itm = CType(pln.Items(calculate_object_name(cacheID, id)), Item)
@@ -848,9 +854,8 @@ Partial Public Class DFCache
                                     ' with no match, or when the pipeline is empty.
                                     For Each key As String In ppln.Items.Keys
                                         ' Keys are lowercased "cacheid.id" strings and StartsWith
-                                        ' is case-sensitive, so a prefix containing upper-case
-                                        ' letters matches nothing.
-                                        If key.StartsWith([typeOf]) Then
+                                        ' is case-sensitive, so the prefix is lowercased too.
+                                        If key.StartsWith([typeOf].ToLower) Then
                                             ppln.Items.Remove(key)
                                             started = True
                                             exit_ = False
@@ -884,7 +889,7 @@ Partial Public Class DFCache
                         If DALVOTEC.Business.DataBase.Utilities.Formatter.Contains.AnyText([typeOf]) Then
                             For Each ppln As Pipeline In New ArrayList(pHandler.Pipelines.Values)
                                 For Each key As String In New ArrayList(ppln.Items.Keys)
-                                    If key.StartsWith([typeOf]) Then
+                                    If key.StartsWith([typeOf].ToLower) Then
                                         myWrapper.execute("delete from [" & TableName & "] where [id] = ?", myWrapper.Parameter("@id", calculate_object_name(ppln.cacheID, key)))
                                         ppln.Items.Remove(key)
                                     End If
@@ -920,7 +925,14 @@ Partial Public Class DFCache
                 ' Expired keys are collected first and removed afterwards, because removing from a
                 ' Hashtable while enumerating its keys makes the enumerator throw.
                 For Each key As String In ppln.Items.Keys
-                    If isExpired(CType(ppln.Items(key), Item)) Then
+                    Dim itm As Item = CType(ppln.Items(key), Item)
+                    If itm Is Nothing AndAlso Repository = Store.Database Then
+                        Dim value As Object = myWrapper.get_SingleData("SELECT [value] FROM [" & TableName & "] WHERE [id] = ?", myWrapper.Parameter("@id", calculate_object_name(ppln.cacheID, key)))
+                        If DALVOTEC.Business.DataBase.Utilities.Formatter.Contains.AnyData(value) Then
+                            itm = CType(Dalvotec.Business.Utilities.Security.Encryption.Serialization.Memory.UnDo(value), Item)
+                        End If
+                    End If
+                    If isExpired(itm) Then
                         ppln_List.Add(key)
                         ' Items keys already have the form "cacheid.id". Prefixing the pipeline's
                         ' own cacheID rebuilds the full-path row id, so pipeline "users" and key
@@ -1215,7 +1227,7 @@ Partial Public Class DFCache
 
     Private Function get_fileName() As String
         ' One file per local day: folder, prefix, the date as yyyyMMdd, then ".xml".
-        Return logFolderName & logFileNamePrefix & calculateFileName() & ".xml"
+        Return IO.Path.Combine(logFolderName, logFileNamePrefix & calculateFileName() & ".xml")
     End Function
 
     Private Function calculateFileName() As String
@@ -1297,6 +1309,8 @@ Partial Public Class DFCache
             Dim DateEl As XmlElement = xDoc.CreateElement("DateTime")
 
             Dim AdditionalInformationEl As XmlElement = xDoc.CreateElement("AdditionalInformation")
+            Dim CacheIDEl As XmlElement = xDoc.CreateElement("CacheID")
+            Dim IDEl As XmlElement = xDoc.CreateElement("ID")
 
             Dim Message As XmlText = xDoc.CreateTextNode(log.ToString)
             Dim logCacheID As XmlText = xDoc.CreateTextNode(cacheID)
@@ -1339,9 +1353,13 @@ Partial Public Class DFCache
             rootNode.AppendChild(MessageEl)
             rootNode.AppendChild(DateEl)
             rootNode.AppendChild(AdditionalInformationEl)
+            rootNode.AppendChild(CacheIDEl)
+            rootNode.AppendChild(IDEl)
 
             MessageEl.AppendChild(Message)
             DateEl.AppendChild(_DateTime)
+            CacheIDEl.AppendChild(logCacheID)
+            IDEl.AppendChild(logID)
             AdditionalInformationEl.AppendChild(AdditionalInformationText)
 
             xDoc.Save(fileName)
