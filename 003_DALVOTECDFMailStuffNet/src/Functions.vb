@@ -422,9 +422,11 @@ Friend Class Functions
 
                 Dim wr As System.Net.WebRequest = System.Net.WebRequest.Create(myPageUrl)
                 wr.Method = "GET"
-                Dim newResponse As System.Net.HttpWebResponse = wr.GetResponse
-                Dim newStreamReader As New System.IO.StreamReader(newResponse.GetResponseStream)
-                out = newStreamReader.ReadToEnd.ToLower
+                Using newResponse As System.Net.HttpWebResponse = wr.GetResponse
+                    Using newStreamReader As New System.IO.StreamReader(newResponse.GetResponseStream)
+                        out = newStreamReader.ReadToEnd.ToLower
+                    End Using
+                End Using
             End If
         Catch ex As Exception
             'errore
@@ -450,8 +452,9 @@ Friend Class Functions
 
                 Dim wr As System.Net.WebRequest = System.Net.WebRequest.Create(myPageUrl)
                 wr.Method = "GET"
-                Dim newResponse As System.Net.HttpWebResponse = wr.GetResponse
-                out = newResponse.ResponseUri.DnsSafeHost.Trim.ToLower
+                Using newResponse As System.Net.HttpWebResponse = wr.GetResponse
+                    out = newResponse.ResponseUri.DnsSafeHost.Trim.ToLower
+                End Using
             End If
         Catch ex As Exception
             'errore
