@@ -77,9 +77,13 @@ Public Class HyperlinksExtractor
                 Try
                     If (isValidUrl(page)) Then
                         urlOpen()
+                    Else
+                        Continue For
                     End If
                 Catch ex As Exception
                     Console.WriteLine("Couldnot open {0} because {1}", page, ex.ToString())
+                    If res IsNot Nothing Then res.Close()
+                    Continue For
                 End Try
 
 
@@ -149,6 +153,7 @@ Public Class HyperlinksExtractor
             Next
 
             pages = newPages
+            Application.DoEvents()
 
             If stop_catchHyperLinks Then
                 RaiseEvent HyperLinkExtractor_Stop()
@@ -230,14 +235,14 @@ Public Class HyperlinksExtractor
             Dim text As String = m.Value
             Try
                 If text.Contains("http") Then
-                    links.Add(text.Substring(text.IndexOf("href") + 6, text.LastIndexOf(">") - text.IndexOf("http") - 1))
+                    links.Add(m.Groups(1).Value)
                 Else
                     If text.Contains("://") Then
 
-                        links.Add(text.Substring(text.IndexOf("href") + 6, text.LastIndexOf(">") - (text.IndexOf("href") + 7)))
+                        links.Add(m.Groups(1).Value)
                     Else
                         'L'url oltre all'href relativo Pack/Asd non è completo = ALL-Base sing path ex '/' + paht_rel
-                        Dim bUrl As String = text.Substring(text.IndexOf("href") + 6, text.LastIndexOf(">") - (text.IndexOf("href") + 7))
+                        Dim bUrl As String = m.Groups(1).Value
                         url.Replace(vbLf & vbCr, "")
                         If bUrl(0) <> "/"c AndAlso url(url.Length - 1) <> "/"c Then
                             bUrl = url & "/" & bUrl
@@ -265,8 +270,10 @@ Public Class HyperlinksExtractor
     End Function
 
     Private Function read() As String
-        Dim streamReader As New StreamReader(resStream)
-        strText = streamReader.ReadToEnd()
+        Using streamReader As New StreamReader(resStream)
+            strText = streamReader.ReadToEnd()
+        End Using
+        res.Close()
 
         Return strText
     End Function
@@ -286,7 +293,9 @@ Public Class HyperlinksExtractor
         Try
             req = DirectCast(WebRequest.Create(url), HttpWebRequest)
             res = DirectCast(req.GetResponse(), HttpWebResponse)
-            Return (res.StatusCode = HttpStatusCode.OK)
+            Dim isOk As Boolean = (res.StatusCode = HttpStatusCode.OK)
+            If Not isOk Then res.Close()
+            Return isOk
         Catch ex As Exception
             Console.WriteLine("Error in ISValidURL " & ex.Message + " - " + url)
 
