@@ -366,7 +366,7 @@ Class WhoIs
             ' Stays empty if the server closes the connection without sending anything, so the
             ' caller gets "".
             Dim data As [String] = String.Empty
-            Dim _TcpClient As New TcpClient
+            Using _TcpClient As New TcpClient
             ' Timeouts are in milliseconds. A send may block 1 s and each single Read up to 5 s,
             ' after which it throws instead of waiting on a silent server.
             _TcpClient.SendTimeout = 1000
@@ -414,6 +414,7 @@ Class WhoIs
                 End If
             End If
             _TcpClient.Close()
+            End Using
             result = data
         Catch ex As Exception
             Throw ex
@@ -474,7 +475,7 @@ Class WhoIs
                         Exit Try
                     End If
 
-                Case "com", "net", "co.uk", "org.uk", "ltd.uk", "plc.uk", "me.uk", "edu", "mil", "br.com", "cn.com", "hu.com", "no.com", "qc.com", "sa.com", "se.com", "se.net", "uy.com", "za.com", "af", "ws"
+                Case "com", "net", "org", "co.uk", "org.uk", "ltd.uk", "plc.uk", "me.uk", "edu", "mil", "br.com", "cn.com", "hu.com", "no.com", "qc.com", "sa.com", "se.com", "se.net", "uy.com", "za.com", "af", "ws"
                     If results.Contains("No match for".ToLower) Then
                         result = False
                         Exit Try
@@ -489,8 +490,8 @@ Class WhoIs
                 ' Plain "ac" has a server in Servers but is not listed here, so a bare .ac domain
                 ' falls through to Case Else.
                 Case "co.ac", "gv.ac", "or.ac", "ac.ac"
-                    If results.Contains("Available".ToLower) Then
-                        result = True
+                    If results.Contains("Available".ToLower) AndAlso Not results.Contains("Not available".ToLower) Then
+                        result = False
                         Exit Try
                     End If
 
@@ -530,7 +531,7 @@ Class WhoIs
                     End If
                 Case "ca", "ab.ca", "bc.ca", "mb.ca", "nb.ca", "nf.ca", "ns.ca", "nt.ca", "on.ca", "pe.ca", "qc.ca", "sk.ca", "yk.ca"
                     If results.Contains("Domain".ToLower) AndAlso results.Contains("Status".ToLower) AndAlso results.Contains("EXIST".ToLower) Then
-                        result = False
+                        result = True
                         Exit Try
                     End If
 
@@ -542,7 +543,7 @@ Class WhoIs
 
                 Case "ac.cn", "com.cn", "gov.cn", "net.cn", "org.cn", "bj.cn", "sh.cn", "tj.cn", "cq.cn", "he.cn", "nm.cn", "ln.cn", "jl.cn", "hl.cn", "js.cn", "zj.cn", "hn.cn", "gd.cn", "gx.cn", "hi.cn", "sc.cn", "gz.cn", "yn.cn", "xz.cn", "sn.cn", "gs.cn", "qh.cn", "nx.cn", "xj.cn", "tw.cn", "hk.cn", "mo.cn", "com.sg", "org.sg", "net.sg", "gov.sg", "sk"
                     If results.Contains("Domain".ToLower) AndAlso results.Contains("Status".ToLower) AndAlso results.Contains("ok".ToLower) Then
-                        result = False
+                        result = True
                         Exit Try
                     End If
 
@@ -550,7 +551,7 @@ Class WhoIs
                 ' unlike the other .cn suffixes.
                 Case "edu.cn"
                     If results.Contains("Status".ToLower) AndAlso results.Contains("ok".ToLower) Then
-                        result = False
+                        result = True
                         Exit Try
                     End If
 
@@ -562,7 +563,7 @@ Class WhoIs
 
                 Case "de"
                     If results.Contains("Status".ToLower) AndAlso results.Contains("connect".ToLower) Then
-                        result = False
+                        result = True
                         Exit Try
                     End If
 
@@ -586,7 +587,7 @@ Class WhoIs
 
                 Case "lt"
                     If results.Contains("status".ToLower) AndAlso results.Contains("registered".ToLower) Then
-                        result = False
+                        result = True
                         Exit Try
                     End If
 
@@ -614,7 +615,7 @@ Class WhoIs
                 ' Else.
                 Case "com.ru", "net.ru", "org.ru"
                     If results.Contains("Delegated".ToLower) Then
-                        result = False
+                        result = True
                         Exit Try
                     End If
 
@@ -662,7 +663,7 @@ Class WhoIs
 
                 Case "sh"
                     If results.Contains("Not available".ToLower) Then
-                        result = False
+                        result = True
                         Exit Try
                     End If
 
