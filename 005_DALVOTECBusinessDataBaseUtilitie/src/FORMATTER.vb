@@ -423,8 +423,8 @@ Public Class Formatter
             End Select
 
             anno = CType(arrDateParts.GetValue(2).ToString.Substring(0, 4).Trim, Integer)
-            ' The parts are always rebuilt as day/month/year and handed to CDate, which reads
-            ' them in the current culture's order.
+            ' The parts are always rebuilt as day/month/year and parsed day first, with the
+            ' current culture's other settings.
             dataIntermedia = giorno.ToString & "/" & mese.ToString & "/" & anno.ToString
 
 
@@ -434,7 +434,10 @@ Public Class Formatter
                 dataIntermedia &= [Value].Substring(10)
             End If
 
-            result = CDate(dataIntermedia)
+            Dim dayFirst As System.Globalization.CultureInfo = CType(System.Globalization.CultureInfo.CurrentCulture.Clone(), System.Globalization.CultureInfo)
+            dayFirst.DateTimeFormat.ShortDatePattern = "d/M/yyyy"
+            dayFirst.DateTimeFormat.DateSeparator = "/"
+            result = Date.Parse(dataIntermedia, dayFirst)
             Return result
         End Function
 
@@ -672,7 +675,7 @@ Public Class Formatter
 
             ' IPAddress.Address is defined only for IPv4 and throws for IPv6. This one value
             ' is returned as the loopback text without reversal.
-            If IP.Address = 2130706433L Then
+            If IP.Address = 16777343L Then
                 Result = "127.0.0.1"
             Else
                 Dim IPAddressString As String = System.Convert.ToString(IP)
@@ -849,7 +852,7 @@ Public Class Formatter
             Return number.ToString()
         End Function
 
-        Private Function ConvertSingleToString(ByVal number As Integer) As String
+        Private Function ConvertSingleToString(ByVal number As Single) As String
             Return number.ToString()
         End Function
 
@@ -1048,6 +1051,8 @@ Public Class Formatter
         ''' <param name="ConnectionString">Stringa di connessione contenente il nome del database</param>
         Sub New(ByVal ConnectionString As String)
             _Database = Helper.Database(ConnectionString)
+            Me.constantsHelper = New Constants(Database)
+            Me.convertHelper = New Convert(Database)
         End Sub
 
         ''' <summary>
