@@ -106,7 +106,7 @@ Public Class XML
                 ' though the stream is still open.
                 checkFile()
 
-                SyncLock DataSet
+                SyncLock fs
 
                     ' The stream is reused by each call, and the previous read left it at the
                     ' end.
@@ -248,7 +248,7 @@ Public Class XML
             ' Expects "field=value": "Country=BE" keeps rows whose Country text, lowercased,
             ' is "be". Only the parts before the first and second '=' are used, and spaces are
             ' not trimmed.
-            If contains.Text(WhereCondition) Then
+            If table IsNot Nothing AndAlso contains.Text(WhereCondition) Then
 
                 ' With no '=', Split gives one element and the (1) index below throws
                 ' IndexOutOfRangeException.
