@@ -136,6 +136,7 @@ Namespace Utility
         ''' </summary>
         Public Function generate_SoftwareSerials(quantity As Integer, keysToExclude As ArrayList) As ArrayList
             Dim result As New ArrayList
+            Dim previousCharset As String = _Charset
             Try
                 Dim tmpExcl As New ArrayList
                 For Each key As String In keysToExclude
@@ -144,8 +145,7 @@ Namespace Utility
                 ' Excluded keys are uppercased so that matching ignores case.
                 keysToExclude = tmpExcl
 
-                ' This replaces the instance's charset, and it stays replaced after the call
-                ' returns.
+                ' This replaces the instance's charset until the call returns.
                 Me.charSet = charSets.alphaUpperCaseNumeric
                 While True
                     Dim NK As New Text.StringBuilder
@@ -172,6 +172,8 @@ Namespace Utility
 
             Catch ex As Exception
                 Throw ex
+            Finally
+                _Charset = previousCharset
             End Try
             Return result
         End Function
