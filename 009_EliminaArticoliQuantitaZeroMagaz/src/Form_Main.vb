@@ -9,6 +9,11 @@ Public Class Form_Main
 #Region " Routines "
 
     Private Sub Button_DoIt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_DoIt.Click
+      '-------------------------------------------------------------------------------------
+      ' --> in questa stringa andiamo a scrivere le operazioni effettuate, per riaversarle
+      ' --> al controllo operazioni riportato in UI nell'apposito tab
+      '-------------------------------------------------------------------------------------
+      Dim operationLog As New System.Text.StringBuilder
       Try
         Dim magazzino As New Magazzino
 
@@ -24,13 +29,9 @@ Public Class Form_Main
           End
         End If
 
+        Button_DoIt.Enabled = False
         Me.Cursor = Cursors.WaitCursor
 
-        '-------------------------------------------------------------------------------------
-        ' --> in questa stringa andiamo a scrivere le operazioni effettuate, per riaversarle
-        ' --> al controllo operazioni riportato in UI nell'apposito tab
-        '-------------------------------------------------------------------------------------
-        Dim operationLog As New System.Text.StringBuilder
         Dim articoliEliminati As Integer = 0
         Dim articoliConsiderati As Integer = 0
         Label_Status.Text = "Lettura database..."
@@ -59,13 +60,13 @@ Public Class Form_Main
           ' exactly 100, the Maximum. An empty list skips the loop, so the divisor is never zero.
           ProgressBar_Operation.Value = CInt(Int(articoliConsiderati / listaArticoliZeri.Count * 100))
           operationLog.AppendLine("articoloCorrente = " & articoloCorrente.Codice)
-          ' The total shown is magazzino.Count, not the list size: with a Count of 250, item 7
-          ' shows as 007/250 and item 25 as 25/250.
-          Label_Status.Text = "Articolo (" & articoliConsiderati.ToString.PadLeft(magazzino.Count.ToString.Length - articoliConsiderati.ToString.Length + 1, "0"c) & "/" & magazzino.Count & ") " & articoloCorrente.Codice
+          ' The total shown is the list size: with 250 items to delete, item 7
+          ' shows as 007/250 and item 25 as 025/250.
+          Label_Status.Text = "Articolo (" & articoliConsiderati.ToString.PadLeft(listaArticoliZeri.Count.ToString.Length, "0"c) & "/" & listaArticoliZeri.Count & ") " & articoloCorrente.Codice
           Dim ris As Boolean = magazzino.Delete(articoloCorrente)
           If ris = False Then
-            ' Throwing ends the run. Items already deleted stay deleted, and the log is not copied
-            ' to TextBox_Log on this path.
+            ' Throwing ends the run. Items already deleted stay deleted, and the log is copied
+            ' to TextBox_Log in the Catch block.
             Throw New Exception("Errore durante l'eliminazione dell'articolo: " & articoloCorrente.Codice)
           End If
           '---
@@ -84,10 +85,12 @@ Public Class Form_Main
       Catch ex As Exception
         Me.Cursor = Cursors.Default
         Label_Status.Text = "Errore!"
+        TextBox_Log.Text = operationLog.ToString
         MsgBox(ex.Message, MsgBoxStyle.Critical, "Errore durante l'elaborazione")
       Finally
         Me.Cursor = Cursors.Default
         ProgressBar_Operation.Visible = False
+        Button_DoIt.Enabled = True
       End Try
     End Sub
 
