@@ -20,7 +20,7 @@ Public Class Sicurezza
         Try
 
             Dim User As String = Argument.Split(LogInSeparator)(0)
-            Dim Password As String = Argument.Split(LogInSeparator)(1)
+            Dim Password As String = Argument.Split(LogInSeparator.ToCharArray(), 2)(1)
 
             If dorsaza_Sicurezza.validate_Utente(User, Password) Then
             Else
