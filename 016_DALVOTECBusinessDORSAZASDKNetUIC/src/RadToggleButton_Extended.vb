@@ -11,6 +11,7 @@ Partial Public Class RadToggleButton_Extended
 
     Public Sub New()
         MyBase.New()
+        InitializeComponent()
     End Sub
 
 #End Region
