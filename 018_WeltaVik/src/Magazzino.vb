@@ -103,7 +103,7 @@ Public Class Magazzino
 
     Private Sub PictureBox_ComboBox_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox_ComboBox.Click
         Try
-            primaSelezioneCombo = True
+            primaSelezioneCombo = (ComboBox_Codici.Items.Count = 0)
             Cursor.Current = Cursors.WaitCursor
 
             ' The code list is fetched only while the combo is empty; later clicks reuse the items
