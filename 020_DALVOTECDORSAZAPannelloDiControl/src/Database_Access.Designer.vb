@@ -96,7 +96,7 @@ Partial Class Database_Access
         '
         'RadButton_Test
         '
-        Me.RadButton_Test.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.RadButton_Test.DialogResult = System.Windows.Forms.DialogResult.None
         Me.RadButton_Test.Location = New System.Drawing.Point(352, 32)
         Me.RadButton_Test.Name = "RadButton_Test"
         Me.RadButton_Test.Size = New System.Drawing.Size(75, 23)
