@@ -121,7 +121,7 @@ Partial Class Database_SqlServer
         '
         'RadButton_Test
         '
-        Me.RadButton_Test.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.RadButton_Test.DialogResult = System.Windows.Forms.DialogResult.None
         Me.RadButton_Test.Location = New System.Drawing.Point(316, 32)
         Me.RadButton_Test.Name = "RadButton_Test"
         Me.RadButton_Test.Size = New System.Drawing.Size(71, 23)
@@ -165,7 +165,7 @@ Partial Class Database_SqlServer
         '
         'RadButton_Default
         '
-        Me.RadButton_Default.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.RadButton_Default.DialogResult = System.Windows.Forms.DialogResult.None
         Me.RadButton_Default.Location = New System.Drawing.Point(318, 9)
         Me.RadButton_Default.Name = "RadButton_Default"
         Me.RadButton_Default.Size = New System.Drawing.Size(41, 23)
