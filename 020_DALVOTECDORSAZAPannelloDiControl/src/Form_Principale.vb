@@ -75,9 +75,9 @@ Public Class Form_Principale
             fileDialog1.FileName = "dorsaza.config"
             ' The dialog starts from the remembered file only when that file still exists,
             ' otherwise from the startup folder with "dorsaza.config".
-            If contains.Text(My.Settings.Database_Access_UltimoPath) = True AndAlso System.IO.File.Exists(My.Settings.Database_Access_UltimoPath) = True Then
-                fileDialog1.FileName = My.Settings.Database_Access_UltimoPath
-                Dim fi As New IO.FileInfo(My.Settings.Database_Access_UltimoPath)
+            If contains.Text(My.Settings.Database_DORSAZAConfig_UltimoPath) = True AndAlso System.IO.File.Exists(My.Settings.Database_DORSAZAConfig_UltimoPath) = True Then
+                fileDialog1.FileName = My.Settings.Database_DORSAZAConfig_UltimoPath
+                Dim fi As New IO.FileInfo(My.Settings.Database_DORSAZAConfig_UltimoPath)
                 fileDialog1.InitialDirectory = fi.Directory.FullName
             End If
             fileDialog1.DefaultExt = ".config"
