@@ -1,11 +1,11 @@
 Public Class Form_Magazzino_Import_Settings
 
     ''' <summary>
-    ''' Activated fires each time the form regains focus, so unsaved checkbox changes revert to the
-    ''' stored settings.
+    ''' Reloads the stored settings each time the form becomes visible, so unsaved checkbox changes
+    ''' are kept while the dialog is open.
     ''' </summary>
-    Private Sub Form_Magazzino_Import_Settings_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
-        readSettings()
+    Private Sub Form_Magazzino_Import_Settings_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+        If Me.Visible Then readSettings()
     End Sub
 
     Private Sub readSettings()
