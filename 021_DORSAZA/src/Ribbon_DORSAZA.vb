@@ -736,12 +736,11 @@ Public Class Ribbon_DORSAZA
                                 If Not dorsaza_articoli.Formatter.Contains.Text(articolo.EAN13) AndAlso My.Settings.Magazzino_Import_CheckBox_CreateEAN13 Then
                                     articolo.EAN13 = dorsaza_articoli.Get_Nuovo_EAN13(-1)
                                 End If
-                                ' With validation on, an empty EAN13 gets a new code. Otherwise
-                                ' only its first 12 characters go to Validate. A value shorter
-                                ' than 12 characters makes Substring throw, which aborts the
-                                ' import.
+                                ' With validation on, an empty EAN13 or one shorter than 12
+                                ' characters gets a new code. Otherwise only its first 12
+                                ' characters go to Validate.
                                 If My.Settings.Magazzino_Import_CheckBox_CheckEAN13 Then
-                                    If Not dorsaza_articoli.Formatter.Contains.Text(articolo.EAN13) Then
+                                    If Not dorsaza_articoli.Formatter.Contains.Text(articolo.EAN13) OrElse articolo.EAN13.Length < 12 Then
                                         articolo.EAN13 = dorsaza_articoli.Get_Nuovo_EAN13(-1)
                                     Else
                                         Dim emanEan13 As New Barcode.EAN13
@@ -935,6 +934,12 @@ Public Class Ribbon_DORSAZA
     ''' </summary>
     Private Sub CheckBox_Opzioni_Debug_Click(sender As Object, e As RibbonControlEventArgs) Handles CheckBox_Opzioni_Debug.Click
         Me.EditBox_Opzioni_DebugFolder.Enabled = Me.CheckBox_Opzioni_Debug.Checked
+    End Sub
+
+    Private Sub EditBox_Opzioni_DebugFolder_TextChanged(sender As Object, e As RibbonControlEventArgs) Handles EditBox_Opzioni_DebugFolder.TextChanged
+        If dorsaza_Magazzino.Formatter.Contains.Text(Me.EditBox_Opzioni_DebugFolder.Text) Then
+            Me.dorsaza_Impostazioni.LogFolder = Me.EditBox_Opzioni_DebugFolder.Text
+        End If
     End Sub
 
     Private Sub updateDorsaZaLog()

@@ -88,7 +88,16 @@ Namespace Microsoft.Office.Tools.Ribbon
     Public Class RibbonEditBox
         Inherits RibbonControl
 
+        Public Event TextChanged As EventHandler(Of RibbonControlEventArgs)
+
         Public Property Text As String
+
+        ''' <summary>A user types text into the box and leaves it: Text changes, then TextChanged is raised.</summary>
+        Public Sub PerformTextChanged(value As String)
+            If Not Enabled Then Return
+            Text = value
+            RaiseEvent TextChanged(Me, New RibbonControlEventArgs(Me))
+        End Sub
     End Class
 
     Public Class RibbonLabel
