@@ -101,7 +101,7 @@ Public Class Barcode
 
                 If UseYear Then
                     ' Il codice inizierà con l'anno corrente
-                    Value = Now.Year.ToString() & Trim(Str(Int((999999999.0 - 1 + 1) * Rnd() + 1)))
+                    Value = Now.Year.ToString() & Trim(Str(Int((999999999.0 - 1 + 1) * Rnd() + 1))).PadLeft(9, "0"c)
                 Else
                     If takeFirstDigit Then
                         ' The random part runs from 1 to 999999999999. Only a full 12-digit draw
@@ -162,7 +162,7 @@ Public Class Barcode
             Try
                 ' EncodedValue is read from the writer state that GetImage leaves behind, so the
                 ' two steps must not interleave on one instance.
-                GetImage(EncodedValue)
+                GetImage(EncodedValue).Dispose()
                 strCodEAN13 = _barcodeWriter.EncodedValue
             Catch ex As WriterSettingsException
                 Throw (ex)
@@ -184,7 +184,7 @@ Public Class Barcode
 
             Try
                 _barcodeWriter.Settings.Value = EncodedValue
-                _barcodeWriter.WriteBarcode()
+                _barcodeWriter.WriteBarcode().Dispose()
                 img = _barcodeWriter.WriteBarcode()
             Catch ex As WriterSettingsException
                 Throw (ex)
