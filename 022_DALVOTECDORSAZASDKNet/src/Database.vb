@@ -263,9 +263,18 @@ Public Class Database
         SqlStatements.Add(sqlStatement)
         If SmartInspect.LogEnabled = True Then
             SmartInspect.Logger.LogSource("_wrapper_Log", sqlStatement, SourceId.Sql)
-            SmartInspect.Logger.WatchString("Connection string", Wrapper.ConnectionString)
+            SmartInspect.Logger.WatchString("Connection string", Remove_Password(Wrapper.ConnectionString))
         End If
     End Sub
+
+    Private Shared Function Remove_Password(ByVal value As String) As String
+        Dim builder As New System.Data.Common.DbConnectionStringBuilder()
+        builder.ConnectionString = value
+        For Each key As String In New String() {"Password", "Pwd", "Jet OLEDB:Database Password"}
+            builder.Remove(key)
+        Next
+        Return builder.ConnectionString
+    End Function
 
     Private Sub _megaTransactionHolder_Exception(ByVal ex As System.Exception) Handles _megaTransactionHolder.Exception
 
