@@ -133,6 +133,20 @@ Friend Class Classi
                    DF_Etichette = New Etichette(connectionString)
                End If
            Catch ex As Exception
+               DF_Sicurezza_UnderContruction = DF_Sicurezza IsNot Nothing
+               DF_Anagrafica_UnderContruction = DF_Anagrafica IsNot Nothing
+               DF_Banco_UnderContruction = DF_Banco IsNot Nothing
+               DF_Magazzino_UnderContruction = DF_Magazzino IsNot Nothing
+               DF_Identita_UnderContruction = DF_Identita IsNot Nothing
+               DF_MetaArticoli_UnderContruction = DF_MetaArticoli IsNot Nothing
+               DF_Documenti_UnderContruction = DF_Documenti IsNot Nothing
+               DF_Servizi_UnderContruction = DF_Servizi IsNot Nothing
+               DF_Schede_UnderContruction = DF_Schede IsNot Nothing
+               DF_Istanze_UnderContruction = DF_Istanze IsNot Nothing
+               DF_Impostazioni_UnderContruction = DF_Impostazioni IsNot Nothing
+               DF_Lavorativi_UnderContruction = DF_Lavorativi IsNot Nothing
+               DF_Fidelity_UnderContruction = DF_Fidelity IsNot Nothing
+               DF_Etichette_UnderContruction = DF_Etichette IsNot Nothing
                Throw ex
            End Try
 
