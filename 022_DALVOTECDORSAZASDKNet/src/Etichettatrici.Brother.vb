@@ -95,6 +95,7 @@ Partial Public Class Etichettatrici
                 Dim brotherLabel As bpac.Document = CreateObject("bpac.Document")
                 ' If the template fails to open, nothing is printed and no error is raised.
                 If brotherLabel.Open(lblFile) Then
+                    Try
 
                     putQueue(brotherLabel, "Codice", label.Codice)
                     putQueue(brotherLabel, "EAN13", label.EAN13)
@@ -126,9 +127,10 @@ Partial Public Class Etichettatrici
                     brotherLabel.StartPrint(String.Empty, PrintOptionConstants.bpoAutoCut)
                     brotherLabel.PrintOut(1, PrintOptionConstants.bpoAutoCut)
                     brotherLabel.EndPrint()
-                    ' Close is reached only on success; an exception while filling or printing
-                    ' leaves the document open.
+                    Finally
+                    ' Close runs on success and also when filling or printing throws.
                     brotherLabel.Close()
+                    End Try
                 End If
             Catch ex As Exception
                 Throw surroundEX(ex, Me.GetType().Name & "." & New StackTrace().GetFrame(0).GetMethod().Name)
