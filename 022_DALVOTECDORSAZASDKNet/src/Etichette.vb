@@ -7,7 +7,8 @@ Public Class Etichette
     Inherits Base
 
     ''' <summary>
-    ''' Raised by Set when the current user does not exist. In that case nothing is inserted.
+    ''' Raised by Set, set_CodaEtichettaVuota and Set_PosizioneEtichetta when the current user does
+    ''' not exist. In that case nothing is inserted and the queue is left as it was.
     ''' </summary>
     Public Event Message(Message As String)
 
@@ -185,6 +186,11 @@ Public Class Etichette
                             etichetteNew.Add(Me.Get_EtichettaVuota)
                         Next
                     End If
+                End If
+
+                If Not Classi.Sicurezza.Exists_Utente(Classi.Sicurezza.Get_UtenteCorrente.ID) Then
+                    RaiseEvent Message("Nessun utente definito")
+                    Exit Sub
                 End If
 
                 'Svuoto tutte le etichette
@@ -367,7 +373,6 @@ Public Class Etichette
             If SmartInspect.LogEnabled Then SmartInspect.Logger.LeaveMethod(Enums.DORSAZAApplication.C100.ToString & "." & Me.GetType.Name & "." & New StackTrace().GetFrame(0).GetMethod().Name)
         End Try
         SmartInspect.LogObjects.Etichetta(toReturn)
-        If SmartInspect.LogEnabled Then SmartInspect.Logger.LeaveMethod(Enums.DORSAZAApplication.C100.ToString & "." & Me.GetType.Name & "." & New StackTrace().GetFrame(0).GetMethod().Name)
         Return toReturn
     End Function
 
@@ -490,6 +495,11 @@ Public Class Etichette
                     Next
             End Select
 
+            If Not Classi.Sicurezza.Exists_Utente(Classi.Sicurezza.Get_UtenteCorrente.ID) Then
+                RaiseEvent Message("Nessun utente definito")
+                Return toReturn
+            End If
+
             'Cancello tutte le etichette
             Delete_ALL()
             'Le ricarico tutte nella giusta posizione
@@ -524,7 +534,6 @@ Public Class Etichette
             If SmartInspect.LogEnabled Then SmartInspect.Logger.LeaveMethod(Enums.DORSAZAApplication.C100.ToString & "." & Me.GetType.Name & "." & New StackTrace().GetFrame(0).GetMethod().Name)
         End Try
         If SmartInspect.LogEnabled Then SmartInspect.Logger.LogInt("toReturn", toReturn)
-        If SmartInspect.LogEnabled Then SmartInspect.Logger.LeaveMethod(Enums.DORSAZAApplication.C100.ToString & "." & Me.GetType.Name & "." & New StackTrace().GetFrame(0).GetMethod().Name)
         Return toReturn
     End Function
 
