@@ -116,8 +116,8 @@ Public Class Fidelity
                     Call Me.Set_Punti(Punti, creaAnagraficaAutomaticamente)
                 End If
 
+                toReturn = True
             End If
-            toReturn = True
         Catch ex As Exception
             Throw surroundEX(ex, Me.GetType().Name & "." & New System.Diagnostics.StackTrace().GetFrame(0).GetMethod.Name)
         Finally
@@ -717,7 +717,8 @@ Public Class Fidelity
             ' First throws InvalidOperationException on an empty list, for instance for a
             ' customer with no FidelityPunti rows. That exception reaches the caller wrapped
             ' by surroundEX, not as 0.
-            toReturn = Me.Get_ContattiPunti(Nothing, Classi.Anagrafica.Get(RagioneSociale, PartitaIVA, "Cliente", "", 0).ID).First.Punti
+            Dim IDContatto As Integer = Classi.Anagrafica.Get(RagioneSociale, PartitaIVA, "Cliente", "", 0).ID
+            If Classi.Anagrafica.Exists(IDContatto) Then toReturn = Me.Get_ContattiPunti(Nothing, IDContatto).First.Punti
 
             If SmartInspect.LogEnabled Then SmartInspect.Logger.LogInt("toReturn", toReturn)
         Catch ex As Exception
