@@ -318,7 +318,7 @@ Public Class Impostazioni
                 ' "Contanti".
                 defaults = "Contanti".Trim.ToLower
 
-            Case "LastTypeDocument  "
+            Case "LastTypeDocument".Trim.ToLower
 
                 defaults = Enums.DocumentoFlusso.Vendita
 
@@ -1118,6 +1118,9 @@ Public Class Impostazioni
 
             End Try
 
+            If DORSAZAKey IsNot Nothing Then DORSAZAKey.Close()
+            If DalvotecKey IsNot Nothing Then DalvotecKey.Close()
+            If SoftwareKey IsNot Nothing Then SoftwareKey.Close()
 
         End Sub
         ''' <summary>
@@ -1131,9 +1134,11 @@ Public Class Impostazioni
 
                 Dim forceLog_bln? As Boolean = False
 
-                Dim DORSAZAKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\\Dalvotec\\DORSAZA", False)
+                Using DORSAZAKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\\Dalvotec\\DORSAZA", False)
 
-                Boolean.TryParse(DORSAZAKey.GetValue("forceLog"), forceLog_bln)
+                    Boolean.TryParse(DORSAZAKey.GetValue("forceLog"), forceLog_bln)
+
+                End Using
 
                 If forceLog_bln Is Nothing Then
 
