@@ -95,9 +95,9 @@ Public Class Istanza
 
                 If _macAddress Is Nothing Then Return macAddress
 
-                ' The cache stores the value read from the card. Later calls return that
-                ' value.
-                CacheLocal.DF_cache.set(Enums.cacheIDs.Get_IstanzaLocale.ToString, _macAddress)
+                ' The cache stores the identity as registered, padding included. Later calls
+                ' return that value.
+                CacheLocal.DF_cache.set(Enums.cacheIDs.Get_IstanzaLocale.ToString, macAddress)
 
             Else
 
@@ -174,7 +174,7 @@ Public Class Istanza
                     ' When no row matches, _makeItem stays the empty Istanza created above and
                     ' is cached under this name as well.
                     If _id IsNot Nothing Then
-                        _makeItem = [Get](Convert.ToInt16(_id))
+                        _makeItem = [Get](Convert.ToInt32(_id))
                     End If
 
                     If _makeItem Is Nothing Then Exit Function
