@@ -52,7 +52,7 @@ Partial Public Class Magazzino
             End If
 
             If top > 0 Then
-                sqlString = sqlString.Replace("*", " TOP " + top.ToString + " *")
+                sqlString = "SELECT TOP " + top.ToString + " *" + sqlString.Substring("SELECT *".Length)
             End If
 
             Return Get_Articoli_sql(sqlString, COM_Results)
@@ -203,8 +203,6 @@ Partial Public Class Magazzino
 
         ' #01
         SmartInspect.LogObjects.Articolo(article, "")
-
-        If SmartInspect.LogEnabled Then SmartInspect.Logger.LeaveMethod(DORSAZAApplication.DALVOTEC.ToString + "." + Me.GetType.Name + "." + (New System.Diagnostics.StackTrace).GetFrame(0).GetMethod.Name)
 
         Return article
     End Function
