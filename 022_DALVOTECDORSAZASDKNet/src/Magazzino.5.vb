@@ -118,8 +118,10 @@ Partial Public Class Magazzino
                 L_Results = Delete(lArticoli(0))
             End If
         Catch ex As Exception
+            Throw surroundEX(ex, Me.GetType.Name & "." & New System.Diagnostics.StackTrace().GetFrame(0).GetMethod.Name)
+        Finally
+            If SmartInspect.LogEnabled Then SmartInspect.Logger.LeaveMethod(Enums.DORSAZAApplication.DALVOTEC.ToString & "." & Me.GetType.Name & "." & New System.Diagnostics.StackTrace().GetFrame(0).GetMethod.Name)
         End Try
-        If SmartInspect.LogEnabled Then SmartInspect.Logger.LeaveMethod(Enums.DORSAZAApplication.DALVOTEC.ToString & "." & Me.GetType.Name & "." & New System.Diagnostics.StackTrace().GetFrame(0).GetMethod.Name)
         'SEQUENZE DI CONTROLLO FINALE FUNZIONE
         Return L_Results
     End Function
