@@ -34,8 +34,8 @@ Partial Public Class Magazzino
                 ' MySQL goes through the wrapper's client, the photo and the code bound in order.
                 MyBase.Database.Wrapper.Execute(SQL, MyBase.Database.BinaryParameter("@Picture", fileContentAsByteArray), MyBase.Database.Wrapper.Parameter("@Codice", Codice))
             Else
-            Dim cn As OleDbConnection = New OleDbConnection(MyBase.Database.Wrapper.ConnectionString)
-            Dim cmd As OleDbCommand = New OleDbCommand(SQL, cn)
+            Using cn As OleDbConnection = New OleDbConnection(MyBase.Database.Wrapper.ConnectionString)
+            Using cmd As OleDbCommand = New OleDbCommand(SQL, cn)
             ' OleDb binds parameters by position, not by name, so the photo must be added before
             ' the code to match the order of the two ? marks.
             Dim param As OleDbParameter = New OleDbParameter("@Picture", OleDbType.LongVarBinary, fileContentAsByteArray.Length, ParameterDirection.Input, False, 0, 0, Nothing, DataRowVersion.Current, fileContentAsByteArray)
@@ -46,6 +46,8 @@ Partial Public Class Magazzino
             cn.Open()
             cmd.ExecuteNonQuery()
             cn.Close()
+            End Using
+            End Using
             End If
             ' True means the statement ran, not that a row was found, because the affected-row
             ' count is not checked.
@@ -131,7 +133,7 @@ Partial Public Class Magazzino
             ' Only positive values limit the rows. Zero and negative values return every code.
             If (top > 0) Then
                 ' The limit is raised by one before the query is built. For example, top 5 sends
-                ' TOP 6 and can return up to 6 codes.
+                ' TOP 6 and returns at most 5 codes.
                 top += 1
                 SQL = "SELECT DISTINCT TOP " & top & " [Codice] FROM [Magazzino] order by Codice"
             Else
@@ -143,7 +145,7 @@ Partial Public Class Magazzino
                 ' the limit.
                 If Formatter.Contains.Text(codice) AndAlso codice <> vbTab Then
                     recordValido = recordValido + 1
-                    If (top > 0 AndAlso recordValido > top) Then Exit For
+                    If (top > 0 AndAlso recordValido >= top) Then Exit For
                     Get_Codici.Add(codice)
                     COM_Results.Add(codice)
                 End If
@@ -182,7 +184,7 @@ Partial Public Class Magazzino
                 If Formatter.Contains.Data(row("DescrizionesuEtichetta")) Then oggetto.Descrizione = Convert.ToString(row("DescrizionesuEtichetta"))
                 If Formatter.Contains.Text(oggetto.Codice) AndAlso oggetto.Codice <> vbTab Then
                     recordValido = recordValido + 1
-                    If (top > 0 AndAlso recordValido > top) Then Exit For
+                    If (top > 0 AndAlso recordValido >= top) Then Exit For
                     Get_CodiciDescrizioni.Add(oggetto)
                     COM_Results.Add(oggetto)
                 End If
@@ -219,9 +221,9 @@ Partial Public Class Magazzino
         If SmartInspect.LogEnabled Then SmartInspect.Logger().EnterMethod(DORSAZAApplication.FashionDMS.ToString & "." & Me.GetType.Name & "." & New StackTrace().GetFrame(0).GetMethod().Name)
         Dim SQL As String = String.Empty
         Try
-            ' Totale_2 is half the quantity times the gap between the list price and the last list
-            ' price. For example, 10 pieces at 12 with a last price of 8 give 10 * 4 / 2 = 20.
-            Dim row As DataRow = Database.Wrapper.Get_DataRow("SELECT Sum([Quantità]*[ListinosenzaIVA]) AS Totale_1, Sum([Quantità]*([ListinosenzaIVA]-[UltimoListinosenzaIVA])/2) AS Totale_2, Sum([Quantità]*[PubblicosenzaIVA]) AS Totale_3 FROM Magazzino")
+            ' Totale_2 is half the quantity times the sum of the list price and the last list
+            ' price. For example, 10 pieces at 12 with a last price of 8 give 10 * 20 / 2 = 100.
+            Dim row As DataRow = Database.Wrapper.Get_DataRow("SELECT Sum([Quantità]*[ListinosenzaIVA]) AS Totale_1, Sum([Quantità]*([ListinosenzaIVA]+[UltimoListinosenzaIVA])/2) AS Totale_2, Sum([Quantità]*[PubblicosenzaIVA]) AS Totale_3 FROM Magazzino")
             ' The ByRef totals are only overwritten when a row comes back and the column holds
             ' data. Otherwise the caller's values stay as they were.
             If Not row Is Nothing Then
