@@ -69,6 +69,7 @@ Partial Public Class Magazzino
                 If Campi = Objects.Enums.CercaCampi.Categoria Then Statement += " WHERE CategoriaMerceologica like " & Formatter.Convert.String("%" & WildCard & "%")
             End If
 
+            Dim InizioQuantità As Integer = Statement.Length
             'cerca in base alla quantita
             If CercaQuantità Then
                 ' WildCard is never empty here, so only the AND branches run. The quantity
@@ -90,6 +91,7 @@ Partial Public Class Magazzino
             End If
 
             IDArticoli = Me.Database.Wrapper.Get_RowsID(Statement)
+            Dim FiltroQuantità As String = Statement.Substring(InizioQuantità)
 
             ' The ids from Magazzino and those from fornitori are merged into one list. That
             ' list drives the final IN clause.
@@ -100,7 +102,7 @@ Partial Public Class Magazzino
 
             ' PubblicoIVA is the price with VAT, rounded to two decimals. For example,
             ' PubblicosenzaIVA 10 and IVA 22 give 10 + 10*22/100 = 12.20.
-            Statement = "SELECT magazzino.* , Round(PubblicosenzaIVA+(PubblicosenzaIVA*IVA/100),2) AS PubblicoIVA  FROM Magazzino WHERE idcodice " & Helper.IN(IDs) & " order by codice asc"
+            Statement = "SELECT magazzino.* , Round(PubblicosenzaIVA+(PubblicosenzaIVA*IVA/100),2) AS PubblicoIVA  FROM Magazzino WHERE idcodice " & Helper.IN(IDs) & FiltroQuantità & " order by codice asc"
 
             ' sql is set before the articles are loaded, so the caller receives the statement
             ' even if loading throws.
