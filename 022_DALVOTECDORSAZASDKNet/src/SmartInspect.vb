@@ -134,13 +134,13 @@ Public Class SmartInspect
                 ' se il path contenuto all'interno delle impostazioni non è gestibile allora setto 
                 'il path standard come quello di esecuzione del programma.
                 Dim dirAssembly As String = IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
-                ' CodeBase is a file URI. UriBuilder.Path returns it escaped, so a space in the
-                ' folder comes back as %20, which Registry.write turns back into a space.
+                ' CodeBase is a file URI. UriBuilder.Path returns it escaped, so it is unescaped
+                ' here to turn a %20 back into a space.
                 Dim uri As New UriBuilder(dirAssembly)
                 ' The path gets a trailing "\" and then GetDirectoryName, which normalises the
                 ' separators before "\Log" is appended. For an assembly in C:\App the result is
                 ' C:\App\Log.
-                _LogFolder = IO.Path.GetDirectoryName(uri.Path & "\") & "\Log"
+                _LogFolder = IO.Path.GetDirectoryName(System.Uri.UnescapeDataString(uri.Path) & "\") & "\Log"
 
                 ' aggiorno la directory del file di log.
                 updateFolderLog(_LogFolder)
@@ -499,6 +499,10 @@ Public Class SmartInspect
             Catch ex As Exception
                 ' ok...
             End Try
+
+            If dorsazaKey IsNot Nothing Then dorsazaKey.Close()
+            If dalvotecKey IsNot Nothing Then dalvotecKey.Close()
+            If registryKey IsNot Nothing Then registryKey.Close()
         End Sub
 
         ''' <summary>
@@ -510,8 +514,9 @@ Public Class SmartInspect
             Dim path As String = String.Empty
 
             Try
-                Dim dorsazaKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\\Dalvotec\\DORSAZA", True)
-                path = dorsazaKey.GetValue("dorsazaLog").ToString
+                Using dorsazaKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\\Dalvotec\\DORSAZA", False)
+                    path = dorsazaKey.GetValue("dorsazaLog").ToString
+                End Using
             Catch ex As Exception
                 ' ok...
             End Try
