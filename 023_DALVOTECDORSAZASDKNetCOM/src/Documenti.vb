@@ -333,7 +333,7 @@ Public Class Documenti
     Public Function get_Causali(Optional ByVal WildCard As String = "") As Microsoft.VisualBasic.Collection
         Dim ret As New Microsoft.VisualBasic.Collection
         Try
-            dorsaza_Documenti.Get_Causali(ret, String.Empty)
+            dorsaza_Documenti.Get_Causali(ret, WildCard)
         Catch ex As Exception
             sendException2COM(ex, Me)
         End Try
