@@ -45,13 +45,15 @@ Namespace OleDB
         End Property
         ''' <summary>
         ''' Runs every entity's statements first. The Finally block then commits or rolls back
-        ''' all begun transactions and closes every entity's connection. Errors raised while
-        ''' committing, rolling back or closing are caught and dropped there.
+        ''' all begun transactions and closes every entity's connection. A failed commit makes
+        ''' the remaining transactions roll back and is rethrown after the connections are
+        ''' closed; errors raised while rolling back or closing are caught and dropped there.
         ''' </summary>
         Public Sub execute()
             Dim commits_Maria As New List(Of MySql.Data.MySqlClient.MySqlTransaction)
             Dim commits_Jet As New List(Of System.Data.OleDb.OleDbTransaction)
-            ' Cleared by the first failing statement. That failure is rethrown, so later
+            ' Cleared by the first failing statement, or in Finally by the first failing commit.
+            ' A failing statement is rethrown, so later
             ' entities never begin a transaction and only those already begun are rolled back.
             Dim isCommittable As Boolean = True
             Try
@@ -115,28 +117,43 @@ Namespace OleDB
             Catch ex As Exception
                 Throw ex
             Finally
-                Try
-                    '=========================commit all sql statement or rollback everything==============================
-                    For Each cmt As System.Data.OleDb.OleDbTransaction In commits_Jet
+                Dim commitError As Exception = Nothing
+                '=========================commit all sql statement or rollback everything==============================
+                For Each cmt As System.Data.OleDb.OleDbTransaction In commits_Jet
+                    Try
                         If isCommittable Then
                             cmt.Commit()
                         Else
                             cmt.Rollback()
                         End If
-                    Next
-                    For Each cmt As MySql.Data.MySqlClient.MySqlTransaction In commits_Maria
+                    Catch ex As Exception
+                        If isCommittable Then
+                            commitError = ex
+                            isCommittable = False
+                        End If
+                    End Try
+                Next
+                For Each cmt As MySql.Data.MySqlClient.MySqlTransaction In commits_Maria
+                    Try
                         If isCommittable Then
                             cmt.Commit()
                         Else
                             cmt.Rollback()
                         End If
-                    Next
-                    '========================clean up connection============================
-                    For Each ent As Entity In Entities
-                        closeConnection(ent)
-                    Next
-                Catch ex As Exception
-                End Try
+                    Catch ex As Exception
+                        If isCommittable Then
+                            commitError = ex
+                            isCommittable = False
+                        End If
+                    End Try
+                Next
+                '========================clean up connection============================
+                For Each ent As Entity In Entities
+                    closeConnection(ent)
+                Next
+                If commitError IsNot Nothing Then
+                    Throw commitError
+                End If
             End Try
         End Sub
         ''' <summary>
