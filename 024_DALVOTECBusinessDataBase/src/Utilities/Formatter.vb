@@ -44,7 +44,7 @@ Public Class Formatter
         Public Shared Function IPAdddress(IP As IPAddress) As String
             Dim result As String = String.Empty
             Try
-                If Not IP.Address = 2130706433 Then
+                If Not IP.Equals(IPAddress.Loopback) Then
                     ' The dotted text is split and its parts reversed, so a.b.c.d becomes d.c.b.a.
                     Dim IP_str As String = System.Convert.ToString(IP)
                     Dim ipSplitted As String() = IP_str.Split(".")
@@ -87,7 +87,7 @@ Public Class Formatter
 
             'Calcolo
             If numberValue.Contains(".") AndAlso numberValue.Contains(",") Then
-                If (numberValue.IndexOf(".") > numberValue.IndexOf(".") = True) > 0 Then
+                If numberValue.IndexOf(".") > numberValue.IndexOf(",") Then
                     Return (Convert.Number_Local(numberValue, Formatter.DecimalSeparator.Dot) * multiplier)
                 Else
                     Return (Convert.Number_Local(numberValue, Formatter.DecimalSeparator.Comma) * multiplier)
@@ -193,7 +193,7 @@ Public Class Formatter
         Private Shared Function ConvertIntegerToString(number As Integer) As String
             Return number.ToString
         End Function
-        Private Shared Function ConvertSingleToString(number As Integer) As String
+        Private Shared Function ConvertSingleToString(number As Single) As String
             Return number.ToString
         End Function
         Public Shared Function JoinNumbers(values As List(Of Integer), Optional separator As String = ",") As String
@@ -1092,15 +1092,13 @@ Public Class Formatter
                 ' year stays out of it.
                 CurrentYear = CType(ValueSplitted(2).Substring(0, 4).Trim, Integer)
 
-                ' The parts are rebuilt in day/month/year order, and the text is then parsed into
-                ' a Date with the current culture on assignment.
-                Dim DateEx As String = CurrentDay.ToString & "/" & CurrentMonth.ToString & "/" & CurrentYear.ToString
+                ' The parts are rebuilt in year-month-day order, which is read the same way in
+                ' every culture, and the text is then parsed into a Date on assignment.
+                Dim DateEx As String = CurrentYear.ToString("0000") & "-" & CurrentMonth.ToString("00") & "-" & CurrentDay.ToString("00")
 
-                ' Everything from position 10 on is taken as the time. This relies on a
-                ' zero-padded two-digit day and month with a four-digit year, and input shorter
-                ' than 10 chars throws.
-                If value.Substring(10).Trim.Length > 0 Then
-                    DateEx += value.Substring(10)
+                ' Whatever follows the four-digit year in the third piece is taken as the time.
+                If ValueSplitted(2).Substring(4).Trim.Length > 0 Then
+                    DateEx += ValueSplitted(2).Substring(4)
                 End If
 
                 result = DateEx
@@ -1227,7 +1225,7 @@ Public Class Formatter
 
                     Select Case DecimalSeparator
                         Case DecimalSeparator.Dot
-                            number.Replace(CommaRepresent, "")
+                            number = number.Replace(CommaRepresent, "")
                             If number.Contains(DotRepresent) Then
                                 splitted = number.Split(CType(DotRepresent, Char))
                             Else
@@ -1235,7 +1233,7 @@ Public Class Formatter
                                 Return result
                             End If
                         Case DecimalSeparator.Comma
-                            number.Replace(DotRepresent, "")
+                            number = number.Replace(DotRepresent, "")
                             If number.Contains(CommaRepresent) Then
                                 splitted = number.Split(CType(CommaRepresent, Char))
                             Else
@@ -1248,9 +1246,8 @@ Public Class Formatter
                     End Select
                     ' The whole part is added to the fraction scaled by its digit count. "3.25"
                     ' gives 3 + 25/100 = 3.25 and "3.05" gives 3 + 5/100 = 3.05, so leading zeros
-                    ' in the fraction matter. Each part goes through ToInt16, so a part above
-                    ' 32767 throws OverflowException.
-                    result = System.Convert.ToInt16(splitted(0)) + System.Convert.ToInt16(splitted(1)) / Math.Pow(10, splitted(1).Length)
+                    ' in the fraction matter. Each part goes through ToDecimal.
+                    result = System.Convert.ToDecimal(splitted(0)) + System.Convert.ToDecimal(splitted(1)) / CDec(Math.Pow(10, splitted(1).Length))
                 Else
                     result = System.Convert.ToDecimal(number)
                 End If
