@@ -110,7 +110,7 @@ Namespace XML
                 Dim lDataTable As New DataTable
                 Try
                     Dim dtTables As DataTable = DataTable(TableName)
-                    If Formatter.Contains.AnyText(where) Then
+                    If dtTables IsNot Nothing AndAlso Formatter.Contains.AnyText(where) AndAlso where.Contains("=") Then
                         If Formatter.Contains.AnyText(where.Split("="c)(0)) Then
                             If Formatter.Contains.AnyText(where.Split("="c)(1)) Then
                                 Dim ldTable As New DataTable
