@@ -25,7 +25,9 @@ Namespace Banche
 
 
         Public Shared Sub unLoad()
-            Banche = Nothing
+            SyncLock BancheLock
+                Banche = Nothing
+            End SyncLock
         End Sub
 
         ''' <summary>
@@ -190,13 +192,17 @@ Namespace Banche
                 Dim trovati As Types.Banca
 
                 'Format data to storage in memory
-                Format()
+                Dim Elenco As List(Of Types.Banca)
+                SyncLock BancheLock
+                    Format()
+                    Elenco = Banche
+                End SyncLock
 
                 Dim Contatore As Integer = 0
                 Dim lt As List(Of Types.Banca) = New List(Of Types.Banca)
 
 
-                For Each trovati In Banche
+                For Each trovati In Elenco
 
                     Dim selezionato As Boolean
 
