@@ -16,10 +16,11 @@ Public Class CodiceFiscale
     ''' </summary>
     Public Sub VisualizzaLayout(Optional ByVal ShowCompany As Boolean = True, Optional ByVal AlternateCompany As String = "azienda.example", Optional ByVal TransparencyMax As Integer = 100, Optional ByVal ShowInTaskBar As Boolean = True)
         Try
+            If MyCodFisc_form IsNot Nothing Then MyCodFisc_form.Dispose()
             MyCodFisc_form = Nothing
             MyCodFisc_form = New Form.CodFisc_form
             MyCodFisc_form.[Class] = Me
-            MyCodFisc_form.Opacity = TransparencyMax
+            MyCodFisc_form.Opacity = TransparencyMax / 100
             MyCodFisc_form.Label_Dalvotec.Text = AlternateCompany
             MyCodFisc_form.Label_Dalvotec.Visible = ShowCompany
             MyCodFisc_form.ShowTaskBar(ShowInTaskBar)
@@ -37,6 +38,7 @@ Public Class CodiceFiscale
     Public Sub ChiudiLayout()
         Try
             MyCodFisc_form.Hide()
+            MyCodFisc_form.Dispose()
             MyCodFisc_form = Nothing
             RaiseEvent ChiusuraLayout()
         Catch ex As Exception
@@ -561,10 +563,10 @@ Public Class CodiceFiscale
             Dim CodCtrlinStringa As String = String.Empty
             Dim CodCtrlCalcolato As String = String.Empty
             CodCtrlinStringa = String.Empty
-            If Len(CodiceFiscale) = 16 Then CodCtrlinStringa = Right(CodiceFiscale, 1)
+            If Len(CodiceFiscale) = 16 Then CodCtrlinStringa = UCase(Right(CodiceFiscale, 1))
             CodCtrlCalcolato = getCarattereControllo(CF:=CodiceFiscale)
 
-            If CodCtrlinStringa = CodCtrlCalcolato Then
+            If CodCtrlinStringa <> String.Empty AndAlso CodCtrlinStringa = CodCtrlCalcolato Then
                 Return (True)
             Else
                 Return (False)
