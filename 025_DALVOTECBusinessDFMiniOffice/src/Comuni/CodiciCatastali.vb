@@ -19,7 +19,9 @@ Public Class CodiciCatastali
 	''' Drops the cache. The next search or preLoad reloads and decrypts it.
 	''' </summary>
 	Public Shared Sub unLoad()
-		_Items = Nothing
+		SyncLock _ItemsLock
+			_Items = Nothing
+		End SyncLock
 	End Sub
 
 	''' <summary>
@@ -138,10 +140,14 @@ Public Class CodiciCatastali
 	''' </summary>
 	Private Shared Function searchLocale(ByVal SearchParameters As Utilities.Search.Engine, ByVal ListALL As Boolean) As System.Collections.Generic.List(Of Utilities.Types.ComuneCodiceCatastale)
 		Try
-			Format()
+			Dim Cache As System.Collections.Generic.List(Of Utilities.Types.ComuneCodiceCatastale)
+			SyncLock _ItemsLock
+				Format()
+				Cache = _Items
+			End SyncLock
 			Dim Python As Integer = 0
       Dim Items As New System.Collections.Generic.List(Of Utilities.Types.ComuneCodiceCatastale)
-			For Each Log As Utilities.Types.ComuneCodiceCatastale In _Items
+			For Each Log As Utilities.Types.ComuneCodiceCatastale In Cache
         Dim InSearch As Boolean = False
         ' Every filled criterion must match. In this mode a record whose field is Nothing skips
         ' that criterion and still passes. In the other mode the same record fails.
