@@ -33,14 +33,24 @@ Public Class CodiciFiscali
 			If CodiciComuniFiscali Is Nothing OrElse CodiciComuniFiscali.Count = 0 Then
 				'Lock
 				SyncLock FormatLock
-					'Carica Dati
-					CodiciComuniFiscali = UnDoIt(DoIt)
+					If CodiciComuniFiscali Is Nothing OrElse CodiciComuniFiscali.Count = 0 Then
+						'Carica Dati
+						CodiciComuniFiscali = UnDoIt(DoIt)
+					End If
 				End SyncLock
 			End If
 		Catch ex As Exception
 			Throw ex
 		End Try
 	End Sub
+	Private Shared Function LoadedList() As System.Collections.Generic.List(Of ComuneCodiceFiscale)
+		Dim items As System.Collections.Generic.List(Of ComuneCodiceFiscale) = CodiciComuniFiscali
+		Do While items Is Nothing
+			Format()
+			items = CodiciComuniFiscali
+		Loop
+		Return items
+	End Function
 	Private Shared Function DoIt() As System.Collections.Generic.List(Of ComuneCodiceFiscale)
 		Try
 			Return loadIt(Utilities.Types.Kind.ComuniCodiciFiscali)
@@ -140,11 +150,11 @@ Public Class CodiciFiscali
 	Private Shared Function searchLocale(ByVal SearchParameters As Utilities.Search.Engine, ByVal ListALL As Boolean) As System.Collections.Generic.List(Of ComuneCodiceFiscale)
 		Try
 			'FORMATTA DATI
-			Format()
+			Dim Items As System.Collections.Generic.List(Of ComuneCodiceFiscale) = LoadedList()
 			Dim Count As Integer = 0
 			Dim FoundItems As New System.Collections.Generic.List(Of ComuneCodiceFiscale)
 			Dim IsOK As Boolean
-			For Each item As ComuneCodiceFiscale In CodiciComuniFiscali
+			For Each item As ComuneCodiceFiscale In Items
 				'Reset della variabile
 				IsOK = False
 				'Controllo dei Parametri
