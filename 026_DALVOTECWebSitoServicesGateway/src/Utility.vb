@@ -66,7 +66,9 @@ Public Class Gateway
         Try
             ' The root must end with "/". For example, "svc/" + "Software.asmx" gives
             ' "svc/Software.asmx".
-            softwareGateway.Url = Utility.Value("webServiceRoot") + "Software.asmx"
+            Dim root As String = Utility.Value("webServiceRoot")
+            If String.IsNullOrEmpty(root) Then Throw New System.Configuration.ConfigurationErrorsException("webServiceRoot")
+            softwareGateway.Url = root + "Software.asmx"
         Catch ex As Exception
             Try
                 ' The fixed address is used only when the first assignment throws.
