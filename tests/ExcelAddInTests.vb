@@ -162,6 +162,7 @@ Public Class ExcelAddInTests
         Click("Button_Import_Magazzino_PrepareWS")
         TypeRow(2, tag & "-1", 5, 1, "Maglia", "", "Dalvo", "Uomo", "Maglieria", ean12, "Negozio", supplier, 22, 10, 20, "PZ", "S", "nota")
         TypeRow(3, tag & "-2", 3, 0, "Sciarpa", "", "Dalvo", "Donna", "Accessori", "", "Negozio", tag & " Nuovo", 22, 8, 15, "PZ", "S", "")
+        TypeRow(4, tag & "-3", 1, 0, "Guanti", "", "", "", "", "80012345")
 
         ImportSettings(True, True)
         Click("Button_Import_Magazzino_DoIt")
@@ -176,7 +177,9 @@ Public Class ExcelAddInTests
         Assert.Matches("^\d{13}$", sciarpa.EAN13)
         Assert.Equal(tag & " Nuovo", sciarpa.Fornitore.RagioneSociale)
         Assert.True(New Anagrafica().Exists(tag & " Nuovo", Objects.Enums.Contatti.Fornitore))
-        Assert.All({2, 3}, Sub(r) Assert.Equal(RGB(0, 255, 0), CInt(Sheet.Rows(r).EntireRow.Font.Color)))
+        ' A code shorter than 12 digits gets a new one too.
+        Assert.Matches("^\d{13}$", magazzino.Get(tag & "-3", "", "", "").EAN13)
+        Assert.All({2, 3, 4}, Sub(r) Assert.Equal(RGB(0, 255, 0), CInt(Sheet.Rows(r).EntireRow.Font.Color)))
         Assert.Equal("Importazione articoli ultimata", messages.Last())
     End Sub
 

@@ -107,6 +107,10 @@ Public Class WeltaVikTests
             Assert.Contains("WV-001", combo.Items.Cast(Of String)())
             combo.SelectedItem = "WV-002"
             Assert.Equal("Dado M4", Campo(Of TextBox)(form, "TextBox_Descrizione").Text)
+            ' Opening the list again keeps it loaded; the next pick still searches.
+            CallHidden(form, "PictureBox_ComboBox_Click", Nothing, EventArgs.Empty)
+            combo.SelectedItem = "WV-001"
+            Assert.Equal("Vite M4", Campo(Of TextBox)(form, "TextBox_Descrizione").Text)
         End Using
     End Sub
 
