@@ -42,6 +42,30 @@ Public Class LabelsReportsTests
         Assert.Equal({"1A", "2B", "3A"}, Coda(et))
     End Sub
 
+    ''' <summary>Without a current user, adding blanks or moving a label emptied the queue and put nothing back.</summary>
+    <Fact>
+    Public Sub Queue_NoCurrentUser_KeepsTheQueue()
+        Dim et As New Etichette(cs), sic As New Sicurezza(cs)
+        Dim messaggi As New List(Of String)
+        AddHandler et.Message, Sub(m) messaggi.Add(m)
+        et.Delete_ALL()
+        et.Set(New Strutture.Etichetta With {.Codice = "A" & k})
+        et.Set(New Strutture.Etichetta With {.Codice = "B" & k})
+
+        Dim io = sic.Get_UtenteCorrente()
+        et.Database.Wrapper.Execute("INSERT INTO Sicurezza (Utente, Password, Abilitato) VALUES ('U" & k & "', '', 1)")
+        Assert.True(sic.validate_Utente("U" & k, ""))
+        et.Database.Wrapper.Execute("DELETE FROM Sicurezza WHERE Utente = 'U" & k & "'")
+        Try
+            et.set_CodaEtichettaVuota(1)
+            Assert.Equal(0, et.Set_PosizioneEtichetta(2, Enums.PosizioneEtichetta.Indietro))
+            Assert.Equal({"1A", "2B"}, Coda(et))
+            Assert.Equal({"Nessun utente definito", "Nessun utente definito"}, messaggi)
+        Finally
+            Assert.True(sic.validate_Utente(io.User, io.Password))
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Printers_DymoAndBrotherRecordTheQueuedLabels()
         Environment.SetEnvironmentVariable("DORSAZA_PRINTER_OUT", dir)
