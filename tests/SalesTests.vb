@@ -71,6 +71,8 @@ Public Class SalesTests
         Dim punti As New Strutture.Fidelity.Punto With {.Contatto = ana.Get("C" & k, "", "Cliente", "", 0), .Punti = 300, .Data = Now, .Provenienza = "Acquisto"}
         Assert.True(f.Set_Punti(punti, False))
         Assert.Equal(300, f.Get_ContattoPunti("C" & k))
+        ' A name that is no customer has no points, not the balance of the first customer.
+        Assert.Equal(0, f.Get_ContattoPunti("Ignoto " & k))
     End Sub
 
     ''' <summary>With two matching formulas the first one counts (it gave 0); ranges above 32767 are read back.</summary>
