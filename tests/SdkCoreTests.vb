@@ -154,6 +154,15 @@ Public Class SdkCoreTests
         Assert.True(ean.GetImage(code).Width > 95)
     End Sub
 
+    ''' <summary>A random part of fewer than nine digits (about one draw in ten) lost the year.</summary>
+    <Fact>
+    Public Sub Ean13_GenerateWithYear_StartsWithTheYear()
+        Dim ean As New Barcode.EAN13
+        For i As Integer = 1 To 100
+            Assert.StartsWith(Now.Year.ToString, ean.Generate(True, -1))
+        Next
+    End Sub
+
     <Fact>
     Public Sub Errors_StackListsTheNewestFirst()
         Dim errors As New Errors
