@@ -197,6 +197,43 @@ Public Class DFCacheTests
         Assert.False(w.exists_Row("SELECT [id] FROM [dalvotecCache]"))
     End Sub
 
+    <Fact>
+    Public Sub SetAfterNothing_ReplacesTheItem()
+        For Each store As DFCache.Store In {DFCache.Store.Memory, DFCache.Store.Database}
+            Dim cache As New DFCache(1, DFCache.Scale.Hours, DFCache.Targets.Windows)
+            cache.Repository = store
+            cache.ConnectionString = TestDb.ConnectionString()
+            cache.set("Notes" & store, "1", Nothing)
+            cache.set("Notes" & store, "1", "Pagato")
+            Assert.Equal("Pagato", cache.get("Notes" & store, "1"))
+            cache.delete("Notes" & store, "1")
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub DeleteStartsWith_PrefixAsStored()
+        For Each store As DFCache.Store In {DFCache.Store.Memory, DFCache.Store.Database}
+            Dim cache As New DFCache(1, DFCache.Scale.Hours, DFCache.Targets.Windows)
+            cache.Repository = store
+            cache.ConnectionString = TestDb.ConnectionString()
+            cache.set("Clients", "5", "Anna")
+            cache.deleteStartsWith("Clients.")
+            Assert.Null(cache.get("Clients", "5"))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub DatabaseStore_ReadsRowsOnceThePipelinesAreEmptied()
+        Dim cache As New DFCache(1, DFCache.Scale.Hours, DFCache.Targets.Windows)
+        cache.Repository = DFCache.Store.Database
+        cache.ConnectionString = TestDb.ConnectionString()
+        cache.set("Suppliers", "3", "Rossi")
+        ' A memory cache empties the shared pipelines, as a restart does; the table keeps the row.
+        Call New DFCache(1, DFCache.Scale.Hours, DFCache.Targets.Windows).deleteALL()
+        Assert.Equal("Rossi", cache.get("Suppliers", "3"))
+        cache.delete("Suppliers", "3")
+    End Sub
+
 End Class
 
 ''' <summary>008: serialization, mail message XML, password and serial generation, Rijndael.</summary>
