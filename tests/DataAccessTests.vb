@@ -290,6 +290,13 @@ Public Class SecurityTests
     End Sub
 
     <Fact>
+    Public Sub Passwords_KeepTheirCharsetAfterSerials()
+        Dim gen As New Utility.passwordGenerator(Utility.passwordGenerator.charSets.digits)
+        gen.generate_SoftwareSerials(1)
+        Assert.Matches("^[0-9]{12}$", gen.generate(12))
+    End Sub
+
+    <Fact>
     Public Sub Rijndael_RoundTrip()
         Dim engine As New Encryption.Rijndael("test pass phrase")
         Dim secret As String = engine.EncryptToString("Conto 123 è privato")
