@@ -115,6 +115,14 @@ Public Class WebEditionTests
     End Sub
 
     <Fact>
+    Public Sub LogIn_PasswordWithTheSeparatorCharacter()
+        Query("DELETE FROM Sicurezza WHERE Utente = @p0; INSERT INTO Sicurezza (Utente, Password, Abilitato) VALUES (@p0, @p1, 1)", "web_euro", "Costo€5")
+        Dim reply As Reply = Ask("/Default.aspx", "job=login&user=web_euro&password=" & Uri.EscapeDataString("Costo€5"))
+        Assert.Equal(200, reply.Status)
+        Assert.Contains("Welcome web_euro", reply.Text)
+    End Sub
+
+    <Fact>
     Public Sub AppSettingsValue()
         Assert.Equal("DORSAZA web edition (example)", Result("/Default.aspx?job=setting&key=siteName"))
     End Sub
