@@ -401,9 +401,8 @@ Public Class Formatter
                                       ByVal ActualDateFormatWithSlash As Microsoft.VisualBasic.DateFormat) As Date
 
 
-            ' Value must carry the date as its first 10 characters, zero-padded, with "/"
-            ' between the parts. Substring(10) throws on shorter text, and whatever follows is
-            ' taken as the time.
+            ' Value carries the date with "/" between the parts; whatever follows the four-digit
+            ' year is taken as the time.
             Dim arrDateParts() As String = [Value].Split("/")
             Dim dataIntermedia As String
             Dim giorno As Integer = 0
@@ -428,10 +427,10 @@ Public Class Formatter
             dataIntermedia = giorno.ToString & "/" & mese.ToString & "/" & anno.ToString
 
 
-            ' The text after the tenth character is appended with its leading space, so a time
-            ' part survives the rebuild.
-            If [Value].Substring(10).Trim.Length > 0 Then
-                dataIntermedia &= [Value].Substring(10)
+            ' The text after the year is appended with its leading space, so a time part
+            ' survives the rebuild.
+            If arrDateParts.GetValue(2).ToString.Substring(4).Trim.Length > 0 Then
+                dataIntermedia &= arrDateParts.GetValue(2).ToString.Substring(4)
             End If
 
             Dim dayFirst As System.Globalization.CultureInfo = CType(System.Globalization.CultureInfo.CurrentCulture.Clone(), System.Globalization.CultureInfo)
