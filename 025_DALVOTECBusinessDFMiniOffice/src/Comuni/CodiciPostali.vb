@@ -24,7 +24,9 @@ Namespace Comuni
         ''' Drops the decrypted records.
         ''' </summary>
         Public Shared Sub unLoad()
-            Comuni = Nothing
+            SyncLock ComuniLock
+                Comuni = Nothing
+            End SyncLock
         End Sub
 
 #End Region
@@ -46,6 +48,17 @@ Namespace Comuni
                 Throw ex
             End Try
         End Sub
+
+        ''' <summary>
+        ''' The loaded records, taken under the lock so that an unLoad cannot leave a search
+        ''' without them.
+        ''' </summary>
+        Private Shared Function Caricati() As List(Of Utilities.Types.ComuneCodicePostale)
+            SyncLock ComuniLock
+                Format()
+                Return Comuni
+            End SyncLock
+        End Function
 
         Private Shared Function DoIt() As List(Of Utilities.Types.ComuneCodicePostale)
             Try
@@ -217,10 +230,10 @@ Namespace Comuni
         ''' </summary>
         Private Shared Function searchLocale(ByVal SearchParameters As Utilities.Search.Engine, ByVal ListALL As Boolean) As List(Of Utilities.Types.ComuneCodicePostale)
             Try
-                Format()
+                Dim Elenco As List(Of Utilities.Types.ComuneCodicePostale) = Caricati()
                 Dim Contatore As Integer = 0
                 Dim MyList As New List(Of Utilities.Types.ComuneCodicePostale)
-                For Each liTmp As Utilities.Types.ComuneCodicePostale In Comuni
+                For Each liTmp As Utilities.Types.ComuneCodicePostale In Elenco
                     Dim IsBuona As Boolean = False
                     If SearchParameters.ComuniCodiciPostali.CrossSearchCriteria = Utilities.Types.Search.CrossSearchFieldsCriteria.AllFields Then
                         IsBuona = True
@@ -448,12 +461,13 @@ Namespace Comuni
 
         Private Shared Function searchLocaleToponimi(ByVal SearchParameters As Utilities.Search.Engine, ByVal MyList As List(Of Utilities.Types.ComuneCodicePostale), ByVal TopCounter As Integer) As List(Of Utilities.Types.ComuneCodicePostale)
             Try
+                Dim Elenco As List(Of Utilities.Types.ComuneCodicePostale) = Caricati()
                 Dim liRecuperate As New List(Of Utilities.Types.ComuneCodicePostale)
 
                 ' This pass runs only when a Toponimo or CAP criterion is filled. It scans every
                 ' street of every cached comune, not just the main loop's results.
                 If SearchParameters.ComuniCodiciPostali.Toponimo.Length > 0 OrElse SearchParameters.ComuniCodiciPostali.CAP.Length > 0 Then
-                    For Each ComuniTop As Utilities.Types.ComuneCodicePostale In Comuni
+                    For Each ComuniTop As Utilities.Types.ComuneCodicePostale In Elenco
                         If Not ComuniTop.Toponimi Is Nothing AndAlso ComuniTop.Toponimi.Count > 0 Then
                             For iCounter As Integer = 0 To ComuniTop.Toponimi.Count - 1
 
@@ -468,7 +482,7 @@ Namespace Comuni
                                     ' loop's results. A CAP criterion counts as comune-level here,
                                     ' so it also narrows the scope.
                                     If SearchParameters.ComuniCodiciPostali.Comune.Length = 0 AndAlso SearchParameters.ComuniCodiciPostali.Provincia.Length = 0 AndAlso SearchParameters.ComuniCodiciPostali.ProvinciaEstesa.Length = 0 AndAlso SearchParameters.ComuniCodiciPostali.Regione.Length = 0 AndAlso SearchParameters.ComuniCodiciPostali.CAP.Length = 0 Then
-                                        liComuni = Comuni
+                                        liComuni = Elenco
                                     Else
                                         liComuni = MyList
                                     End If
@@ -562,7 +576,7 @@ Namespace Comuni
                                             End If
                                         Next
                                         If newCharge = False Then
-                                            For Each liTmpR As Utilities.Types.ComuneCodicePostale In Comuni
+                                            For Each liTmpR As Utilities.Types.ComuneCodicePostale In Elenco
                                                 If liTmpR.idOriginale = Toponimo.idOriginaleComune Then
                                                     Dim _liTmpR As Utilities.Types.ComuneCodicePostale = liTmpR.SenzaFigli()
                                                     _liTmpR.Toponimi = New List(Of Utilities.Types.Toponimo)
@@ -596,12 +610,13 @@ Namespace Comuni
 
         Private Shared Function searchLocaleLocalita(ByVal SearchParameters As Utilities.Search.Engine, ByVal MyList As List(Of Utilities.Types.ComuneCodicePostale), ByVal TopCounter As Integer) As List(Of Utilities.Types.ComuneCodicePostale)
             Try
+                Dim Elenco As List(Of Utilities.Types.ComuneCodicePostale) = Caricati()
                 Dim liRecuperate As New List(Of Utilities.Types.ComuneCodicePostale)
 
                 ' This pass runs only when a Localita or CAP criterion is filled. It scans every
                 ' locality of every cached comune, and it runs before the Toponimi pass.
                 If SearchParameters.ComuniCodiciPostali.Localita.Length > 0 OrElse SearchParameters.ComuniCodiciPostali.CAP.Length > 0 Then
-                    For Each ComuniTop As Utilities.Types.ComuneCodicePostale In Comuni
+                    For Each ComuniTop As Utilities.Types.ComuneCodicePostale In Elenco
                         If Not ComuniTop.Localita Is Nothing AndAlso ComuniTop.Localita.Count > 0 Then
                             For iCounter As Integer = 0 To ComuniTop.Localita.Count - 1
 
@@ -616,7 +631,7 @@ Namespace Comuni
                                     ' main loop's results, and an empty scope rejects the locality
                                     ' outright.
                                     If SearchParameters.ComuniCodiciPostali.Comune.Length = 0 AndAlso SearchParameters.ComuniCodiciPostali.Provincia.Length = 0 AndAlso SearchParameters.ComuniCodiciPostali.ProvinciaEstesa.Length = 0 AndAlso SearchParameters.ComuniCodiciPostali.Regione.Length = 0 AndAlso SearchParameters.ComuniCodiciPostali.CAP.Length = 0 Then
-                                        liComuni = Comuni
+                                        liComuni = Elenco
                                     Else
                                         liComuni = MyList
                                     End If
@@ -710,7 +725,7 @@ Namespace Comuni
                                             ' this locality. Because this pass runs first, the
                                             ' Toponimi pass later finds the comune in the results
                                             ' and adds streets to its Toponimi.
-                                            For Each liTmpR As Utilities.Types.ComuneCodicePostale In Comuni
+                                            For Each liTmpR As Utilities.Types.ComuneCodicePostale In Elenco
                                                 If liTmpR.idOriginale = Toponimo.idOriginaleComune Then
                                                     Dim _liTmpR As Utilities.Types.ComuneCodicePostale = liTmpR.SenzaFigli()
                                                     _liTmpR.Localita = New List(Of Utilities.Types.Localita)
