@@ -46,7 +46,9 @@ Namespace PrefissiTelefonici
         ''' <remarks>Inserito manualmente</remarks>
         Public Shared Sub unLoad()
             ' Drops the shared list. Searches depend on it being loaded again.
-            PrefissiTelefoniciNazionali = Nothing
+            SyncLock PrefissiLock
+                PrefissiTelefoniciNazionali = Nothing
+            End SyncLock
         End Sub
 
 #End Region
@@ -288,14 +290,18 @@ Namespace PrefissiTelefonici
 
             Try
                 ' Carico in memoria la classe
-                Format()
+                Dim Elenco As List(Of PrefissoTelefonicoNazionale)
+                SyncLock PrefissiLock
+                    Format()
+                    Elenco = PrefissiTelefoniciNazionali
+                End SyncLock
 
                 ' Counts matches, including those beyond the limit that are not added, until the
                 ' loop stops.
                 Dim Counters As Int32 = 0
                 Dim Output As New List(Of PrefissoTelefonicoNazionale)
 
-                For Each DistrettoProvincia As PrefissoTelefonicoNazionale In PrefissiTelefoniciNazionali
+                For Each DistrettoProvincia As PrefissoTelefonicoNazionale In Elenco
 
                     Dim matched As Boolean = False
 
