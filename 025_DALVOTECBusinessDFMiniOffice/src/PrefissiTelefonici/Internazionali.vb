@@ -24,7 +24,9 @@ Namespace PrefissiTelefonici
 		Public Shared Sub unLoad()
 			' The next search or preLoad reloads the table, because Format also treats Nothing as
 			' not loaded.
-			PrefissiTelefoniciInternazionali = Nothing
+			SyncLock loadLock
+				PrefissiTelefoniciInternazionali = Nothing
+			End SyncLock
 		End Sub
 
 #Region " Search "
@@ -108,13 +110,17 @@ Namespace PrefissiTelefonici
 		Private Shared Function searchLocale(ByVal SearchParameters As Utilities.Search.Engine, ByVal ListALL As Boolean) As List(Of Utilities.Types.PrefissoTelefonicoInternazionale)
 			Try
 				' Loads the table on first use, or again after unLoad has set it to Nothing.
-				Format()
+				Dim Elenco As List(Of Utilities.Types.PrefissoTelefonicoInternazionale)
+				SyncLock loadLock
+					Format()
+					Elenco = PrefissiTelefoniciInternazionali
+				End SyncLock
 
 				Dim Items As List(Of Utilities.Types.PrefissoTelefonicoInternazionale)
 
 				Dim index As Integer = 0
 				Items = New List(Of Utilities.Types.PrefissoTelefonicoInternazionale)
-				For Each o As Utilities.Types.PrefissoTelefonicoInternazionale In PrefissiTelefoniciInternazionali
+				For Each o As Utilities.Types.PrefissoTelefonicoInternazionale In Elenco
 					Dim found As Boolean = False
 
 					' In AllFields mode, a positive id is the only criterion. Otherwise Paese and
