@@ -54,6 +54,33 @@ Public Class FormatterTests
         Assert.Equal(-0.25D, conv.Number("-,25"))
     End Sub
 
+    <Fact>
+    Public Sub Converter_KeepsLoopback_AndTheFractionsOfSingles()
+        Dim conv As New Formatter.Converter(SqlSyntax.MySql)
+        Assert.Equal("127.0.0.1", conv.IPAdddress(System.Net.IPAddress.Loopback))
+        Assert.Equal((1.5F).ToString & ";" & (2.25F).ToString, conv.JoinNumbers(New List(Of Single) From {1.5F, 2.25F}, ";"))
+    End Sub
+
+    <Fact>
+    Public Sub Nothing_FromAConnectionString_WritesItsDialectsLiterals()
+        Dim n As New Formatter.Nothing(TestDb.ConnectionString())
+        Assert.Equal("1", n.Boolean(CObj(True), CObj(False)))
+        Assert.Equal("'12.5'", n.Decimal(CObj(12.5D), CObj(0D)))
+    End Sub
+
+    <Fact>
+    Public Sub DateFromStringToDate_ReadsDayFirst_UnderAMonthFirstCulture()
+        Dim saved As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            Dim conv As New Formatter.Convert(SqlSyntax.MySql)
+            Assert.Equal(New Date(2024, 5, 13), conv.DateFromStringToDate("13/05/2024", Microsoft.VisualBasic.DateFormat.GeneralDate))
+            Assert.Equal(New Date(2024, 3, 5, 14, 30, 0), conv.DateFromStringToDate("5/3/2024 14:30", Microsoft.VisualBasic.DateFormat.GeneralDate))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = saved
+        End Try
+    End Sub
+
 End Class
 
 ''' <summary>024 Wrapper and MegaTransaction on the MariaDB of the run script.</summary>
