@@ -28,6 +28,13 @@ Public Class MiniOfficeTests
     End Sub
 
     <Fact>
+    Public Sub CodiceFiscale_Check_TakesALowercaseCode_RefusesALongerOne()
+        Dim Verifica As New CodiceFiscale.CodiceFiscale
+        Assert.True(Verifica.check("rssmra80a01h501u"))
+        Assert.False(Verifica.check("RSSMRA80A01H501UX"))
+    End Sub
+
+    <Fact>
     Public Sub PartitaIVA_CheckDigit()
         Dim PI As New PartitaIVA.PartitaIVA
         Assert.True(PI.VerificaPartitaIVA("00743110157"))
