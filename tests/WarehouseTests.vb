@@ -153,6 +153,19 @@ Public Class WarehouseTests
         Assert.Equal(mag.Get_ArticoloVuoto().ID, mag.Get(vbTab, "", "", "").ID)
     End Sub
 
+    ''' <summary>The average valuation took the gap of the two list prices, not their sum.</summary>
+    <Fact>
+    Public Sub Valuation_AveragesTheTwoListPrices()
+        Dim mag As New Magazzino(cs)
+        Dim noIva, prima, dopo, pubblico As Double
+        mag.ValorizzaMagazzino(noIva, prima, pubblico)
+        Dim v = Articolo("V" & k, 10) : v.ListinoNoIVA = 12D
+        Assert.True(mag.Set(v))
+        Sql("UPDATE Magazzino SET UltimoListinosenzaIVA = 8 WHERE Codice = 'V" & k & "'")
+        mag.ValorizzaMagazzino(noIva, dopo, pubblico)
+        Assert.Equal(100.0, dopo - prima, 6) ' 10 pieces at (12 + 8) / 2
+    End Sub
+
     ''' <summary>Exists_EAN13 counted every scale code as taken, so the scan got a random EAN-13.</summary>
     <Fact>
     Public Sub Scale_BarcodeRewritesTheTechnicalItem()
