@@ -166,6 +166,16 @@ Public Class WarehouseTests
         Assert.Equal(100.0, dopo - prima, 6) ' 10 pieces at (12 + 8) / 2
     End Sub
 
+    ''' <summary>Items found by their supplier skipped the quantity filter; a limit put TOP into a pattern holding an asterisk.</summary>
+    <Fact>
+    Public Sub Search_KeepsItsFilters()
+        Dim mag As New Magazzino(cs)
+        Dim a = Articolo("FQ" & k, 2) : a.Fornitore.RagioneSociale = "Forn" & k
+        Assert.True(mag.Set(a) AndAlso mag.Set(Articolo("X*" & k, 1)))
+        Assert.Empty(mag.search("", Nothing, "Forn" & k, False, Enums.CercaCampi.Fornitore, True, Enums.CercaQuantita.Maggiore, 5))
+        Assert.Single(mag.Get_Articoli("X*" & k, 5, Nothing))
+    End Sub
+
     ''' <summary>Exists_EAN13 counted every scale code as taken, so the scan got a random EAN-13.</summary>
     <Fact>
     Public Sub Scale_BarcodeRewritesTheTechnicalItem()
