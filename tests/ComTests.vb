@@ -88,6 +88,18 @@ Public Class ComTests
         Assert.Empty(faults)
     End Sub
 
+    ''' <summary>get_Causali dropped its filter and gave every reason.</summary>
+    <Fact>
+    Public Sub Documenti_CausaliKeepTheFilter()
+        Dim docs = Com(Of C.Documenti)()
+        Dim numero As String = "COMC-" & Guid.NewGuid.ToString("N").Substring(0, 6)
+        Assert.True(docs.set(New S.Documento With {.Numero = numero, .Flusso = E.DocumentoFlusso.Ingresso, .TipoDocumento = "DDT", .DataDocumento = Today, .Causale = "Causale " & numero,
+                                                 .DestinatarioPrincipale = New S.Contatto With {.RagioneSociale = "Fornitore COM"}}, True))
+        Assert.Equal({"Causale " & numero}, docs.get_Causali("Causale " & numero).Cast(Of String)())
+        Assert.Empty(docs.get_Causali("Nessuna " & numero))
+        Assert.Empty(faults)
+    End Sub
+
     <Fact>
     Public Sub Fidelity_PointsKeepTheCentsOfTheAmount()
         Dim fid = Com(Of C.Fidelity)()
