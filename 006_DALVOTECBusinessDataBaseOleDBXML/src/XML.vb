@@ -248,10 +248,8 @@ Public Class XML
             ' Expects "field=value": "Country=BE" keeps rows whose Country text, lowercased,
             ' is "be". Only the parts before the first and second '=' are used, and spaces are
             ' not trimmed.
-            If table IsNot Nothing AndAlso contains.Text(WhereCondition) Then
+            If table IsNot Nothing AndAlso contains.Text(WhereCondition) AndAlso WhereCondition.Contains("=") Then
 
-                ' With no '=', Split gives one element and the (1) index below throws
-                ' IndexOutOfRangeException.
                 If contains.Text(WhereCondition.Split("="c)(0)) Then
 
                     If contains.Text(WhereCondition.Split("="c)(1)) Then
