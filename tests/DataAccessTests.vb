@@ -170,6 +170,20 @@ Public Class XmlTests
         Assert.Equal("4", x.SingleData("articolo", "prezzo", "codice=cd"))
     End Sub
 
+    <Fact>
+    Public Sub Xml006_UnknownTableOrNoEquals_GiveNoRows()
+        Dim x As New DALVOTEC.Business.DataBase.OleDB.XML.XML(New FileInfo(WriteXml("Listino006.XML")))
+        Assert.Equal(0, x.Get_DataTable("cliente", "codice=ab").Rows.Count)
+        Assert.Equal(0, x.Get_DataTable("articolo", "codice").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub Xml024_UnknownTableOrNoEquals_GiveNoRows()
+        Dim x As New DALVOTEC.Business.DataBase.XML.XML(WriteXml("Listino024.XML"))
+        Assert.Equal(0, x.DataTable("cliente", "codice=ab").Rows.Count)
+        Assert.Equal(0, x.DataTable("articolo", "codice").Rows.Count)
+    End Sub
+
 End Class
 
 ''' <summary>002 DFCache in the memory and in the database store, and its log file.</summary>
