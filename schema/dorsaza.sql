@@ -96,7 +96,7 @@ CREATE TABLE IF NOT EXISTS GiorniLavorati (
 );
 
 -- The other tables of the SDK's SQL, with the columns it writes and reads (warehouse, counter,
--- documents, loyalty, job cards, labels). Their issues may refine them.
+-- documents, loyalty, job cards, labels).
 
 CREATE TABLE IF NOT EXISTS Magazzino (
   IDCodice INT NOT NULL AUTO_INCREMENT PRIMARY KEY,

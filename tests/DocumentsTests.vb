@@ -19,7 +19,7 @@ Public Class DocumentsTests
         Return New Magazzino(cs).Set(New Strutture.Articolo With {.Codice = codice, .Descrizione = "Articolo " & codice, .Quantita = quantita, .IVA = 22, .ListinoNoIVA = 5D})
     End Function
 
-    ''' <summary>The invoice of the issue; Get_ArticoliUscita looked its number up among incoming documents.</summary>
+    ''' <summary>An invoice: its lines, split payment, due dates and unloading.</summary>
     <Fact>
     Public Sub Invoice_LinesSplitPaymentDueDatesAndUnload()
         Dim doc As New Documenti(cs), mag As New Magazzino(cs), idt As New Identita(cs)
