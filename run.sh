@@ -67,21 +67,21 @@ case "${1:-test}" in
     build >/dev/null || { echo "build failed"; exit 1; }
     db_start
     case "$name" in
-      stidesigner)   gui mono 001_StiDesigner/src/bin/Debug/StiDesigner.exe "$@" ;;
-      styledesigner) gui mono 028_StyleDesigner/src/bin/Debug/StyleDesigner.exe "$@" ;;
-      sample1)       gui mono 027_WindowsApplicationSample1/src/bin/Debug/WindowsApplication_Sample1.exe ;;
-      compact)       gui mono 017_DALVOTECDORSAZACompactAccessData/src/bin/Debug/DALVOTEC.DORSAZA.CompactAccessDatabase.exe "$@" ;;
+      stidesigner)   gui mono StiDesigner/src/bin/Debug/StiDesigner.exe "$@" ;;
+      styledesigner) gui mono StyleDesigner/src/bin/Debug/StyleDesigner.exe "$@" ;;
+      sample1)       gui mono WindowsApplication_Sample1/src/bin/Debug/WindowsApplication_Sample1.exe ;;
+      compact)       gui mono DALVOTEC.DORSAZA.CompactAccessDatabase/src/bin/Debug/DALVOTEC.DORSAZA.CompactAccessDatabase.exe "$@" ;;
       ecrexample)    mono examples/EcrExample/bin/Debug/EcrExample.exe ;;
       softwareservice) mono stubs/SoftwareService/bin/Debug/SoftwareService.exe "$@" ;;
       notifier)      mono stubs/SoftwareService/bin/Debug/SoftwareService.exe & svc=$!; sleep 2
-                     gui mono 010_DALVOTECDORSAZANotifier/src/bin/Debug/DALVOTEC.DORSAZA.Notifier.exe; kill $svc ;;
+                     gui mono DALVOTEC.DORSAZA.Notifier/src/bin/Debug/DALVOTEC.DORSAZA.Notifier.exe; kill $svc ;;
       website)       mono examples/WebSite/bin/DORSAZA.WebSite.exe "$@" ;;
       dorsazawcf)    mono stubs/DorsazaWcf/bin/Debug/DorsazaWcf.exe "$@" ;;
       weltavik)      mono stubs/DorsazaWcf/bin/Debug/DorsazaWcf.exe & wcf=$!; sleep 3
-                     WCF_url=http://127.0.0.1:8084/DORSAZA.svc gui mono 018_WeltaVik/src/bin/Debug/WeltaVik.exe; kill $wcf ;;
-      eliminazero)   gui mono 009_EliminaArticoliQuantitaZeroMagaz/src/bin/Debug/EliminaArticoliQuantitaZeroMagazzino.exe ;;
-      panel)         gui mono 013_DALVOTECDORSAZAPannelloDiControl/src/bin/Debug/DALVOTEC.DORSAZA.PannelloDiControllo.DORSAZA.exe ;;
-      dbpanel)       gui mono 020_DALVOTECDORSAZAPannelloDiControl/src/bin/Debug/DALVOTEC.DORSAZA.PannelloDiControllo.Database.exe ;;
+                     WCF_url=http://127.0.0.1:8084/DORSAZA.svc gui mono WeltaVik/src/bin/Debug/WeltaVik.exe; kill $wcf ;;
+      eliminazero)   gui mono EliminaArticoliQuantitaZeroMagazzino/src/bin/Debug/EliminaArticoliQuantitaZeroMagazzino.exe ;;
+      panel)         gui mono DALVOTEC.DORSAZA.PannelloDiControllo.DORSAZA/src/bin/Debug/DALVOTEC.DORSAZA.PannelloDiControllo.DORSAZA.exe ;;
+      dbpanel)       gui mono DALVOTEC.DORSAZA.PannelloDiControllo.Database/src/bin/Debug/DALVOTEC.DORSAZA.PannelloDiControllo.Database.exe ;;
       excel)         gui mono examples/ExcelExample/bin/Debug/ExcelExample.exe "$@" ;;
       comexample)    mono examples/ComExample/bin/Debug/ComExample.exe ;;
       *) echo "unknown program: $name"; exit 2 ;;
