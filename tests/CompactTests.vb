@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Reflection
 Imports Xunit
 
-''' <summary>017 CompactAccessData: compacts an Access file keeping a dated backup (JRO stand-in).</summary>
+''' <summary>017 CompactAccessDatabase: compacts an Access file keeping a dated backup (JRO stand-in).</summary>
 Public Class CompactTests
 
     Private Shared ReadOnly Program As Type = Assembly.Load("DALVOTEC.DORSAZA.CompactAccessDatabase").GetType("DALVOTEC.DORSAZA.CompactAccessDatabase.main")
