@@ -15,7 +15,7 @@ Public Class DocumentsTests
         Return d
     End Function
 
-    Private Function Articolo(ByVal codice As String, ByVal quantita As Integer) As Boolean
+    Private Function NuovoArticolo(ByVal codice As String, ByVal quantita As Integer) As Boolean
         Return New Magazzino(cs).Set(New Strutture.Articolo With {.Codice = codice, .Descrizione = "Articolo " & codice, .Quantita = quantita, .IVA = 22, .ListinoNoIVA = 5D})
     End Function
 
@@ -23,8 +23,8 @@ Public Class DocumentsTests
     <Fact>
     Public Sub Invoice_LinesSplitPaymentDueDatesAndUnload()
         Dim doc As New Documenti(cs), mag As New Magazzino(cs), idt As New Identita(cs)
-        Assert.True(Articolo("A" & k, 10))
-        Assert.True(Articolo("S" & k, 2))
+        Assert.True(NuovoArticolo("A" & k, 10))
+        Assert.True(NuovoArticolo("S" & k, 2))
         Assert.True(idt.Set(New Strutture.Identita With {.CodiceMagazzino = "S" & k, .CodiceSeriale = "SN" & k, .Stato = "Disponibile"}))
 
         Dim numero As String = doc.Get_NuovoDocumento(Enums.TipiDocumento.NDC)
@@ -117,7 +117,7 @@ Public Class DocumentsTests
     <Fact>
     Public Sub IncomingDocument_LinesHistoryPaymentAndDeleteAll()
         Dim doc As New Documenti(cs), mag As New Magazzino(cs) With {.Cache = False}
-        Assert.True(Articolo("I" & k, 0))
+        Assert.True(NuovoArticolo("I" & k, 0))
         Dim numero As String = "F" & k
         Assert.True(doc.Set(Nuovo(numero, Enums.DocumentoFlusso.Ingresso, "Fattura", "Fornitore " & k)))
         Dim id As Integer = doc.Get(numero, Enums.DocumentoFlusso.Ingresso, "Fornitore " & k).ID
