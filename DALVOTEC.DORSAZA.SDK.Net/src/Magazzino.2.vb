@@ -45,7 +45,6 @@ Partial Public Class Magazzino
 
             Dim sqlString As String = "SELECT * FROM [magazzino] order by codice"
 
-            ' #01
             If Formatter.Contains.Text(wildCards) Then
                 Dim strfilter As String = Formatter.Convert.String(wildCards.Replace("%", String.Empty) + "%")
                 sqlString = "SELECT * FROM [magazzino] WHERE Codice LIKE " + strfilter + " or ean13 LIKE " + strfilter + " or codiceoriginale LIKE " + strfilter + " order by codice"
@@ -88,7 +87,6 @@ Partial Public Class Magazzino
 
         Try
 
-            ' #01
             If IDs.Count > 0 Then
 
                 Dim prodotti_IDs As String = Formatter.Converter.JoinNumbers(IDs, ",")
@@ -118,7 +116,6 @@ Partial Public Class Magazzino
 
                 Dim article As Articolo = [Get](dr)
 
-                ' #01
                 If Not Formatter.Contains.Text(article.Codice) OrElse article.Codice = vbTab OrElse article.Codice = "*" Then
                 Else
 
@@ -159,7 +156,6 @@ Partial Public Class Magazzino
 
         Try
 
-            ' #01
             If id <> 0 Then
 
                 Dim lIgnoreArticoloVuoto As Boolean = True
@@ -201,7 +197,6 @@ Partial Public Class Magazzino
             If SmartInspect.LogEnabled Then SmartInspect.Logger.LeaveMethod(DORSAZAApplication.DALVOTEC.ToString + "." + Me.GetType.Name + "." + (New System.Diagnostics.StackTrace).GetFrame(0).GetMethod.Name)
         End Try
 
-        ' #01
         SmartInspect.LogObjects.Articolo(article, "")
 
         Return article
