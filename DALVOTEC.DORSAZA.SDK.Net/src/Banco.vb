@@ -401,8 +401,8 @@ Public Class Banco
         Dim toreturn As New List(Of Objects.Strutture.ArticoloBanco)
         Try
             If DataBancoFine >= DataBancoInizio Then
-                Dim tmh As TimeSpan = DataBancoFine.Subtract(DataBancoInizio)
-                Dim giorni As Integer = tmh.Days
+                Dim intervallo As TimeSpan = DataBancoFine.Subtract(DataBancoInizio)
+                Dim giorni As Integer = intervallo.Days
                 For i = 0 To giorni
                     Dim StepData As DateTime = DataBancoInizio.AddDays(i)
                     toreturn.AddRange(Me.Get_Banco(StepData))
@@ -1063,14 +1063,14 @@ Public Class Banco
                         If Not Classi.Schede.Exists_Codice(articoloInVendita.SchedaRIF) Then
                             RaiseEvent Message("La scheda non è esistente, l'articolo non verrà inserito in nessuna scheda cliente!")
                         Else
-                            Dim ibs As Integer = Classi.Schede.Get(articoloInVendita.SchedaRIF).ID
+                            Dim IDScheda As Integer = Classi.Schede.Get(articoloInVendita.SchedaRIF).ID
                             ' This uses the ID that set recovered after the INSERT. RealeRIF and
                             ' AccontoRIF are converted with CDbl and CDec, which throw on
                             ' non-numeric text, and any such exception comes after the sale and
                             ' its stock movement are written.
-                            Classi.Schede.set_ArticoloScheda(ibs, articoloInVendita.ID, CDbl(articoloInVendita.RealeRIF))
+                            Classi.Schede.set_ArticoloScheda(IDScheda, articoloInVendita.ID, CDbl(articoloInVendita.RealeRIF))
                             Dim acconto As New Objects.Strutture.Acconto
-                            acconto.IDScheda = ibs
+                            acconto.IDScheda = IDScheda
                             ' The deposit is dated with the sale date, not the time it is
                             ' recorded.
                             acconto.Data = articoloInVendita.DataVendita

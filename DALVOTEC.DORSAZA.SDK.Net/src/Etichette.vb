@@ -58,13 +58,13 @@ Public Class Etichette
     ''' least Indice+Quantita elements.
     ''' </summary>
     Private Sub AccodaEtichetteVuote(ByVal Indice As Integer, ByVal Quantita As Integer, ByRef etichetteTrovate() As Strutture.Etichetta)
-        Dim ep As New Strutture.Etichetta
+        Dim etichettaVuota As New Strutture.Etichetta
         ' A tab as Codice is the marker for a blank label, and "0000000000000" is its EAN13.
-        ep.Codice = vbTab
-        ep.EAN13 = "0000000000000"
+        etichettaVuota.Codice = vbTab
+        etichettaVuota.EAN13 = "0000000000000"
 
         For i As Integer = 0 To Quantita - 1
-            etichetteTrovate(Indice + i) = ep
+            etichetteTrovate(Indice + i) = etichettaVuota
         Next
 
     End Sub
@@ -398,8 +398,8 @@ Public Class Etichette
                         "'" & vbTab & "'" & _
                       " order by etichetta, codice"
             End If
-            Dim menu As DataRowCollection = Database.Wrapper.Get_DataRows(sql)
-            For Each item As DataRow In menu
+            Dim righe As DataRowCollection = Database.Wrapper.Get_DataRows(sql)
+            For Each item As DataRow In righe
                 Dim etichetta As Strutture.Etichetta = [Get](item)
                 toReturn.Add(etichetta)
                 COM_Results.Add(etichetta)

@@ -136,12 +136,12 @@ Partial Public Class Magazzino
         Dim L_Results As Boolean = False
         Try
             'OTTENGO CODICE ARTICOLO
-            Dim CBE As String = [Get](ID).Codice
+            Dim CodiceArticolo As String = [Get](ID).Codice
 
             'INSTANZIO OGGETTO IDENTITA
             Dim objIdentita As New DALVOTEC.DORSAZA.SDK.Net.Identita(Database.Wrapper.ConnectionString)
             'Invalido la cache
-            Classi.Identita.Delete(CBE, String.Empty, False)
+            Classi.Identita.Delete(CodiceArticolo, String.Empty, False)
             'inizializzo transazione
             Database.MegaTransactionHolder = New Business.DataBase.OleDB.Structures.MegaTransactionHolder(Database.Wrapper)
             ' The Finally below disposes the connection and clears MegaTransactionHolder, so every
@@ -158,7 +158,7 @@ Partial Public Class Magazzino
                 Dim cmds As New List(Of String)
 
                 '' eseguo la rimozione dell'articolo dalla tabella storia degli articoli
-                cmds.Add("DELETE FROM [Storia degli articoli] WHERE Codice = " & Formatter.Convert.String(CBE))
+                cmds.Add("DELETE FROM [Storia degli articoli] WHERE Codice = " & Formatter.Convert.String(CodiceArticolo))
                 '' eseguo la rimozione dell'articolo dalla tabella magazzino
                 cmds.Add("DELETE FROM [Magazzino] WHERE IDCodice = " & ID)
 
@@ -224,20 +224,20 @@ Partial Public Class Magazzino
         COM_Results = New Collection
         Try
             Dim Q_sql As String = "SELECT IDCodice , DataScadenza FROM Magazzino WHERE (((Magazzino.GiorniPreavvisoScadenza)>0) AND ((DateDiff(" & Formatter.Constants.Day & "," & Formatter.Constants.Date & ",Magazzino.DataScadenza))<=[Magazzino].[GiorniPreavvisoScadenza]))"
-            Dim ArticoliInScdenza As New List(Of String)
+            Dim ArticoliInScadenza As New List(Of String)
             For Each dr As DataRow In Database.Wrapper.Get_DataRows(Sql.PerDialetto(Q_sql, Database.SqlSyntax))
                 If Formatter.Contains.Data(dr.Item("DataScadenza")) AndAlso Formatter.Contains.Date(dr.Item("DataScadenza")) Then
                     ' Only strictly future dates are kept, so an article expiring today or earlier
                     ' is left out.
                     If CDate(dr.Item("DataScadenza")) > Date.Today Then
-                        ArticoliInScdenza.Add(dr.Item("IDCodice").ToString)
+                        ArticoliInScadenza.Add(dr.Item("IDCodice").ToString)
                     End If
                 End If
             Next
             ' The second query runs only with at least one ID, since an empty IN () list is not
             ' valid SQL.
-            If ArticoliInScdenza.Count > 0 Then
-                Q_sql = " SELECT * FROM MAGAZZINO WHERE IDCodice IN (" & String.Join(",", ArticoliInScdenza.ToArray) & ")"
+            If ArticoliInScadenza.Count > 0 Then
+                Q_sql = " SELECT * FROM MAGAZZINO WHERE IDCodice IN (" & String.Join(",", ArticoliInScadenza.ToArray) & ")"
                 Dim lA As List(Of Objects.Strutture.Articolo) = Get_Articoli_sql(Q_sql, Nothing)
                 For Each Articolo As Objects.Strutture.Articolo In lA
                     ' Articles still carrying the default date have no real expiry and are left

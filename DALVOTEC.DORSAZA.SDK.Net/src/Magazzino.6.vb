@@ -74,15 +74,15 @@ Partial Public Class Magazzino
             If Formatter.Contains.Text(ArticoloDaSalvare.CategoriaMerceologica) = False Then ArticoloDaSalvare.CategoriaMerceologica = "Generica"
             If Formatter.Contains.Text(ArticoloDaSalvare.Deposito) = False Then ArticoloDaSalvare.Deposito = "Generico"
 
-            Dim hltro As Decimal
+            Dim UltimoListino As Decimal
             ' Last list price. For an existing article whose stored UltimoListinoNoIVA differs
             ' from the incoming one, the incoming value is kept. Otherwise the stored ListinoNoIVA
             ' moves into it. Example: stored last 10 and list 12; incoming last 11 gives 11,
             ' incoming last 10 gives 12.
             If ArticoloPresente.ID <> 0 AndAlso ArticoloPresente.UltimoListinoNoIVA <> ArticoloDaSalvare.UltimoListinoNoIVA Then
-                hltro = ArticoloDaSalvare.UltimoListinoNoIVA
+                UltimoListino = ArticoloDaSalvare.UltimoListinoNoIVA
             Else
-                hltro = ArticoloPresente.ListinoNoIVA
+                UltimoListino = ArticoloPresente.ListinoNoIVA
             End If
 
             Dim FotoAlterna As String = String.Empty
@@ -95,11 +95,11 @@ Partial Public Class Magazzino
             'riporta quantita da movimentazione documento e prezzo ultima modifica infatti il listino è il prezzo unitario
             Dim Qta As Integer = 0
             ' Nothing here is 0D.
-            Dim HLTR As Decimal = Nothing
+            Dim Listino As Decimal = Nothing
             Dim Qta_UM As String = String.Empty
             If Provenienza_Fattura = False Then
                 Qta = ArticoloDaSalvare.Quantita
-                HLTR = ArticoloDaSalvare.ListinoNoIVA
+                Listino = ArticoloDaSalvare.ListinoNoIVA
                 Qta_UM = ArticoloDaSalvare.UnitaDiMisura
             Else
                 ' From an invoice, the document quantity is added to the article's quantity, e.g.
@@ -107,7 +107,7 @@ Partial Public Class Magazzino
                 ' is what gets written.
                 If [Get](ArticoloDaSalvare.Codice, "", "", "").QuantitaFissa = False Then Qta = ArticoloDaSalvare.Quantita + ArticoloInDocumentoDaSalvare.Quantita
 
-                HLTR = ArticoloInDocumentoDaSalvare.ListinoNoIVA
+                Listino = ArticoloInDocumentoDaSalvare.ListinoNoIVA
 
                 ' This writes "PZ" back into the document row as well as using it here.
                 If Formatter.Contains.Text(ArticoloInDocumentoDaSalvare.UnitaDiMisura1) = False Then ArticoloInDocumentoDaSalvare.UnitaDiMisura1 = "PZ"
@@ -207,10 +207,10 @@ Partial Public Class Magazzino
                 query += Formatter.Convert.Date(ArticoloDaSalvare.DataScadenza) + ","
                 query += CStr(ArticoloDaSalvare.PreavvisoDataScadenza) + ","
                 query += Formatter.Convert.String(ArticoloDaSalvare.UnitaDiMisuraConfezione) + ","
-                query += Formatter.Convert.Number(hltro) + ","
+                query += Formatter.Convert.Number(UltimoListino) + ","
                 query += Formatter.Convert.String(FotoAlterna) + ","
                 query += CStr(Qta) + ","
-                query += Formatter.Convert.Number(HLTR) + ","
+                query += Formatter.Convert.Number(Listino) + ","
                 query += Formatter.Convert.String(Qta_UM) + ","
                 query += Formatter.Convert.String(ArticoloDaSalvare.Barcode2D) + ","
                 query += Formatter.Convert.Boolean(ArticoloDaSalvare.Visibile) + ","
@@ -252,10 +252,10 @@ Partial Public Class Magazzino
                 query += "DataScadenza = " + Formatter.Convert.Date(ArticoloDaSalvare.DataScadenza) + ","
                 query += "GiorniPreavvisoScadenza = " + CStr(ArticoloDaSalvare.PreavvisoDataScadenza) + ","
                 query += "UnitaMisuraConfezione = " + Formatter.Convert.String(ArticoloDaSalvare.UnitaDiMisuraConfezione) + ","
-                query += "UltimoListinosenzaIVA = " + Formatter.Convert.Number(hltro) + ","
+                query += "UltimoListinosenzaIVA = " + Formatter.Convert.Number(UltimoListino) + ","
                 query += "Foto = " + Formatter.Convert.String(FotoAlterna) + ","
                 query += "Quantità = " + CStr(Qta) + ","
-                query += "ListinosenzaIVA = " + Formatter.Convert.Number(HLTR) + ","
+                query += "ListinosenzaIVA = " + Formatter.Convert.Number(Listino) + ","
                 query += "UnitaMisura = " + Formatter.Convert.String(Qta_UM) + ","
                 query += "Barcode2D = " + Formatter.Convert.String(ArticoloDaSalvare.Barcode2D) + ","
                 ' IDUser is the last SET item, so it carries no trailing comma before the WHERE

@@ -249,13 +249,13 @@ Partial Public Class Magazzino
                 firstDigitEAN13 = -1
             End If
 
-            Dim sCodice As Integer? = bl.Get_Prefix()
+            Dim PrefissoBilancia As Integer? = bl.Get_Prefix()
 
             'Controllo compatibilità eventuale firstDigitEAN13 selezionato con Prefisso articoli bilancia (Default:2)
-            If firstDigitEAN13 <> -1 AndAlso sCodice IsNot Nothing Then
+            If firstDigitEAN13 <> -1 AndAlso PrefissoBilancia IsNot Nothing Then
                 ' A digit chosen explicitly that equals the scale prefix is refused outright
                 ' instead of being retried.
-                If sCodice = firstDigitEAN13 Then
+                If PrefissoBilancia = firstDigitEAN13 Then
                     Throw New Exception("Primo digit incompatibile con codice prefisso bilancia elettronica")
                 End If
             End If
@@ -269,7 +269,7 @@ Partial Public Class Magazzino
                 ' Without a scale prefix only uniqueness is checked. With one, a candidate whose
                 ' first character equals the prefix is also discarded. Neither branch limits the
                 ' number of attempts.
-                If sCodice Is Nothing Then
+                If PrefissoBilancia Is Nothing Then
                     'Verifico solo che il barcode non sia già esistente
                     If Not Exists_EAN13(ean13, "") Then
                         Get_Nuovo_EAN13 = ean13
@@ -277,7 +277,7 @@ Partial Public Class Magazzino
                     End If
                 Else
                     'Verifico che non sia corrispondente al barcode prefisso e che non esista
-                    If Not CDbl(ean13.Substring(0, 1)) = CDbl(sCodice) AndAlso Not Exists_EAN13(ean13, "") Then
+                    If Not CDbl(ean13.Substring(0, 1)) = CDbl(PrefissoBilancia) AndAlso Not Exists_EAN13(ean13, "") Then
                         Get_Nuovo_EAN13 = ean13
                         Exit While
                     End If

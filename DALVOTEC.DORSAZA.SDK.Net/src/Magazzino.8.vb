@@ -149,7 +149,7 @@ Partial Public Class Magazzino
         Try
             Dim Statement As String = String.Empty
             Dim CampoCodice As String = String.Empty
-            Dim Condida As String = String.Empty
+            Dim Separatore As String = String.Empty
             Dim CampoDaFiltrare As String = String.Empty
 
             Dim EnableCondida As Boolean = False
@@ -175,21 +175,21 @@ Partial Public Class Magazzino
                 ' FieldToken is a placeholder. Each enabled flag reuses the same condition
                 ' with its own column name.
                 Statement &= Replace(CampoDaFiltrare, "FieldToken", "Codice")
-                ' Condida stays empty until the first condition is written, so the clause
+                ' Separatore stays empty until the first condition is written, so the clause
                 ' never starts with "or".
-                Condida = " or "
+                Separatore = " or "
             End If
             If MatchCodiceOriginale Then
-                Statement &= Condida & Replace(CampoDaFiltrare, "FieldToken", "CodiceOriginale")
-                Condida = " or "
+                Statement &= Separatore & Replace(CampoDaFiltrare, "FieldToken", "CodiceOriginale")
+                Separatore = " or "
             End If
             If MatchEAN13 Then
-                Statement &= Condida & Replace(CampoDaFiltrare, "FieldToken", "EAN13")
-                Condida = " or "
+                Statement &= Separatore & Replace(CampoDaFiltrare, "FieldToken", "EAN13")
+                Separatore = " or "
             End If
             If MatchDescrizione Then
-                Statement &= Condida & Replace(CampoDaFiltrare, "FieldToken", "DescrizionesuEtichetta")
-                Condida = " or "
+                Statement &= Separatore & Replace(CampoDaFiltrare, "FieldToken", "DescrizionesuEtichetta")
+                Separatore = " or "
             End If
 
             Statement &= " order by Codice"

@@ -143,8 +143,8 @@ Partial Public Class Magazzino
 
         Try
 
-            Dim Aticolo As New Objects.Strutture.Articolo
-            Aticolo.Codice = "*"
+            Dim Articolo As New Objects.Strutture.Articolo
+            Articolo.Codice = "*"
             ' The catch-all item has code "*" and is created the first time it is needed.
             If Not Exists("*") Then
                 If SmartInspect.LogEnabled Then SmartInspect.Logger().LogBool("Articolo tecnico esistente", False)
