@@ -266,7 +266,7 @@ Partial Public Class Documenti
                     ' The write comes last, so a cached entry already holds payments, total and
                     ' items.
                     If fattura IsNot Nothing AndAlso Me.Cache = True Then
-                        DF_cache.set(Enums.cacheIDs.Documento_Testata.ToString, id, CObj(fattura))
+                        DF_cache.set(Enums.cacheIDs.Documento_Testata.ToString, id, fattura)
                     End If
                 Else
                     'richiamo + ' + oggetto

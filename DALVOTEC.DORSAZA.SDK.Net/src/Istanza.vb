@@ -129,11 +129,11 @@ Public Class Istanza
             ' memorizzo la nuova category in cache
             If Not CacheLocal.DF_cache.exists(Enums.cacheIDs.Istanza.ToString, id) Then
 
-                DirectCast(Me.Database.Wrapper, BaseClass.Wrapper).LogStatements = False
+                Me.Database.Wrapper.LogStatements = False
                 ' Get(DataRow) fills the item and caches it under this id, so the next call
                 ' for the same id does not reach the database.
                 istanza = [Get](Me.Database.Wrapper.Get_DataRow("SELECT * FROM Istanze WHERE id = " & id.ToString))
-                DirectCast(Me.Database.Wrapper, BaseClass.Wrapper).LogStatements = True
+                Me.Database.Wrapper.LogStatements = True
 
             Else
                 istanza = CacheLocal.DF_cache.get(Enums.cacheIDs.Istanza.ToString, id)
@@ -165,11 +165,11 @@ Public Class Istanza
                 ' memorizzo la nuova category in cache
                 If Not CacheLocal.DF_cache.exists(Enums.cacheIDs.Istanza.ToString, istanza) Then
 
-                    DirectCast(Me.Database.Wrapper, BaseClass.Wrapper).LogStatements = False
+                    Me.Database.Wrapper.LogStatements = False
                     ' The identity is matched against the Identita column. Only the id is read
                     ' here, and the full row is then loaded by id.
                     Dim _id As Nullable(Of Integer) = Me.Database.Wrapper.Get_SingleData("SELECT ID FROM [Istanze] WHERE Identita = " & Formatter.Convert.String(istanza))
-                    DirectCast(Me.Database.Wrapper, BaseClass.Wrapper).LogStatements = True
+                    Me.Database.Wrapper.LogStatements = True
 
                     ' When no row matches, _makeItem stays the empty Istanza created above and
                     ' is cached under this name as well.
@@ -281,9 +281,9 @@ Public Class Istanza
         Try
 
 
-            DirectCast(Me.Database.Wrapper, BaseClass.Wrapper).LogStatements = False
+            Me.Database.Wrapper.LogStatements = False
             result = Me.Database.Wrapper.Exists("SELECT ID FROM [Istanze] WHERE Identita = " & Formatter.Convert.String(istanza))
-            DirectCast(Me.Database.Wrapper, BaseClass.Wrapper).LogStatements = True
+            Me.Database.Wrapper.LogStatements = True
 
         Catch ex As Exception
             Throw Me.surroundEX(ex, Me.GetType().Name & "." & New System.Diagnostics.StackTrace().GetFrame(0).GetMethod.Name)
@@ -317,11 +317,11 @@ Public Class Istanza
             End If
 
             ' [ INSERT SQL ]
-            DirectCast(Me.Database.Wrapper, BaseClass.Wrapper).LogStatements = False
+            Me.Database.Wrapper.LogStatements = False
             ' There is no existence check here. Callers are expected to check Exists first, as
             ' Get_IstanzaLocale does.
             resultSQL = Me.Database.Wrapper.Execute("INSERT INTO Istanze (Identita,data_creazione) VALUES (" & Formatter.Convert.String(IstanzaDaSalvare.Identita) & "," & Formatter.Constants.Date & ")")
-            DirectCast(Me.Database.Wrapper, BaseClass.Wrapper).LogStatements = True
+            Me.Database.Wrapper.LogStatements = True
 
             ' aggiorno ID
             If IstanzaDaSalvare.ID = 0 Then IstanzaDaSalvare.ID = [Get](IstanzaDaSalvare.Identita).ID

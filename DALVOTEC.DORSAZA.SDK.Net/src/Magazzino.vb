@@ -40,7 +40,7 @@ Partial Public Class Magazzino
                           Optional ByVal EAN13 As String = "", _
                           Optional ByVal codiceOriginale As String = "", _
                           Optional ByVal Descrizione As String = "") As Articolo
-    If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(DirectCast(DORSAZAApplication.SDK, [Enum]).ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
+    If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(DORSAZAApplication.SDK.ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
     [Get] = New Articolo
 
     Try
@@ -53,7 +53,7 @@ Partial Public Class Magazzino
       If SmartInspect.LogEnabled Then
         ' This also runs after an exception, so it can log the empty Articolo created at entry.
         SmartInspect.LogObjects.Articolo([Get])
-        SmartInspect.Logger.LeaveMethod(DirectCast(DORSAZAApplication.SDK, [Enum]).ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
+        SmartInspect.Logger.LeaveMethod(DORSAZAApplication.SDK.ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
       End If
     End Try
 
@@ -66,7 +66,7 @@ Partial Public Class Magazzino
                           Optional ByVal EAN13 As String = "", _
                           Optional ByVal codiceOriginale As String = "", _
                           Optional ByVal Descrizione As String = "") As Articolo
-    If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(DirectCast(DORSAZAApplication.SDK, [Enum]).ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
+    If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(DORSAZAApplication.SDK.ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
     [Get] = New Articolo
 
     Try
@@ -78,7 +78,7 @@ Partial Public Class Magazzino
     Finally
       If SmartInspect.LogEnabled Then
         SmartInspect.LogObjects.Articolo([Get])
-        SmartInspect.Logger.LeaveMethod(DirectCast(DORSAZAApplication.SDK, [Enum]).ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
+        SmartInspect.Logger.LeaveMethod(DORSAZAApplication.SDK.ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
       End If
     End Try
 
@@ -93,7 +93,7 @@ Partial Public Class Magazzino
                           Optional ByVal codiceOriginale As String = "", _
                           Optional ByVal Descrizione As String = "", _
                           Optional ByVal Top As Integer = 1) As Articolo
-    If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(DirectCast(DORSAZAApplication.SDK, [Enum]).ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
+    If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(DORSAZAApplication.SDK.ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
     [Get] = New Articolo
 
     Try
@@ -106,7 +106,7 @@ Partial Public Class Magazzino
       If SmartInspect.LogEnabled Then
         SmartInspect.LogObjects.Articolo([Get])
         SmartInspect.Logger.LogCollection("toReturn", COM_Results)
-        SmartInspect.Logger.LeaveMethod(DirectCast(DORSAZAApplication.SDK, [Enum]).ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
+        SmartInspect.Logger.LeaveMethod(DORSAZAApplication.SDK.ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
       End If
     End Try
 
@@ -121,7 +121,7 @@ Partial Public Class Magazzino
                         Optional ByVal codiceOriginale As String = "", _
                         Optional ByVal Descrizione As String = "", _
                         Optional ByVal Top As Integer = 1) As Articolo
-    If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(DirectCast(DORSAZAApplication.SDK, [Enum]).ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
+    If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(DORSAZAApplication.SDK.ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
     [Get] = New Articolo
 
     Try
@@ -133,7 +133,7 @@ Partial Public Class Magazzino
     Finally
       If SmartInspect.LogEnabled Then
         SmartInspect.LogObjects.Articolo([Get])
-        SmartInspect.Logger.LeaveMethod(DirectCast(DORSAZAApplication.SDK, [Enum]).ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
+        SmartInspect.Logger.LeaveMethod(DORSAZAApplication.SDK.ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
       End If
     End Try
 
@@ -152,7 +152,7 @@ Partial Public Class Magazzino
                          Optional ByVal Top As Integer = 1) As Articolo
     ' Frame 0 names the method "Get" for every overload, so log entries cannot tell the overloads
     ' apart.
-    If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(DirectCast(DORSAZAApplication.SDK, [Enum]).ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
+    If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(DORSAZAApplication.SDK.ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
     ' With no match the result is an empty Articolo, never Nothing.
     [Get] = New Articolo
 
@@ -231,7 +231,7 @@ Partial Public Class Magazzino
     Finally
       If SmartInspect.LogEnabled Then
         SmartInspect.LogObjects.Articolo([Get])
-        SmartInspect.Logger.LeaveMethod(DirectCast(DORSAZAApplication.SDK, [Enum]).ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
+        SmartInspect.Logger.LeaveMethod(DORSAZAApplication.SDK.ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
       End If
     End Try
 
@@ -246,7 +246,7 @@ Partial Public Class Magazzino
                          Optional ByVal codiceOriginale As String = "", _
                          Optional ByVal descrizione As String = "", _
                          Optional ByVal Top As Integer = 1) As List(Of Integer)
-    If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(DirectCast(DORSAZAApplication.SDK, [Enum]).ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
+    If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(DORSAZAApplication.SDK.ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
     lookup = New List(Of Integer)
 
     Try
@@ -317,7 +317,7 @@ Partial Public Class Magazzino
       Throw surroundEX(ex, Me.GetType.Name & "." & New StackTrace().GetFrame(0).GetMethod.Name)
 
     Finally
-      If SmartInspect.LogEnabled Then SmartInspect.Logger.LeaveMethod(DirectCast(DORSAZAApplication.SDK, [Enum]).ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
+      If SmartInspect.LogEnabled Then SmartInspect.Logger.LeaveMethod(DORSAZAApplication.SDK.ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
     End Try
 
   End Function
@@ -326,7 +326,7 @@ Partial Public Class Magazzino
   ''' [IMPORTANTE] Mi serve il DescrizioneSuEtichetta
   ''' </summary>
   Public Function Get_Articoli(soloCodiciDescrizioni As Boolean, top As Integer) As List(Of Articolo)
-    If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(DirectCast(DORSAZAApplication.SDK, [Enum]).ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
+    If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(DORSAZAApplication.SDK.ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
     Get_Articoli = New List(Of Articolo)
 
     Try
@@ -336,7 +336,7 @@ Partial Public Class Magazzino
       Throw surroundEX(ex, Me.GetType.Name & "." & New StackTrace().GetFrame(0).GetMethod.Name)
 
     Finally
-      If SmartInspect.LogEnabled Then SmartInspect.Logger.LeaveMethod(DirectCast(DORSAZAApplication.SDK, [Enum]).ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
+      If SmartInspect.LogEnabled Then SmartInspect.Logger.LeaveMethod(DORSAZAApplication.SDK.ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
     End Try
 
   End Function
@@ -345,7 +345,7 @@ Partial Public Class Magazzino
   ''' [IMPORTANTE] Mi serve il DescrizioneSuEtichetta
   ''' </summary>
   Public Function Get_Articoli(top As Integer) As List(Of Articolo)
-    If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(DirectCast(DORSAZAApplication.SDK, [Enum]).ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
+    If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(DORSAZAApplication.SDK.ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
     Get_Articoli = New List(Of Articolo)
 
     Try
@@ -355,7 +355,7 @@ Partial Public Class Magazzino
       Throw surroundEX(ex, Me.GetType.Name & "." & New StackTrace().GetFrame(0).GetMethod.Name)
 
     Finally
-      If SmartInspect.LogEnabled Then SmartInspect.Logger.LeaveMethod(DirectCast(DORSAZAApplication.SDK, [Enum]).ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
+      If SmartInspect.LogEnabled Then SmartInspect.Logger.LeaveMethod(DORSAZAApplication.SDK.ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
     End Try
 
   End Function
@@ -364,7 +364,7 @@ Partial Public Class Magazzino
   ''' [IMPORTANTE] Mi serve il DescrizioneSuEtichetta
   ''' </summary>
   Public Function Get_Articoli() As List(Of Articolo)
-    If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(DirectCast(DORSAZAApplication.SDK, [Enum]).ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
+    If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(DORSAZAApplication.SDK.ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
     Get_Articoli = New List(Of Articolo)
 
     Try
@@ -374,7 +374,7 @@ Partial Public Class Magazzino
       Throw surroundEX(ex, Me.GetType.Name & "." & New StackTrace().GetFrame(0).GetMethod.Name)
 
     Finally
-      If SmartInspect.LogEnabled Then SmartInspect.Logger.LeaveMethod(DirectCast(DORSAZAApplication.SDK, [Enum]).ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
+      If SmartInspect.LogEnabled Then SmartInspect.Logger.LeaveMethod(DORSAZAApplication.SDK.ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
     End Try
 
   End Function
@@ -383,7 +383,7 @@ Partial Public Class Magazzino
   ''' [IMPORTANTE] Mi serve il DescrizioneSuEtichetta
   ''' </summary>
   Public Function Get_Articoli(soloCodiciDescrizioni As Boolean) As List(Of Articolo)
-    If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(DirectCast(DORSAZAApplication.SDK, [Enum]).ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
+    If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(DORSAZAApplication.SDK.ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
     Get_Articoli = New List(Of Articolo)
 
     Try
@@ -394,7 +394,7 @@ Partial Public Class Magazzino
       Throw surroundEX(ex, Me.GetType.Name & "." & New StackTrace().GetFrame(0).GetMethod.Name)
 
     Finally
-      If SmartInspect.LogEnabled Then SmartInspect.Logger.LeaveMethod(DirectCast(DORSAZAApplication.SDK, [Enum]).ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
+      If SmartInspect.LogEnabled Then SmartInspect.Logger.LeaveMethod(DORSAZAApplication.SDK.ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
     End Try
 
   End Function
@@ -403,7 +403,7 @@ Partial Public Class Magazzino
   ''' [IMPORTANTE] Mi serve il DescrizioneSuEtichetta
   ''' </summary>
   Public Function Get_Articoli(soloCodiciDescrizioni As Boolean, top As Integer, ByRef COM_Results As Collection) As List(Of Articolo)
-    If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(DirectCast(DORSAZAApplication.SDK, [Enum]).ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
+    If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(DORSAZAApplication.SDK.ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
     Get_Articoli = New List(Of Articolo)
 
     Try
@@ -419,7 +419,7 @@ Partial Public Class Magazzino
       Throw surroundEX(ex, Me.GetType.Name & "." & New StackTrace().GetFrame(0).GetMethod.Name)
 
     Finally
-      If SmartInspect.LogEnabled Then SmartInspect.Logger.LeaveMethod(DirectCast(DORSAZAApplication.SDK, [Enum]).ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
+      If SmartInspect.LogEnabled Then SmartInspect.Logger.LeaveMethod(DORSAZAApplication.SDK.ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
     End Try
 
   End Function
@@ -428,7 +428,7 @@ Partial Public Class Magazzino
   ''' [IMPORTANTE] Mi serve il DescrizioneSuEtichetta
   ''' </summary>
   Public Function Get_Articoli(ByRef COM_Results As Collection) As List(Of Articolo)
-    If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(DirectCast(DORSAZAApplication.SDK, [Enum]).ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
+    If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(DORSAZAApplication.SDK.ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
     Get_Articoli = New List(Of Articolo)
 
     Try
@@ -438,7 +438,7 @@ Partial Public Class Magazzino
       Throw surroundEX(ex, Me.GetType.Name & "." & New StackTrace().GetFrame(0).GetMethod.Name)
 
     Finally
-      If SmartInspect.LogEnabled Then SmartInspect.Logger.LeaveMethod(DirectCast(DORSAZAApplication.SDK, [Enum]).ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
+      If SmartInspect.LogEnabled Then SmartInspect.Logger.LeaveMethod(DORSAZAApplication.SDK.ToString + "." + Me.GetType.Name + "." + New StackTrace().GetFrame(0).GetMethod.Name)
     End Try
 
   End Function
