@@ -29,9 +29,7 @@ Public Class Barcode
         ''' Il codice generato senza parametri non avrà come prima cifra lo 0 
         ''' </remarks>
         Public Function Generate() As String
-            Dim strCodEAN13 As String = String.Empty
-            strCodEAN13 = Generate(False, -1)
-            Return strCodEAN13
+            Return Generate(False, -1)
         End Function
 
         ''' <summary>
@@ -44,9 +42,7 @@ Public Class Barcode
         ''' successive 9 cifre saranno generate casualmente. 
         ''' </remarks>
         Public Function Generate(ByVal UseYear As Boolean) As String
-            Dim strCodEAN13 As String = String.Empty
-            strCodEAN13 = Generate(UseYear, -1)
-            Return strCodEAN13
+            Return Generate(UseYear, -1)
         End Function
 
         ''' <summary>
@@ -62,9 +58,7 @@ Public Class Barcode
         ''' possibilmente nulla. 
         ''' </remarks>
         Public Function Generate(ByVal FirstDigit As Integer) As String
-            Dim strCodEAN13 As String = String.Empty
-            strCodEAN13 = Generate(False, FirstDigit)
-            Return strCodEAN13
+            Return Generate(False, FirstDigit)
         End Function
 
         ''' <summary>
@@ -84,7 +78,6 @@ Public Class Barcode
         ''' possibilmente nulla.</para>
         ''' </remarks>
         Public Function Generate(ByVal UseYear As Boolean, ByVal FirstDigit As Integer) As String
-            Dim strCodEAN13 As String = String.Empty
             Dim Value As String = String.Empty
             Dim takeFirstDigit As Boolean = False
 
@@ -141,9 +134,7 @@ Public Class Barcode
 
             ' Only the first 12 digits are kept. The check digit comes from the barcode writer in
             ' Validate.
-            strCodEAN13 = Validate(Value.Substring(0, 12))
-
-            Return strCodEAN13
+            Return Validate(Value.Substring(0, 12))
         End Function
 
 #End Region

@@ -125,8 +125,7 @@ Public Class Database
             Dim sAssemblyLocation As FileInfo = _
                   New FileInfo(System.Reflection.Assembly.GetExecutingAssembly().Location)
             ' For example, an assembly in C:\App\bin gives C:\App\bin\Base Dati DorsaZa.mdb.
-            Dim path As String = sAssemblyLocation.DirectoryName & "\Base Dati DorsaZa.mdb"
-            Return path
+            Return sAssemblyLocation.DirectoryName & "\Base Dati DorsaZa.mdb"
         End Function
 
         Property User() As String = String.Empty
@@ -337,8 +336,7 @@ Public Class Database
         Dim items As New List(Of Object)
         Try
             For Each oRow In Wrapper.Get_Rows(sqlString)
-                Dim listTemp = oRow
-                items.Add(listTemp)
+                items.Add(oRow)
             Next
         Catch ex As System.Exception
             Throw ex

@@ -82,12 +82,10 @@ Partial Public Class Documenti
     Public Function [Get](ByVal Numero As String, ByVal Proprieta As Enums.DocumentoFlusso, Optional ByVal RagioneSociale As String = "", Optional ByVal PartitaIVA As String = "") As Strutture.Documento
         Dim methodDebug() As String = {Enums.DORSAZAApplication.SDK.ToString, ".", Me.GetType.Name, ".", (New StackTrace).GetFrame(0).GetMethod.Name}
         If SmartInspect.LogEnabled Then SmartInspect.Logger().EnterMethod(String.Concat(methodDebug))
-        Dim fattura As New Strutture.Documento
         Try
             ' The lookup result goes straight into Get, so resolving number, flow and optional
             ' contact fields to a document happens entirely in lookup.
-            fattura = Me.Get(Me.lookup(Numero, Proprieta, RagioneSociale, PartitaIVA))
-            Return fattura
+            Return Me.Get(Me.lookup(Numero, Proprieta, RagioneSociale, PartitaIVA))
         Catch ex As Exception
             Throw surroundEX(ex, Me.GetType.Name & "." & (New StackTrace).GetFrame(0).GetMethod.Name)
         Finally

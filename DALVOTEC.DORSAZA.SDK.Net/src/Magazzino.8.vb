@@ -152,7 +152,6 @@ Partial Public Class Magazzino
             Dim Separatore As String = String.Empty
             Dim CampoDaFiltrare As String = String.Empty
 
-            Dim EnableCondida As Boolean = False
             FiltraCodice = FiltraCodice.Trim
             If Formatter.Contains.Text(FiltraCodice) Then
                 If Not (MatchIniziali) Then
@@ -419,14 +418,12 @@ Partial Public Class Magazzino
             Dim sqlUtils As New Sql(Me.Database.Wrapper.ConnectionString)
             Dim Statement As String = String.Empty
             Dim sql As String = String.Empty
-            Dim sqlString_ As String = String.Empty
             ' The condition uses <=, so an item exactly at its minimum stock counts as below
             ' minimum.
             sql = "select * FROM Magazzino Where Quantità <= Qminima ORDER BY Codice"
             ' The string returned to the caller is built by the Sql helper. It is not the
             ' statement executed below.
-            sqlString_ = sqlUtils.Magazzino(sqlUtils.makeToken("", "where Quantità <= Qminima", "ORDER BY Codice", 0))
-            sqlString = sqlString_
+            sqlString = sqlUtils.Magazzino(sqlUtils.makeToken("", "where Quantità <= Qminima", "ORDER BY Codice", 0))
             ret = Me.Get_Articoli_sql(sql, COM_Results)
 
         Catch ex As System.Exception

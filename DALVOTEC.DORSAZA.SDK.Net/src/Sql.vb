@@ -313,7 +313,6 @@ Friend Class Sql
 	''' <returns>la stringa da utilizzare nella select</returns>
 	''' <remarks></remarks>
 	Public Function Prenotazioni(ByVal Tokens As DALVOTEC.DORSAZA.SDK.Net.Objects.Strutture.Database.SqlTokens) As String
-		Dim s_Prenotazioni As String
 		Dim strReturn As String
 
 		Dim Costanti As New DALVOTEC.DORSAZA.SDK.Net.Objects.Costanti.Database
@@ -337,9 +336,7 @@ Friend Class Sql
 			strReturn += " ORDER BY IDPrenotazione DESC"
 		End If
 
-		s_Prenotazioni = ReplaceTokens(strReturn, Tokens)
-
-		Return s_Prenotazioni
+		Return ReplaceTokens(strReturn, Tokens)
 	End Function
 
 End Class
