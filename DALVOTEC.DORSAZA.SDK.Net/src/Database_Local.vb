@@ -8,11 +8,11 @@ Public Class Database_Local
     ''' Access                         -> String.Empty
     ''' SqlServer                      -> DorsaZa
     ''' </summary>
-    Public Function Get_defaultDBName(Optional ByVal DBType As Enums.SqlSyntax = 9999) As String
+    Public Function Get_defaultDBName(Optional ByVal DBType As Enums.SqlSyntax = Enums.SqlSyntax.nd) As String
         Dim default_Db_Name As String = String.Empty
-        Dim Type As Enums.SqlSyntax = 9999
+        Dim Type As Enums.SqlSyntax = Enums.SqlSyntax.nd
 
-        If DBType <> 9999 Then
+        If DBType <> Enums.SqlSyntax.nd Then
             Type = DBType
         End If
 
