@@ -209,7 +209,7 @@ Public Class Formatter
                     If checkContainsText Then
                         ' A value counts as data only when its ToString text, once trimmed, is
                         ' not empty. 0 and False count as data; "  " does not.
-                        isData = Text(value.ToString.ToString)
+                        isData = Text(value.ToString)
                     Else
                         isData = True
                     End If
@@ -746,7 +746,7 @@ Public Class Formatter
                 result = System.Convert.ToDecimal(numberValue)
             End If
 
-            Return CType(result * moltiplicazione, Decimal)
+            Return result * moltiplicazione
 
         End Function
 
@@ -1224,7 +1224,7 @@ Public Class Formatter
                 End If
 
             Else
-                If [Default].ToString.ToString.ToLower <> "null" Then
+                If [Default].ToString.ToLower <> "null" Then
                     If databaseFormatted Then
                         values = convertHelper.Number(System.Convert.ToInt64([Default]))
                     Else

@@ -265,7 +265,7 @@ Public Class CodiceFiscale
             ' If any part is zero or the sex is empty, the whole date part comes back empty.
             If Giorno > 0 AndAlso Mese > 0 AndAlso Anno > 0 AndAlso containsAnyText(sesso) = True Then
                 ' Last two digits of the four-digit year, so 1985 gives "85" and 2007 gives "07".
-                AnnoStr = Format$(Anno, "0000").ToString.Substring(Format$(Anno, "0000").ToString.Length - 2, 2)
+                AnnoStr = Format$(Anno, "0000").Substring(Format$(Anno, "0000").Length - 2, 2)
                 MeseStr = calcolaLetteraMeseNascita(Mese)
                 If sesso.ToUpper = "F" Then
                     ' For women the day is raised by 40, so a 5th gives "45". Any other sex value
