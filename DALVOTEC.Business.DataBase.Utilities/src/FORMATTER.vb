@@ -410,13 +410,13 @@ Public Class Formatter
             Dim anno As Integer = 0
             Dim result As Date = New Date()
 
-            ' GeneralDate reads the first part as the day, and the format cast from 10 reads
-            ' it as the month. Any other format leaves day and month at 0.
+            ' GeneralDate reads the first part as the day, and mmddyyyyHHMMSS (10) cast to this
+            ' type reads it as the month. Any other format leaves day and month at 0.
             Select Case ActualDateFormatWithSlash
                 Case Microsoft.VisualBasic.DateFormat.GeneralDate
                     giorno = arrDateParts.GetValue(0)
                     mese = arrDateParts.GetValue(1)
-                Case CType(10, Microsoft.VisualBasic.DateFormat)
+                Case CType(Objects.Enums.DateFormat.mmddyyyyHHMMSS, Microsoft.VisualBasic.DateFormat)
                     giorno = arrDateParts.GetValue(1)
                     mese = arrDateParts.GetValue(0)
             End Select
