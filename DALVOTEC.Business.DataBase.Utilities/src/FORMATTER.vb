@@ -366,7 +366,6 @@ Public Class Formatter
         Private Function DateFormatAccess(ByVal value As Date) As String
             Dim _separatoreOra As String
 
-            Dim result As String = String.Empty
             Dim newString As String = "#"
 
             ' Access reads # literals month first, so the style here is fixed to
@@ -389,9 +388,7 @@ Public Class Formatter
 
             newString &= "#"
 
-            result = newString
-
-            Return result
+            Return newString
         End Function
 
         ''' <summary>
@@ -408,7 +405,6 @@ Public Class Formatter
             Dim giorno As Integer = 0
             Dim mese As Integer = 0
             Dim anno As Integer = 0
-            Dim result As Date = New Date()
 
             ' GeneralDate reads the first part as the day, and mmddyyyyHHMMSS (10) cast to this
             ' type reads it as the month. Any other format leaves day and month at 0.
@@ -436,8 +432,7 @@ Public Class Formatter
             Dim dayFirst As System.Globalization.CultureInfo = CType(System.Globalization.CultureInfo.CurrentCulture.Clone(), System.Globalization.CultureInfo)
             dayFirst.DateTimeFormat.ShortDatePattern = "d/M/yyyy"
             dayFirst.DateTimeFormat.DateSeparator = "/"
-            result = Date.Parse(dataIntermedia, dayFirst)
-            Return result
+            Return Date.Parse(dataIntermedia, dayFirst)
         End Function
 
 
@@ -798,8 +793,6 @@ Public Class Formatter
 
         Function StringToBytes(ByVal value As String) As Byte()
 
-            Dim result() As Byte = Nothing
-
             ' Nothing, empty and blank text all throw; blank text counts as no data because
             ' Text trims.
             If Not containsHelper.Text(value) Then
@@ -808,12 +801,10 @@ Public Class Formatter
 
             ' Every Char must have a code of 255 or less, because Convert.ToByte(Char) throws
             ' OverflowException above that. Within that range this reverses BytesToString.
-            result = Array.ConvertAll(Of Char, Byte) _
+            Return Array.ConvertAll(Of Char, Byte) _
                                      (value.ToCharArray(),
                                       New System.Converter(Of Char, Byte) _
                                       (AddressOf System.Convert.ToByte))
-
-            Return result
         End Function
 
         Function MaskText(ByVal value As String) As String
@@ -867,34 +858,25 @@ Public Class Formatter
         Function JoinNumbers(ByVal values As List(Of Integer),
                              Optional ByVal separator As String = ","
                              ) As String
-            Dim result As String = String.Empty
-
             Dim list As String() = Array.ConvertAll(Of Integer, String)(values.ToArray, _
                                                                            AddressOf ConvertIntegerToString)
-            result = String.Join(separator, list)
-            Return result
+            Return String.Join(separator, list)
         End Function
 
         Function JoinNumbers(ByVal values As List(Of Single),
                           Optional ByVal separator As String = ","
                           ) As String
-            Dim result As String = String.Empty
-
             Dim list As String() = Array.ConvertAll(Of Single, String)(values.ToArray, _
                                                                            AddressOf ConvertSingleToString)
-            result = String.Join(separator, list)
-            Return result
+            Return String.Join(separator, list)
         End Function
 
         Function JoinNumbers(ByVal values As List(Of Long),
                          Optional ByVal separator As String = ","
                          ) As String
-            Dim result As String = String.Empty
-
             Dim list As String() = Array.ConvertAll(Of Long, String)(values.ToArray, _
                                                                            AddressOf ConvertLongToString)
-            result = String.Join(separator, list)
-            Return result
+            Return String.Join(separator, list)
 
         End Function
 

@@ -539,8 +539,7 @@ Public Class Wrapper
         SyncLock LocalConnection
             Try
                 If Parameters Is Nothing OrElse ParametersNames Is Nothing Then
-                    Dim ds As DataSet = OleDBHelper2.OleDBHelper.ExecuteDataset(LocalConnection, CommandType.StoredProcedure, StoredProcedureName)
-                    Return ds
+                    Return OleDBHelper2.OleDBHelper.ExecuteDataset(LocalConnection, CommandType.StoredProcedure, StoredProcedureName)
                 End If
                 ' Names and values pair by index. A names array shorter than Parameters throws
                 ' IndexOutOfRangeException, and extra names are ignored. Each value is passed as a
@@ -550,8 +549,7 @@ Public Class Wrapper
                 For i = 0 To Parameters.Length - 1
                     myOleDBParameters(i) = New System.Data.OleDb.OleDbParameter(ParametersNames(i), CType(Parameters(i), Object))
                 Next
-                Dim dataSet As DataSet = OleDBHelper2.OleDBHelper.ExecuteDataset(LocalConnection, CommandType.StoredProcedure, StoredProcedureName, myOleDBParameters)
-                Return dataSet
+                Return OleDBHelper2.OleDBHelper.ExecuteDataset(LocalConnection, CommandType.StoredProcedure, StoredProcedureName, myOleDBParameters)
             Catch ex As Exception
                 Throw ex
             Finally
