@@ -834,14 +834,14 @@ Partial Public Class DFCache
                     If DALVOTEC.Business.DataBase.Utilities.Formatter.Contains.AnyText([typeOf]) Then
                         For Each cacheID As String In Pipelines.Keys
                             Dim ppln As Pipeline = CType(pHandler.Pipelines(cacheID), Pipeline)
-                            Dim canAddPipeline As Boolean = False
+                            Dim isExcluded As Boolean = False
                             For Each pplnToSkip As String In excludePipelines
                                 If ppln.cacheID = pplnToSkip Then
-                                    canAddPipeline = True
+                                    isExcluded = True
                                     Exit For
                                 End If
                             Next
-                            If Not canAddPipeline Then
+                            If Not isExcluded Then
                                 Dim started As Boolean = False
                                 Dim exit_ As Boolean = True
                                 Do

@@ -85,9 +85,9 @@ Namespace Utility
         ''' a byte of 200 with 36 sides gives 200 Mod 36 + 1 = 21.
         ''' </summary>
         Private Function generaCasuale(NumSides As Integer) As Integer
-            Dim objRWknown As New System.Security.Cryptography.RNGCryptoServiceProvider
+            Dim rng As New System.Security.Cryptography.RNGCryptoServiceProvider
             Dim randomBit(0) As Byte
-            objRWknown.GetBytes(randomBit)
+            rng.GetBytes(randomBit)
             Dim curByte = Convert.ToInt32(randomBit(0))
             Return (curByte Mod NumSides) + 1
         End Function
