@@ -663,7 +663,7 @@ Imports Gurock.SmartInspect
         ' reported through the Exception event and the result is False.
         Dim toRet As Boolean = False
         Try
-            'bug #672: se l'articolo entrato contiene gli sconti quantità ma non la lista (ma il conteggio si) allora
+            'Se l'articolo entrato contiene gli sconti quantità ma non la lista (ma il conteggio si) allora
             'dobbiamo copiare gli sconti quantità nella lista di oggetti ascoquantita oltre che sul conteggio
             If ArticoloDaSalvare.ScontiQuantita_Collection IsNot Nothing AndAlso _
                 ArticoloDaSalvare.ScontiQuantita_Collection.Count > 0 AndAlso _
