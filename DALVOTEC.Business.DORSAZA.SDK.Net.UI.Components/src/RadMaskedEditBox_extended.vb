@@ -6,12 +6,12 @@ Imports Telerik.WinControls
 Public Class RadMaskedEditBox_extended
     Inherits Telerik.WinControls.UI.RadMaskedEditBox
 
-    Private Sub ToggleStateChanging_Extended()
+    Private Sub GotFocus_Extended()
         Call Me.SelectAll()
     End Sub
 
     Private Sub Me_GotFocus(sender As Object, e As EventArgs) Handles Me.GotFocus
-        Call ToggleStateChanging_Extended()
+        Call GotFocus_Extended()
     End Sub
    
 End Class

@@ -6,12 +6,12 @@ Imports Telerik.WinControls.UI
 Public Class RadTextBox_extended
     Inherits Telerik.WinControls.UI.RadTextBox
 
-    Private Sub ToggleStateChanging_Extended()
+    Private Sub GotFocus_Extended()
         Call Me.SelectAll()
     End Sub
 
     Private Sub Me_GotFocus(sender As Object, e As EventArgs) Handles Me.GotFocus
-        Call ToggleStateChanging_Extended()
+        Call GotFocus_Extended()
     End Sub
 
 End Class

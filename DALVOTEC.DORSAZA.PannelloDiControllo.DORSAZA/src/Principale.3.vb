@@ -185,11 +185,11 @@ Partial Public Class Principale
                 ' Counts stock items whose EAN13 begins with the prefix digits, leaving out the
                 ' item returned by Get_ArticoloTecnico. With prefix 2 the filter is "EAN13 like
                 ' '2%' and IDCodice <> <that item's ID>".
-                Dim punteggio As Integer = System.Convert.ToInt16(m.Database.Wrapper.Get_SingleData("select count(IDCodice) from Magazzino where EAN13 like '" & prefisso & "%' and IDCodice <> " & m.Get_ArticoloTecnico.ID))
+                Dim articoliConPrefisso As Integer = System.Convert.ToInt16(m.Database.Wrapper.Get_SingleData("select count(IDCodice) from Magazzino where EAN13 like '" & prefisso & "%' and IDCodice <> " & m.Get_ArticoloTecnico.ID))
                 ' Any matching item, even one, brings up the warning. Only a count of zero gives
                 ' the all-clear message.
-                If punteggio > 0 Then
-                    RadMessageBox.Show("Esistono in magazzino " & punteggio & " articoli con codice EAN13 che iniziano per " & prefisso & vbCrLf & "DORSAZA potrebbe andare in confusione durante le ricerche!", "Attenzione al codice iniziale", MessageBoxButtons.OK, RadMessageIcon.Exclamation)
+                If articoliConPrefisso > 0 Then
+                    RadMessageBox.Show("Esistono in magazzino " & articoliConPrefisso & " articoli con codice EAN13 che iniziano per " & prefisso & vbCrLf & "DORSAZA potrebbe andare in confusione durante le ricerche!", "Attenzione al codice iniziale", MessageBoxButtons.OK, RadMessageIcon.Exclamation)
                 Else
                     RadMessageBox.Show("Non esistono in magazzino articoli con codice EAN13 che iniziano per " & prefisso, "Esito positivo", MessageBoxButtons.OK, RadMessageIcon.Info)
                 End If

@@ -16,7 +16,7 @@ Public Class Form_Principale
     Friend modified As Boolean = False
     Private contains As New Contains
 
-    Private Sub Form_PannelloDiControllo_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Private Sub Form_Principale_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Try
             popolaValori()
             loading = False
@@ -50,7 +50,7 @@ Public Class Form_Principale
         End If
     End Sub
 
-    Private Sub RadButton_OK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadButton_Exit.Click
+    Private Sub RadButton_Exit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadButton_Exit.Click
         If modified = True Then RadMessageBox.Show("Affinche le modifiche abbiano effetto, è necessario chiudere e riavviare tutte le istanza di DORSAZA", "Riavvio d ìi DORSAZA Gestione del tuo negozio", MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Exclamation)
         Application.Exit()
     End Sub

@@ -15,8 +15,8 @@ Public Class Form_Status
         Set(ByVal info As String)
             ProgressBar1.Value = progress
 
-            Dim c_lxc As New DALVOTEC.Business.DataBase.Utilities.Formatter.Contains
-            If c_lxc.Text(info) Then
+            Dim contains As New DALVOTEC.Business.DataBase.Utilities.Formatter.Contains
+            If contains.Text(info) Then
                 Label_Info.Visible = True
                 Label_Info.Text = info
             Else

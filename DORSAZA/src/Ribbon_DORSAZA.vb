@@ -743,8 +743,8 @@ Public Class Ribbon_DORSAZA
                                     If Not dorsaza_articoli.Formatter.Contains.Text(articolo.EAN13) OrElse articolo.EAN13.Length < 12 Then
                                         articolo.EAN13 = dorsaza_articoli.Get_Nuovo_EAN13(-1)
                                     Else
-                                        Dim emanEan13 As New Barcode.EAN13
-                                        articolo.EAN13 = emanEan13.Validate(articolo.EAN13.Substring(0, 12))
+                                        Dim ean13Validator As New Barcode.EAN13
+                                        articolo.EAN13 = ean13Validator.Validate(articolo.EAN13.Substring(0, 12))
                                     End If
                                 End If
 

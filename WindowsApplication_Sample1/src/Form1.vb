@@ -65,10 +65,7 @@ Public Class Form1
 
     End Sub
 
-    ''' <summary>
-    ''' The Handles clause, not the method name, ties this handler to Button_CodiciCatastali.
-    ''' </summary>
-    Private Sub Button_CodiciCatastalunii_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_CodiciCatastali.Click
+    Private Sub Button_CodiciCatastali_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_CodiciCatastali.Click
 
         ' Istanzio il motore di ricerca
         Dim SE As New Business.DF_MiniOffice.Utilities.Search.Engine
