@@ -55,8 +55,7 @@ namespace DALVOTEC.DORSAZA.Notifier {
             }
             catch (global::System.Exception ex) {
                 Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(ex);
-                global::System.Exception exc = ex;
-                throw exc;
+                throw ex;
             }
         }
         
@@ -86,7 +85,6 @@ namespace DALVOTEC.DORSAZA.Notifier {
             }
             catch (global::System.Exception ex) {
                 Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(ex);
-                global::System.Exception exc = ex;
                 Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
             }
             return retValue;

@@ -11,7 +11,6 @@ Public Class PannelloDiControlloECR
 
     Private Sub enumECRs()
         Dim ECRs As DF_ECR_Net
-        Dim ECR As DF_ECR_Net.ECR
 
         Try
             ECRs = New DF_ECR_Net()

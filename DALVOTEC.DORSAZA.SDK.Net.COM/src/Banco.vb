@@ -338,6 +338,6 @@ Public Class Banco
         Catch ex As Exception
             sendException2COM(ex, Me)
         End Try
-        Return CInt(feedBack)
+        Return feedBack
     End Function
 End Class

@@ -65,13 +65,13 @@ Public Class Etichette
             ConnectionString = String.Empty
 
             Try
-                ConnectionString = CType(dorsaza_Etichette, Base).Database.Wrapper.ConnectionString
+                ConnectionString = dorsaza_Etichette.Database.Wrapper.ConnectionString
             Catch ex As Exception
             End Try
         End Get
 
         Set(ByVal value As String)
-            If CType(dorsaza_Etichette, Base).Formatter.Contains.Text(value) Then
+            If dorsaza_Etichette.Formatter.Contains.Text(value) Then
                 dorsaza_Etichette = New DALVOTEC.DORSAZA.SDK.Net.Etichette(value)
             End If
         End Set
@@ -79,11 +79,11 @@ Public Class Etichette
 
     Public Property Cache() As Boolean
         Get
-            Cache = CType(dorsaza_Etichette, Base).Cache
+            Cache = dorsaza_Etichette.Cache
         End Get
 
         Set(ByVal value As Boolean)
-            CType(dorsaza_Etichette, Base).Cache = value
+            dorsaza_Etichette.Cache = value
         End Set
     End Property
 
@@ -103,7 +103,7 @@ Public Class Etichette
 
     Public Sub Cache_Clear()
         Try
-            CType(dorsaza_Etichette, Base).Cache_Clear()
+            dorsaza_Etichette.Cache_Clear()
         Catch ex As Exception
         End Try
     End Sub

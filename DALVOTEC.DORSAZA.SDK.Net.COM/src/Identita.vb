@@ -197,8 +197,6 @@ Public Class Identita
     End Function
 
     Public Sub set_Scarica_Varianti(CodicePadre As String, ByVal Quantita As Integer, azione As Objects.Enums.AzioneMagazzino, Optional Taglia As String = "", Optional Colore As String = "", Optional Seriale_codice As String = "", Optional ByVal SuppressWarningMessage As Boolean = False)
-        Dim NewColl As New Collection
-
         Try
             dorsaza_Identita.set_Scarica_Varianti(CodicePadre, Quantita, azione, Taglia, Colore, Seriale_codice, SuppressWarningMessage)
         Catch exApp As Exception

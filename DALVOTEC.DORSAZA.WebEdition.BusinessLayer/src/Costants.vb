@@ -78,8 +78,6 @@ Public Class Costants
     ''' </summary>
     Public Shared ReadOnly Property Culture(ByVal language As Enums.Language) As String
         Get
-            Dim s As String = String.Empty
-
             Select Case language
                 Case Enums.Language.Italiano
                     Return cultureDefault

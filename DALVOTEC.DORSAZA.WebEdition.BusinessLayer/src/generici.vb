@@ -35,8 +35,7 @@ Public Class Generici
     ''' </summary>
     Public Shared Function currentPhysicalPath(ByVal Page As Page, ByVal Context As HttpContext) As String
         Try
-            Dim s As String = Context.Server.MapPath(Page.TemplateSourceDirectory).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar
-            Return s
+            Return Context.Server.MapPath(Page.TemplateSourceDirectory).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar
         Catch ex As Exception
             Throw ex
         End Try
