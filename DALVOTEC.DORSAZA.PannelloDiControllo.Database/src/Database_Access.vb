@@ -131,7 +131,7 @@ Public Class Database_Access
                 Dim msg As String = String.Empty
                 If testDB(path, msg) Then
                     My.Settings.Database_Access_UltimoPath = path.Trim
-                    My.Settings.Database_TipoSelezionato = 0 ' Access
+                    My.Settings.Database_TipoSelezionato = DALVOTEC.Business.DataBase.Objects.Enums.SqlSyntax.Access
                     My.Settings.Save()
                     Dim conString As String = DALVOTEC.DORSAZA.SDK.Net.Database.ConnectionString.build_Access(path)
                     ' The connection string goes to the configuration file named in the main

@@ -113,7 +113,7 @@ Public Class Database_SqlServer
                 My.Settings.Database_SqlServer_AutenticazioneSql_User = RadTextBox_User.Text
                 My.Settings.Database_SqlServer_AutenticazioneSql_Password = RadTextBox_Password.Text
                 My.Settings.Database_SqlServer_AutenticazioneIntegrata = Me.RadRadioButton_AutenticazioneIntegrata.IsChecked
-                My.Settings.Database_TipoSelezionato = 10
+                My.Settings.Database_TipoSelezionato = DALVOTEC.Business.DataBase.Objects.Enums.SqlSyntax.SQLServer
                 My.Settings.Save()
 
                 ' file di configurazione per DORSAZA Gestione appunto Ingressi, etc

@@ -33,9 +33,9 @@ Public Class Form_Principale
             update_DORSAZAConfig_UltimoPath()
         End If
         Dim tipoDatabaseSelezionato As SqlSyntax = SqlSyntax.Access
-        ' When the stored type is 9999 no radio button is set here, so the designer default
+        ' When the stored type is nd (9999) no radio button is set here, so the designer default
         ' (Access) stays checked.
-        If My.Settings.Database_TipoSelezionato <> 9999 Then
+        If My.Settings.Database_TipoSelezionato <> SqlSyntax.nd Then
             tipoDatabaseSelezionato = CType(My.Settings.Database_TipoSelezionato, SqlSyntax)
             Select Case tipoDatabaseSelezionato
                 Case SqlSyntax.Access

@@ -444,13 +444,11 @@ Public Class Ribbon_DORSAZA
     End Sub
 
     Private Sub Button_Export_Anagrafica_Clienti_Click(sender As Object, e As RibbonControlEventArgs) Handles Button_Export_Anagrafica_Clienti.Click
-        ' The Clienti and Fornitori buttons pass 1 and 0, which are converted to
-        ' Objects.Enums.Contatti.
-        Me.esporta_Anagrafica(1)
+        Me.esporta_Anagrafica(Objects.Enums.Contatti.Cliente)
     End Sub
 
     Private Sub Button_Export_Anagrafica_Fornitori_Click(sender As Object, e As RibbonControlEventArgs) Handles Button_Export_Anagrafica_Fornitori.Click
-        Me.esporta_Anagrafica(0)
+        Me.esporta_Anagrafica(Objects.Enums.Contatti.Fornitore)
     End Sub
 
     Private Sub esporta_Anagrafica(ByVal tipoContatto As Objects.Enums.Contatti)
@@ -820,9 +818,9 @@ Public Class Ribbon_DORSAZA
             ' A failed Set or a blank code does not raise this count, so "ultimata" can appear
             ' even when rows are red.
             If nArticoliNonImportati = 0 Then
-                MsgBox("Importazione articoli ultimata", 0 + MsgBoxStyle.Information, "Importazione dati in magazzino")
+                MsgBox("Importazione articoli ultimata", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "Importazione dati in magazzino")
             Else
-                MsgBox("Importazione articoli ultimata ma " & nArticoliNonImportati & " non sono stati importati", 0 + MsgBoxStyle.Exclamation, "Importazione dati in magazzino")
+                MsgBox("Importazione articoli ultimata ma " & nArticoliNonImportati & " non sono stati importati", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, "Importazione dati in magazzino")
             End If
         Catch ex As Exception
             Globals.ThisAddIn.Application.Cursor = Microsoft.Office.Interop.Excel.XlMousePointer.xlDefault
