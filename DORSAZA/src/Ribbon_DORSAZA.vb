@@ -359,7 +359,7 @@ Public Class Ribbon_DORSAZA
     End Sub
 
 
-    Private Sub Button_Export_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles Button_Export_Banco.Click
+    Private Sub Button_Export_Banco_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles Button_Export_Banco.Click
         ' Caller must be set before Show, because Click_OK dispatches on it.
         form_DateSelection.Caller = Enums.Caller.Banco_Esporta
         form_DateSelection.Show()
