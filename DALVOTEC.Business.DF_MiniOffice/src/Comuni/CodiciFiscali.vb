@@ -17,7 +17,9 @@ Public Class CodiciFiscali
 		Format()
 	End Sub
 	Public Shared Sub unLoad()
-		CodiciComuniFiscali = Nothing
+		SyncLock FormatLock
+			CodiciComuniFiscali = Nothing
+		End SyncLock
 	End Sub
 	Friend Shared ReadOnly Property Data() As System.Collections.Generic.List(Of ComuneCodiceFiscale)
 		Get
@@ -43,14 +45,6 @@ Public Class CodiciFiscali
 			Throw ex
 		End Try
 	End Sub
-	Private Shared Function LoadedList() As System.Collections.Generic.List(Of ComuneCodiceFiscale)
-		Dim items As System.Collections.Generic.List(Of ComuneCodiceFiscale) = CodiciComuniFiscali
-		Do While items Is Nothing
-			Format()
-			items = CodiciComuniFiscali
-		Loop
-		Return items
-	End Function
 	Private Shared Function DoIt() As System.Collections.Generic.List(Of ComuneCodiceFiscale)
 		Try
 			Return loadIt(Utilities.Types.Kind.ComuniCodiciFiscali)
@@ -150,7 +144,11 @@ Public Class CodiciFiscali
 	Private Shared Function searchLocale(ByVal SearchParameters As Utilities.Search.Engine, ByVal ListALL As Boolean) As System.Collections.Generic.List(Of ComuneCodiceFiscale)
 		Try
 			'FORMATTA DATI
-			Dim Items As System.Collections.Generic.List(Of ComuneCodiceFiscale) = LoadedList()
+			Dim Items As System.Collections.Generic.List(Of ComuneCodiceFiscale)
+			SyncLock FormatLock
+				Format()
+				Items = CodiciComuniFiscali
+			End SyncLock
 			Dim Count As Integer = 0
 			Dim FoundItems As New System.Collections.Generic.List(Of ComuneCodiceFiscale)
 			Dim IsOK As Boolean
