@@ -119,21 +119,7 @@ Namespace OleDB
             Finally
                 Dim commitError As Exception = Nothing
                 '=========================commit all sql statement or rollback everything==============================
-                For Each cmt As System.Data.OleDb.OleDbTransaction In commits_Jet
-                    Try
-                        If isCommittable Then
-                            cmt.Commit()
-                        Else
-                            cmt.Rollback()
-                        End If
-                    Catch ex As Exception
-                        If isCommittable Then
-                            commitError = ex
-                            isCommittable = False
-                        End If
-                    End Try
-                Next
-                For Each cmt As MySql.Data.MySqlClient.MySqlTransaction In commits_Maria
+                For Each cmt As System.Data.Common.DbTransaction In commits_Jet.Cast(Of System.Data.Common.DbTransaction).Concat(commits_Maria)
                     Try
                         If isCommittable Then
                             cmt.Commit()
