@@ -234,25 +234,20 @@ Public Class HyperlinksExtractor
         For Each m As Match In mc
             Dim text As String = m.Value
             Try
-                If text.Contains("http") Then
+                If text.Contains("http") OrElse text.Contains("://") Then
                     links.Add(m.Groups(1).Value)
                 Else
-                    If text.Contains("://") Then
-
-                        links.Add(m.Groups(1).Value)
+                    'L'url oltre all'href relativo Pack/Asd non è completo = ALL-Base sing path ex '/' + paht_rel
+                    Dim bUrl As String = m.Groups(1).Value
+                    url.Replace(vbLf & vbCr, "")
+                    If bUrl(0) <> "/"c AndAlso url(url.Length - 1) <> "/"c Then
+                        bUrl = url & "/" & bUrl
                     Else
-                        'L'url oltre all'href relativo Pack/Asd non è completo = ALL-Base sing path ex '/' + paht_rel
-                        Dim bUrl As String = m.Groups(1).Value
-                        url.Replace(vbLf & vbCr, "")
-                        If bUrl(0) <> "/"c AndAlso url(url.Length - 1) <> "/"c Then
-                            bUrl = url & "/" & bUrl
-                        Else
-                            bUrl = url & bUrl
-
-                        End If
-                        links.Add(bUrl)
+                        bUrl = url & bUrl
 
                     End If
+                    links.Add(bUrl)
+
                 End If
 
             Catch ex As Exception
