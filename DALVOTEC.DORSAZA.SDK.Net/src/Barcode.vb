@@ -175,7 +175,6 @@ Public Class Barcode
 
             Try
                 _barcodeWriter.Settings.Value = EncodedValue
-                _barcodeWriter.WriteBarcode().Dispose()
                 img = _barcodeWriter.WriteBarcode()
             Catch ex As WriterSettingsException
                 Throw (ex)
