@@ -188,10 +188,7 @@ Public Class Etichette
                     End If
                 End If
 
-                If Not Classi.Sicurezza.Exists_Utente(Classi.Sicurezza.Get_UtenteCorrente.ID) Then
-                    RaiseEvent Message("Nessun utente definito")
-                    Exit Sub
-                End If
+                If Not UtenteDefinito() Then Exit Sub
 
                 'Svuoto tutte le etichette
                 If SmartInspect.LogEnabled Then SmartInspect.Logger.LogMessage("Svuotamento delle etichette dalla tabella")
@@ -222,6 +219,16 @@ Public Class Etichette
 #End Region
 
     ''' <summary>
+    ''' True when the current user exists; otherwise Message is raised and the caller leaves the
+    ''' queue as it is.
+    ''' </summary>
+    Private Function UtenteDefinito() As Boolean
+        If Classi.Sicurezza.Exists_Utente(Classi.Sicurezza.Get_UtenteCorrente.ID) Then Return True
+        RaiseEvent Message("Nessun utente definito")
+        Return False
+    End Function
+
+    ''' <summary>
     ''' Inserts QuantitaDaStampare rows for the same label and returns the ID of the last one. The
     ''' ID is read back as the table's highest IDEtichetta. If the current user does not exist,
     ''' Message is raised and 0 is returned with nothing inserted.
@@ -233,10 +240,7 @@ Public Class Etichette
         SmartInspect.LogObjects.Etichetta(newEtichetta)
         Dim Id As Integer = 0
         Try
-            If Not Classi.Sicurezza.Exists_Utente(Classi.Sicurezza.Get_UtenteCorrente.ID) Then
-                RaiseEvent Message("Nessun utente definito")
-                Return Id
-            End If
+            If Not UtenteDefinito() Then Return Id
 
             Dim pos As Integer = 0
             Dim sql As String = String.Empty
@@ -495,10 +499,7 @@ Public Class Etichette
                     Next
             End Select
 
-            If Not Classi.Sicurezza.Exists_Utente(Classi.Sicurezza.Get_UtenteCorrente.ID) Then
-                RaiseEvent Message("Nessun utente definito")
-                Return toReturn
-            End If
+            If Not UtenteDefinito() Then Return toReturn
 
             'Cancello tutte le etichette
             Delete_ALL()
