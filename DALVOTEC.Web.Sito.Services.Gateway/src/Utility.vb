@@ -71,7 +71,7 @@ Public Class Gateway
             softwareGateway.Url = root + "Software.asmx"
         Catch ex As Exception
             Try
-                ' The fixed address is used only when the first assignment throws.
+                ' The fixed address is used when the root is empty or the first assignment throws.
                 softwareGateway.Url = "http://www.dalvotec.biz/Software.asmx"
             Catch ex2 As Exception
                 Throw ex2
