@@ -292,6 +292,8 @@ Public Class SecurityTests
         Dim text As String = Encryption.Serialization.Memory.Do(data, bytes)
         Assert.Equal(data, DirectCast(Encryption.Serialization.Memory.UnDo(text), List(Of Integer)))
         Assert.Equal(data, DirectCast(Encryption.Serialization.Memory.UnDo(bytes), List(Of Integer)))
+        ' a type that the application does not store is refused, not created
+        Assert.Throws(Of Runtime.Serialization.SerializationException)(Function() Encryption.Serialization.Memory.UnDo(Encryption.Serialization.Memory.Do(New Text.StringBuilder("x"))))
 
         Dim copy As String = Path.Combine(Path.GetDirectoryName(file), "sub", "copy.bin")
         Encryption.Serialization.File.Byte.Write(copy, bytes)

@@ -25,6 +25,7 @@ Public Class Serialization
                 If Not System.IO.File.Exists(fileName) Then Return Nothing
                 Dim fs As Stream = System.IO.File.Open(fileName, FileMode.Open)
                 Dim formatter As System.Runtime.Serialization.IFormatter = New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
+                formatter.Binder = New AllowedTypesBinder
                 Dim result As Object = formatter.Deserialize(fs)
                 fs.Close()
                 Return result
@@ -38,6 +39,7 @@ Public Class Serialization
                 Dim formatter As System.Runtime.Serialization.IFormatter
                 Dim newFormatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
                 newFormatter.AssemblyFormat = Runtime.Serialization.Formatters.FormatterAssemblyStyle.Simple
+                newFormatter.Binder = New AllowedTypesBinder
                 formatter = newFormatter
                 Return formatter.Deserialize(FileStream)
             Catch ex As Exception
@@ -108,6 +110,7 @@ Public Class Serialization
 
                 Dim fFormatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
                 fFormatter.AssemblyFormat = Runtime.Serialization.Formatters.FormatterAssemblyStyle.Simple
+                fFormatter.Binder = New AllowedTypesBinder
                 formatter = fFormatter
                 Return formatter.Deserialize(ms)
             Catch ex As Exception
@@ -153,6 +156,34 @@ Public Class Serialization
             End Try
 
             Return returnString
+        End Function
+    End Class
+
+    ''' <summary>
+    ''' Binds only the types that the application itself serializes: those of its own DALVOTEC
+    ''' assemblies, the framework's plain values, enums, arrays and generic collections of them,
+    ''' IPAddress and the VB Collection. Any other type named in the data is refused before it is
+    ''' created.
+    ''' </summary>
+    Private Class AllowedTypesBinder
+        Inherits System.Runtime.Serialization.SerializationBinder
+
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            Dim t As Type = Type.GetType(typeName & ", " & assemblyName, False)
+            If t Is Nothing OrElse Not Allowed(t) Then Throw New System.Runtime.Serialization.SerializationException("Tipo non consentito: " & typeName)
+            Return t
+        End Function
+
+        Private Shared Function Allowed(ByVal t As Type) As Boolean
+            If t.IsArray Then Return Allowed(t.GetElementType)
+            If t.IsGenericType AndAlso Not t.IsGenericTypeDefinition Then
+                For Each argument As Type In t.GetGenericArguments
+                    If Not Allowed(argument) Then Return False
+                Next
+                t = t.GetGenericTypeDefinition
+            End If
+            If t.Assembly.GetName.Name.StartsWith("DALVOTEC") Then Return True
+            Return t.IsPrimitive OrElse t.IsEnum OrElse t Is GetType(Object) OrElse t Is GetType(String) OrElse t Is GetType(Decimal) OrElse t Is GetType(Date) OrElse t Is GetType(TimeSpan) OrElse t Is GetType(Guid) OrElse t Is GetType(DBNull) OrElse t Is GetType(Nullable(Of )) OrElse t Is GetType(System.Net.IPAddress) OrElse t Is GetType(Microsoft.VisualBasic.Collection) OrElse (t.Assembly Is GetType(Object).Assembly AndAlso t.Namespace = "System.Collections.Generic")
         End Function
     End Class
 
