@@ -72,9 +72,12 @@ Public Class Database_SqlServer
     Private Function testDB(ByRef testDBErrorMessage As String) As Boolean
         Dim esito As Boolean = True
         Dim connectionString As String
-        ' User and password go into the string whatever authentication option is selected, and all
-        ' three values are trimmed.
-        connectionString = DALVOTEC.DORSAZA.SDK.Net.Database.ConnectionString.build_SqlServer(Me.RadTextBox_Path.Text.Trim, Me.RadTextBox_User.Text.Trim, Me.RadTextBox_Password.Text.Trim)
+        ' User and password go into the string only with SQL Server login; all values are trimmed.
+        If Me.RadRadioButton_AutenticazioneIntegrata.IsChecked Then
+            connectionString = DALVOTEC.DORSAZA.SDK.Net.Database.ConnectionString.build_SqlServer(Me.RadTextBox_Path.Text.Trim)
+        Else
+            connectionString = DALVOTEC.DORSAZA.SDK.Net.Database.ConnectionString.build_SqlServer(Me.RadTextBox_Path.Text.Trim, Me.RadTextBox_User.Text.Trim, Me.RadTextBox_Password.Text.Trim)
+        End If
 
         ' Only Execute is inside the Try, so an exception from building the connection string or
         ' the wrapper goes to the caller instead of into testDBErrorMessage.
@@ -118,6 +121,7 @@ Public Class Database_SqlServer
 
                 ' file di configurazione per DORSAZA Gestione appunto Ingressi, etc
                 Dim connectionString As String = DALVOTEC.DORSAZA.SDK.Net.Database.ConnectionString.build_SqlServer(Me.RadTextBox_Path.Text.Trim, Me.RadTextBox_User.Text.Trim, Me.RadTextBox_Password.Text.Trim)
+                If Me.RadRadioButton_AutenticazioneIntegrata.IsChecked Then connectionString = DALVOTEC.DORSAZA.SDK.Net.Database.ConnectionString.build_SqlServer(Me.RadTextBox_Path.Text.Trim)
                 ' The file is written at the path shown in the main form's text box, not at this
                 ' dialog's instance path.
                 DALVOTEC.DORSAZA.SDK.Net.ConfigurationFile.Write(connectionString, Form_Principale.RadTextBox_Path.Text)
