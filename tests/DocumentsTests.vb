@@ -54,6 +54,9 @@ Public Class DocumentsTests
         Assert.Equal({"60 0", "40 98.6"}, scadenze())
 
         Assert.Contains(id, doc.Get_DocumentiUscitaNonScaricati(Nothing).Select(Function(x) x.ID))
+        Dim comDocs As New DALVOTEC.DORSAZA.SDK.Net.COM.Documenti
+        Assert.DoesNotContain(id, comDocs.get_DocumentiUscitaNonScaricati(AnnoDiCompetenza:=Today.Year - 1).Cast(Of Strutture.Documento).Select(Function(x) x.ID))
+        Assert.Equal(1, comDocs.get_DocumentiUscitaNonScaricati(TopDocumenti:=1).Count)
         Assert.Equal(3, doc.ScaricaArticoli(numero))
         Assert.Equal(8, mag.Get("A" & k, "", "", "").Quantita)
         Assert.Equal(1, mag.Get("S" & k, "", "", "").Quantita)

@@ -245,7 +245,7 @@ Public Class Documenti
     Public Function get_DocumentiUscitaNonScaricati(Optional ByVal WildCard As String = "", Optional ByVal Preventivo As Boolean = False, Optional ByVal Contratto As Boolean = False, Optional ByVal Posizione As SDK.Net.Objects.Enums.PosizionePagamento = SDK.Net.Objects.Enums.PosizionePagamento.TUTTI, Optional ByVal AnnoDiCompetenza As Integer = -1, Optional ByVal TopDocumenti As Integer = 0) As Microsoft.VisualBasic.Collection
         Dim ret As New Microsoft.VisualBasic.Collection
         Try
-            dorsaza_Documenti.Get_DocumentiUscitaNonScaricati(ret, WildCard, Preventivo, Contratto, Posizione)
+            dorsaza_Documenti.Get_DocumentiUscitaNonScaricati(ret, WildCard, Preventivo, Contratto, Posizione, AnnoDiCompetenza, TopDocumenti)
         Catch ex As Exception
             sendException2COM(ex, Me)
         End Try

@@ -124,7 +124,9 @@ Partial Public Class Documenti
                                                     Optional ByVal WildCard As String = "",
                                                     Optional ByVal Preventivo As Boolean = False,
                                                     Optional ByVal Contratto As Boolean = False,
-                                                    Optional ByVal Posizione As PosizionePagamento = Nothing) As List(Of Objects.Strutture.Documento)
+                                                    Optional ByVal Posizione As PosizionePagamento = Nothing,
+                                                    Optional ByVal AnnoDiCompetenza As Integer = -1,
+                                                    Optional ByVal TopDocumenti As Integer = 0) As List(Of Objects.Strutture.Documento)
 
         If SmartInspect.LogEnabled Then SmartInspect.Logger.EnterMethod(DORSAZAApplication.eClaSSe.ToString & "." & Me.GetType.Name & "." & New System.Diagnostics.StackTrace().GetFrame(0).GetMethod().Name)
 
@@ -133,18 +135,20 @@ Partial Public Class Documenti
 
         Try
             Dim strSQL As String = "SELECT"
+            If TopDocumenti > 0 Then strSQL = strSQL & " TOP " & TopDocumenti.ToString
 
             strSQL = strSQL & " [Fatture Dati].IDFattura as IDDocumento FROM [Fatture Dati] , [Fatture Prodotti uscita] WHERE [Proprietà] = " & Formatter.Convert.String(DocumentoFlusso.eUscita.ToString)
             strSQL = strSQL & " AND Preventivo = " & Formatter.Convert.Boolean(Preventivo) & " AND Contratto = " & Formatter.Convert.Boolean(Contratto)
 
             strSQL = strSQL & " AND [Fatture Prodotti uscita].Aggiornato = " & Formatter.Convert.Boolean(False) & " AND [Fatture Dati].IDFattura = [Fatture Prodotti uscita].IDFattura"
+            If AnnoDiCompetenza > 0 Then strSQL = strSQL & " AND Year(data) = " & AnnoDiCompetenza.ToString
 
             If Posizione <> Nothing Then strSQL = strSQL & " AND Posizione = " & Formatter.Convert.String(lookupPosizione_String(Posizione))
 
             If WildCard <> "" Then strSQL = strSQL & " AND ( Numero LIKE  " & Formatter.Convert.String("%" & WildCard & "%") & " OR RagioneSociale LIKE " & Formatter.Convert.String("%" & WildCard & "%") & " OR Città LIKE " & Formatter.Convert.String("%" & WildCard & "%") & " )"
             strSQL = strSQL & " ORDER BY data desc , ora desc"
 
-            Dim dti As DataTable = Me.Database.Wrapper.Get_DataTable(strSQL)
+            Dim dti As DataTable = Me.Database.Wrapper.Get_DataTable(Sql.PerDialetto(strSQL, Database.SqlSyntax))
             Dim dri As DataRow
             Dim doc1 As Documento
 
