@@ -155,6 +155,20 @@ Public Class MiniOfficeTests
     End Sub
 
     <Fact>
+    Public Sub CodiciPostali_ProvinciaIsTheSigla_InEitherMode()
+        PostaliDiProva.Carica()
+        Try
+            Dim SE As New Search.Engine
+            SE.ComuniCodiciPostali.Provincia = "FG"
+            Assert.Equal("Foggia", Comuni.CodiciPostali.search(SE).List.ComuniCodiciPostali.Single().Comune)
+            SE.ComuniCodiciPostali.CrossSearchCriteria = Types.Search.CrossSearchFieldsCriteria.AllFields
+            Assert.Equal("Foggia", Comuni.CodiciPostali.search(SE).List.ComuniCodiciPostali.Single().Comune)
+        Finally
+            Comuni.CodiciPostali.unLoad()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub COM_Facade()
         Dim C As New COM.COM
         Assert.Equal("ok", C.test())

@@ -307,10 +307,10 @@ Namespace Comuni
                             End If
                             If IsBuona Then
                                 If SearchParameters.ComuniCodiciPostali.Provincia.Length > 0 Then
-                                    If liTmp.Provincia.Provincia Is Nothing Then
+                                    If liTmp.Provincia.Sigla Is Nothing Then
                                         IsBuona = False
                                     Else
-                                        IsBuona = Utilities.Internals.FunctionsShared.Contains(liTmp.Provincia.Provincia.ToUpper, SearchParameters.ComuniCodiciPostali.Provincia.ToUpper, SearchParameters.ComuniCodiciPostali.WordsCriteria)
+                                        IsBuona = Utilities.Internals.FunctionsShared.Contains(liTmp.Provincia.Sigla.ToUpper, SearchParameters.ComuniCodiciPostali.Provincia.ToUpper, SearchParameters.ComuniCodiciPostali.WordsCriteria)
                                     End If
                                 Else
                                     IsBuona = True
