@@ -169,6 +169,14 @@ Public Class MiniOfficeTests
     End Sub
 
     <Fact>
+    Public Sub Nazionali_SearchAfterUnLoad_LoadsAgain()
+        PrefissiTelefonici.Nazionali.unLoad()
+        Dim SE As New Search.Engine
+        SE.PrefissiTelefoniciNazionali.DistrettoTelefonico = "Foggia"
+        Assert.Empty(PrefissiTelefonici.Nazionali.search(SE).List.PrefissiTelefoniciNazionali)
+    End Sub
+
+    <Fact>
     Public Sub COM_Facade()
         Dim C As New COM.COM
         Assert.Equal("ok", C.test())
