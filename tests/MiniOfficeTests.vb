@@ -149,6 +149,12 @@ Public Class MiniOfficeTests
         Try
             Assert.Empty(Comuni.CodiciPostali.search(SE).List.ComuniCodiciPostali(0).Localita)
             Assert.Single(Cached.Localita)
+            Cached.Toponimi.Add(New Types.Toponimo With {.Denominazione = "Via Roma", .idOriginaleComune = 1})
+            Dim Vie As New Search.Engine
+            Vie.ComuniCodiciPostali.Toponimo = "Roma"
+            Assert.Single(Comuni.CodiciPostali.search(Vie).List.ComuniCodiciPostali.Single().Toponimi)
+            Assert.Single(Cached.Localita)
+            Assert.Single(Cached.Toponimi)
         Finally
             Comuni.CodiciPostali.unLoad()
         End Try
