@@ -144,6 +144,17 @@ Public Class WrapperTests
         Assert.True(b.exists_Row("SELECT [id] FROM [t_mega_b]"))
     End Sub
 
+    <Fact>
+    Public Sub PooledOleDbWrapper_OpensItsConnectionAsAnUnpooledOne()
+        ' Mono has no OLE DB, so both end in the same error of the OLE DB client.
+        Dim plain As New Wrapper(ConnectionString()) With {.Database = SqlSyntax.SqlServer}
+        Dim pooled As New Wrapper(ConnectionString(), True) With {.Database = SqlSyntax.SqlServer}
+        Dim expected As Exception = Record.Exception(Function() plain.get_Connection())
+        Dim actual As Exception = Record.Exception(Function() pooled.get_Connection())
+        Assert.Equal(expected.GetType, actual.GetType)
+        Assert.Equal(expected.Message, actual.Message)
+    End Sub
+
 End Class
 
 ''' <summary>006 and 024 XML: a file read as tables, rows filtered by "field=value".</summary>

@@ -371,9 +371,12 @@ Public Class Wrapper
                 Else
                     Try
                         ' The pool is set up with the current ConnectionString and PoolMaxPools
-                        ' each time a pooled connection is requested.
+                        ' each time a pooled connection is requested. It holds no connections,
+                        ' so one is opened on its connection string.
                         create_df_ConnectionPooler_instance()
-                        Return get_Connection()
+                        Dim SQLLC As New System.Data.OleDb.OleDbConnection(df_ConnectionPooler.ConnectionString)
+                        SQLLC.Open()
+                        Return SQLLC
                     Catch ex As Exception
                         Throw ex
                     End Try

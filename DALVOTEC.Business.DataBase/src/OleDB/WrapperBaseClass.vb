@@ -25,8 +25,8 @@ Namespace OleDB
 
         ''' <summary>
         ''' Read for OLE DB only. df_ConnectionPooler records the connection string and PoolMaxPools
-        ''' but holds no connections: with True, connections are left open on close, and a request
-        ''' for one calls get_Connection again, without end.
+        ''' but holds no connections: with True, a request for one opens a new connection, and
+        ''' connections are left open on close.
         ''' </summary>
         Public Property PoolUseDFPoolManager() As Boolean
             Get
