@@ -105,9 +105,9 @@ Namespace OleDB
                                             RowsAffected += affectedRows
                                         Else
                                             ' ExecuteScalar returns Nothing when the result has
-                                            ' no rows, so ToString throws here and the
-                                            ' transaction is rolled back.
-                                            Identity = command.ExecuteScalar().ToString
+                                            ' no rows, as for an insert, and Identity is then
+                                            ' set to an empty string.
+                                            Identity = System.Convert.ToString(command.ExecuteScalar())
                                         End If
                                         command = Nothing
                                     End If

@@ -918,10 +918,10 @@ Public Class Wrapper
                                     Else
                                         ' ExecuteScalar gives the first column of the first row.
                                         ' Each non-blank slot overwrites Identity, so the last
-                                        ' slot's value is kept. If a slot returns no row,
-                                        ' ExecuteScalar returns Nothing, ToString throws and the
-                                        ' transaction is rolled back.
-                                        Identity = Sqlcmd.ExecuteScalar.ToString
+                                        ' slot's value is kept. If a slot returns no row, as an
+                                        ' insert does, ExecuteScalar returns Nothing and Identity
+                                        ' is set to an empty string.
+                                        Identity = System.Convert.ToString(Sqlcmd.ExecuteScalar)
                                     End If
                                     Sqlcmd.Dispose()
                                     Sqlcmd = Nothing
