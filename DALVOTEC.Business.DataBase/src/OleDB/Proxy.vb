@@ -240,10 +240,11 @@ Namespace OleDB
         End Function
         Public Function execute_get_Identity(ByVal SqlString As String, ByRef SqlServer_Identity As String) As Boolean
             Try
-                ' SCOPE_IDENTITY is a SQL Server function. Identity keeps the value of the
-                ' last slot run, so this query must remain the final slot. The literal -1 lets
-                ' the ByRef row count be discarded.
-                SqlString += "; " & "SELECT SCOPE_IDENTITY() AS LastID"
+                ' @@IDENTITY is SQL Server's last identity of the session, which this slot, a
+                ' batch of its own, still sees (SCOPE_IDENTITY is NULL outside the insert's
+                ' batch). Identity keeps the value of the last slot run, so this query must
+                ' remain the final slot. The literal -1 lets the ByRef row count be discarded.
+                SqlString += "; " & "SELECT @@IDENTITY AS LastID"
                 Return executeStatements(FunctionsShared.get_SqlSlots(SqlString), -1, True, SqlServer_Identity)
             Catch ex As Exception
                 Throw ex

@@ -622,9 +622,11 @@ Public Class Wrapper
             If Database <> Formatter.SqlSyntax.SqlServer AndAlso Database <> Formatter.SqlSyntax.MySql Then Throw New Exception("execute_get_Identity not supported belong " & Database.ToString)
             ' RowsAffected gets a throwaway -1, so no row count reaches the caller. With
             ' useTransaction False, the no-transaction loop ignores the identity flag and
-            ' SqlServer_Identity keeps its incoming value.
+            ' SqlServer_Identity keeps its incoming value. Each slot runs as a batch of its own,
+            ' so SQL Server's identity is read with @@IDENTITY: SCOPE_IDENTITY is NULL outside
+            ' the insert's batch.
             If Database = Formatter.SqlSyntax.MySql Then Return executeStatements(FunctionsShared.get_SqlSlots(sqlString & "; SELECT LAST_INSERT_ID() AS LastID"), -1, useTransaction, True, SqlServer_Identity, New Generic.List(Of System.Data.OleDb.OleDbParameter))
-            Return executeStatements(FunctionsShared.get_SqlSlots(sqlString & "; SELECT SCOPE_IDENTITY() AS LastID"), -1, useTransaction, True, SqlServer_Identity, New Generic.List(Of System.Data.OleDb.OleDbParameter))
+            Return executeStatements(FunctionsShared.get_SqlSlots(sqlString & "; SELECT @@IDENTITY AS LastID"), -1, useTransaction, True, SqlServer_Identity, New Generic.List(Of System.Data.OleDb.OleDbParameter))
         Catch ex As Exception
             Throw ex
         End Try
