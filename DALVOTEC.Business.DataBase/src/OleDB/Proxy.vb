@@ -8,7 +8,7 @@ Namespace OleDB
     ''' <summary>
     ''' Holds one OLE DB connection, opened in the constructor, and one transaction begun on the
     ''' first statement. Every later statement and query shares that transaction until commit or
-    ''' rollback.
+    ''' rollback, and the next statement then begins a new one.
     ''' </summary>
     Public Class Proxy
         Inherits WrapperBaseClass
@@ -89,8 +89,8 @@ Namespace OleDB
                             Dim affectedRows As Integer = 0
                             Dim lastSqlStatement As String = String.Empty
                             Try
-                                ' Begun on first use; every later call joins the same
-                                ' transaction.
+                                ' Begun on first use and after a commit or rollback; every
+                                ' later call joins the same transaction.
                                 If Not LocalTransactionStarted Then
                                     LocalTransaction = LocalConnection.BeginTransaction(Me.IsolationLevel)
                                     LocalTransactionStarted = True
@@ -115,6 +115,7 @@ Namespace OleDB
                                 Return True
                             Catch ex As Exception
                                 LocalTransaction.Rollback()
+                                LocalTransactionStarted = False
                                 Throw ex
                             End Try
                         End SyncLock
@@ -140,9 +141,11 @@ Namespace OleDB
             Try
                 If LocalConnection.State = ConnectionState.Open Then
                     LocalTransaction.Commit()
+                    LocalTransactionStarted = False
                 End If
             Catch ex As Exception
                 LocalTransaction.Rollback()
+                LocalTransactionStarted = False
                 Throw ex
             End Try
         End Sub
@@ -156,6 +159,7 @@ Namespace OleDB
             Try
                 If LocalConnection.State = ConnectionState.Open Then
                     LocalTransaction.Rollback()
+                    LocalTransactionStarted = False
                 End If
             Catch ex As Exception
                 If Not suppressError Then
