@@ -144,6 +144,31 @@ Public Class DocumentsTests
         Assert.Empty(doc.Get_Documenti(Enums.DocumentoFlusso.Ingresso, Nothing))
     End Sub
 
+    ''' <summary>Document and line IDs past 32767 went through Int16: unloading stopped after the stock moved, and a line was not deleted.</summary>
+    <Fact>
+    Public Sub Lines_OfDocumentsWithIDsPast32767()
+        Dim doc As New Documenti(cs), mag As New Magazzino(cs)
+        ' IDs as a database in use soon has them; a table already past that keeps its own.
+        TestDb.Query("ALTER TABLE `Fatture Dati` AUTO_INCREMENT = 40000")
+        TestDb.Query("ALTER TABLE `Fatture Prodotti uscita` AUTO_INCREMENT = 40000")
+        Assert.True(NuovoArticolo("L" & k, 10))
+        Dim numero As String = doc.Get_NuovoDocumento(Enums.TipiDocumento.NDC)
+        Assert.True(doc.Set(Nuovo(numero, Enums.DocumentoFlusso.Uscita, "Fattura", "Cliente " & k)))
+        Dim id As Integer = doc.Get(numero, Enums.DocumentoFlusso.Uscita).ID
+        Assert.True(doc.Set_ArticoloUscita(New D.ArticoloInDocumentoUscita With {.IDFattura = id, .Codice = "L" & k, .Quantita = 3, .PrezzoFinaleIvato = 18.3D, .IVA = 22}))
+        Assert.Equal(3, doc.ScaricaArticoli(numero))
+        Assert.Equal(7, mag.Get("L" & k, "", "", "").Quantita)
+        Assert.Equal(0, doc.ScaricaArticoli(numero))
+        doc.Delete_ArticoloInUscita(doc.Get(id).ArticoliUscita.Single.ID)
+        Assert.Empty(doc.Get(id).ArticoliUscita)
+
+        Assert.True(doc.Set(Nuovo("FL" & k, Enums.DocumentoFlusso.Ingresso, "Fattura", "Fornitore " & k)))
+        Dim idIngresso As Integer = doc.Get("FL" & k, Enums.DocumentoFlusso.Ingresso, "Fornitore " & k).ID
+        Assert.True(doc.Set_ArticoloIngresso(New D.ArticoloInDocumentoIngresso With {.IDFattura = idIngresso, .Codice = "L" & k, .Quantita = 2, .ListinoNoIVA = 10D, .IVA = 22}))
+        doc.Delete_ArticoloInIngresso(doc.Get(idIngresso).ArticoliIngresso.Single.ID)
+        Assert.Empty(doc.Get(idIngresso).ArticoliIngresso)
+    End Sub
+
     ''' <summary>The checks of the code: a contact not in the registry (not created), no current user.</summary>
     <Fact>
     Public Sub Mistakes_UnknownContactAndNoCurrentUser()

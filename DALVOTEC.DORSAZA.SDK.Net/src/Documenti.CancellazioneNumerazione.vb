@@ -80,7 +80,7 @@ Inherits Base
                Dim IDDocumento As Object = Me.Database.Wrapper.Get_SingleData("select IDFattura FROM [Fatture Prodotti uscita] WHERE IDProdottuUscita = " & IDProdottoUscita)
                ' The cache entry is dropped only when the line exists. For an unknown ID nothing
                ' is cleared and the DELETE removes no rows.
-               If Formatter.Contains.Data(IDDocumento) Then DF_cache.delete(Objects.Enums.cacheIDs.Documenti.ToString, Convert.ToInt16(IDDocumento))
+               If Formatter.Contains.Data(IDDocumento) Then DF_cache.delete(Objects.Enums.cacheIDs.Documenti.ToString, Convert.ToInt32(IDDocumento))
 
                Me.Database.Wrapper.Execute("DELETE FROM [Fatture Prodotti uscita] WHERE [IDProdottuUscita] = " & IDProdottoUscita, False)
            Catch ex As Exception
@@ -95,7 +95,7 @@ Inherits Base
                Dim IDDocumento As Object = Me.Database.Wrapper.Get_SingleData("select IDFattura FROM [Fatture Prodotti ingresso] WHERE IDProdottoingresso = " & IDProdottoingresso)
                ' The cache entry is dropped only when the line exists. For an unknown ID nothing
                ' is cleared and the DELETE removes no rows.
-               If Formatter.Contains.Data(IDDocumento) Then DF_cache.delete(Objects.Enums.cacheIDs.Documenti.ToString, Convert.ToInt16(IDDocumento))
+               If Formatter.Contains.Data(IDDocumento) Then DF_cache.delete(Objects.Enums.cacheIDs.Documenti.ToString, Convert.ToInt32(IDDocumento))
 
                Me.Database.Wrapper.Execute("DELETE FROM [Fatture Prodotti ingresso] WHERE IDProdottoingresso = " & IDProdottoingresso, False)
            Catch ex As Exception
@@ -197,7 +197,7 @@ Inherits Base
                                            ' the row for flagging and for the serial and counter
                                            ' writes below.
                                            ProdottoNonAggiornato = Magazzino.AggiornaQuantita(Codice, Convert.ToSingle(row("Quantità")), Enums.AzioneMagazzino.Scarico)
-                                           If ProdottoNonAggiornato Then ProdottiDaAggiornare.Add(Convert.ToInt16(row("IDProdottuUscita")))
+                                           If ProdottoNonAggiornato Then ProdottiDaAggiornare.Add(Convert.ToInt32(row("IDProdottuUscita")))
                                        End If
                                    End If
                                Else
