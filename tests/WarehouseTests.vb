@@ -120,6 +120,19 @@ Public Class WarehouseTests
         Assert.False(idt.Exists("U" & k))
     End Sub
 
+    ''' <summary>A unit saved under another item code was looked up by the new code, found nothing, and was not updated.</summary>
+    <Fact>
+    Public Sub Identita_MovesToAnotherItem()
+        Dim idt As New Identita(cs)
+        Assert.True(idt.Set(New S.Identita With {.CodiceMagazzino = "H" & k, .CodiceSeriale = "HS" & k, .Stato = "Disponibile"}))
+        Dim unita = idt.Get("H" & k, "HS" & k)
+        unita.CodiceMagazzino = "H2" & k : unita.Note = "Spostata"
+        Assert.True(idt.Set(unita))
+        Dim letta = idt.Get(unita.ID)
+        Assert.Equal({"H2" & k, "Spostata"}, {letta.CodiceMagazzino, letta.Note})
+        Assert.False(idt.Get_IdentitaPresenti("H" & k))
+    End Sub
+
     ''' <summary>A TAB code was quoted as '' and never found the blank placeholder item.</summary>
     <Fact>
     Public Sub Codes_NewCodesListsAndTotals()

@@ -455,11 +455,9 @@ Public Class Identita
                             "IsIdentita = " & Formatter.Convert.Boolean(IdentitaDaSalvare.IsIdentita) & ","
                 strQuery &= "IDUser = " & Classi.Sicurezza.Get_UtenteCorrente.ID
 
-                ' The row to update is located by Codice and serial together, while the
-                ' insert/update choice above looks at the serial alone. If the serial exists
-                ' only under a different Codice, get returns an empty Identita and its default
-                ' ID goes into the WHERE.
-                strQuery &= " WHERE IDidentità = " & [get](IdentitaDaSalvare.CodiceMagazzino, IdentitaDaSalvare.CodiceSeriale).ID
+                ' The row to update is located by the serial alone, as the insert/update choice
+                ' above, so a new Codice is written to the row that still has the old one.
+                strQuery &= " WHERE IDidentità = " & [get]("", IdentitaDaSalvare.CodiceSeriale).ID
             End If
 
             [Set] = MyBase.Database.Wrapper.Execute(strQuery)
