@@ -274,12 +274,13 @@ Partial Public Class Magazzino
             ' removal below need it.
             If ArticoloDaSalvare.ID = 0 Then ArticoloDaSalvare.ID = [Get](ArticoloDaSalvare.Codice, "", "", "").ID
 
-            ' Articles coded with a single tab skip both the supplier history and the photo.
-            If ArticoloDaSalvare.Codice <> vbTab Then
+            ' Articles coded with a single tab skip both the supplier history and the photo, and
+            ' so does a failed write, whose False is returned.
+            If [Set] AndAlso ArticoloDaSalvare.Codice <> vbTab Then
                 'registra il fornitore se diverso dall'ultimo
                 Me.set_Fornitore(ArticoloDaSalvare.ID, ArticoloDaSalvare.Fornitore.RagioneSociale)
-                ' For any code other than a single tab, the returned value is the photo check-in
-                ' result. It replaces the query result from the Execute call.
+                ' After a successful write, for any code other than a single tab, the returned
+                ' value is the photo check-in result.
                 [Set] = CheckIn_FotoArticolo_OnError(ArticoloDaSalvare.Codice, ArticoloDaSalvare.Foto)
             End If
 
