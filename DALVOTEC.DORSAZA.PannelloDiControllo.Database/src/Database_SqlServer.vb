@@ -69,15 +69,19 @@ Public Class Database_SqlServer
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The connection string of the dialog's fields, for the test and the saved file. User and
+    ''' password go into it only with SQL Server login, and all values are trimmed.
+    ''' </summary>
+    Private Function build_ConnectionString() As String
+        If Me.RadRadioButton_AutenticazioneIntegrata.IsChecked Then Return DALVOTEC.DORSAZA.SDK.Net.Database.ConnectionString.build_SqlServer(Me.RadTextBox_Path.Text.Trim)
+        Return DALVOTEC.DORSAZA.SDK.Net.Database.ConnectionString.build_SqlServer(Me.RadTextBox_Path.Text.Trim, Me.RadTextBox_User.Text.Trim, Me.RadTextBox_Password.Text.Trim)
+    End Function
+
     Private Function testDB(ByRef testDBErrorMessage As String) As Boolean
         Dim esito As Boolean = True
         Dim connectionString As String
-        ' User and password go into the string only with SQL Server login; all values are trimmed.
-        If Me.RadRadioButton_AutenticazioneIntegrata.IsChecked Then
-            connectionString = DALVOTEC.DORSAZA.SDK.Net.Database.ConnectionString.build_SqlServer(Me.RadTextBox_Path.Text.Trim)
-        Else
-            connectionString = DALVOTEC.DORSAZA.SDK.Net.Database.ConnectionString.build_SqlServer(Me.RadTextBox_Path.Text.Trim, Me.RadTextBox_User.Text.Trim, Me.RadTextBox_Password.Text.Trim)
-        End If
+        connectionString = build_ConnectionString()
 
         ' Only Execute is inside the Try, so an exception from building the connection string or
         ' the wrapper goes to the caller instead of into testDBErrorMessage.
@@ -120,8 +124,7 @@ Public Class Database_SqlServer
                 My.Settings.Save()
 
                 ' file di configurazione per DORSAZA Gestione appunto Ingressi, etc
-                Dim connectionString As String = DALVOTEC.DORSAZA.SDK.Net.Database.ConnectionString.build_SqlServer(Me.RadTextBox_Path.Text.Trim, Me.RadTextBox_User.Text.Trim, Me.RadTextBox_Password.Text.Trim)
-                If Me.RadRadioButton_AutenticazioneIntegrata.IsChecked Then connectionString = DALVOTEC.DORSAZA.SDK.Net.Database.ConnectionString.build_SqlServer(Me.RadTextBox_Path.Text.Trim)
+                Dim connectionString As String = build_ConnectionString()
                 ' The file is written at the path shown in the main form's text box, not at this
                 ' dialog's instance path.
                 DALVOTEC.DORSAZA.SDK.Net.ConfigurationFile.Write(connectionString, Form_Principale.RadTextBox_Path.Text)
