@@ -144,7 +144,8 @@ Public Class DocumentsTests
         Assert.Empty(doc.Get_Documenti(Enums.DocumentoFlusso.Ingresso, Nothing))
     End Sub
 
-    ''' <summary>Document and line IDs past 32767 went through Int16: unloading stopped after the stock moved, and a line was not deleted.</summary>
+    ''' <summary>Document and line IDs past 32767 went through Int16: unloading stopped after the stock moved, and a line was not deleted.
+    ''' A code not in the warehouse was unloaded again on every call; a line with no serial stopped the unload.</summary>
     <Fact>
     Public Sub Lines_OfDocumentsWithIDsPast32767()
         Dim doc As New Documenti(cs), mag As New Magazzino(cs)
@@ -156,9 +157,14 @@ Public Class DocumentsTests
         Assert.True(doc.Set(Nuovo(numero, Enums.DocumentoFlusso.Uscita, "Fattura", "Cliente " & k)))
         Dim id As Integer = doc.Get(numero, Enums.DocumentoFlusso.Uscita).ID
         Assert.True(doc.Set_ArticoloUscita(New D.ArticoloInDocumentoUscita With {.IDFattura = id, .Codice = "L" & k, .Quantita = 3, .PrezzoFinaleIvato = 18.3D, .IVA = 22}))
-        Assert.Equal(3, doc.ScaricaArticoli(numero))
+        ' A code not in the warehouse, on a line with no serial at all.
+        Assert.True(doc.Set_ArticoloUscita(New D.ArticoloInDocumentoUscita With {.IDFattura = id, .Codice = "NM" & k, .Quantita = 2, .PrezzoFinaleIvato = 12.2D, .IVA = 22}))
+        TestDb.Query("UPDATE `Fatture Prodotti uscita` SET Seriale_codice = NULL WHERE Codice = @p0", "NM" & k)
+        Assert.Equal(5, doc.ScaricaArticoli(numero))
         Assert.Equal(7, mag.Get("L" & k, "", "", "").Quantita)
         Assert.Equal(0, doc.ScaricaArticoli(numero))
+        Assert.Single(New Banco(cs).Get_VenditeArticolo("NM" & k))
+        doc.Delete_ArticoloInUscita(doc.Get(id).ArticoliUscita.Last.ID)
         doc.Delete_ArticoloInUscita(doc.Get(id).ArticoliUscita.Single.ID)
         Assert.Empty(doc.Get(id).ArticoliUscita)
 

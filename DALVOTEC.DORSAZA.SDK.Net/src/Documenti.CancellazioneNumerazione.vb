@@ -202,9 +202,9 @@ Inherits Base
                                    End If
                                Else
                                    ' A code missing from the warehouse still gets its serial and
-                                   ' counter entry. Its row is not added to ProdottiDaAggiornare,
-                                   ' so it stays unflagged and a later call reads it again.
+                                   ' counter entry, and its row is flagged like an unloaded one.
                                    ProdottoNonAggiornato = True
+                                   ProdottiDaAggiornare.Add(Convert.ToInt32(row("IDProdottuUscita")))
                                End If
 
                                If ProdottoNonAggiornato Then
@@ -215,7 +215,7 @@ Inherits Base
                            End If
 
                            If ProdottoNonAggiornato Then
-                               Banco.scriviNelBanco(Codice, CSng(row("Quantità")), String.Empty, CDbl(row("PrezzoFinaleIvato")), Now(), CDbl(row("Sconto")), String.Empty, IDCliente, CStr(row("Seriale_codice")), True, CSng(row("IVA")), True, Documento.ID, ProdottoInfo.MarcaProduttrice)
+                               Banco.scriviNelBanco(Codice, CSng(row("Quantità")), String.Empty, CDbl(row("PrezzoFinaleIvato")), Now(), CDbl(row("Sconto")), String.Empty, IDCliente, Convert.ToString(row("Seriale_codice")), True, CSng(row("IVA")), True, Documento.ID, ProdottoInfo.MarcaProduttrice)
                                ' The result sums quantities, not rows: rows of 3 and 2 give 5.
                                NumeroArticoliAggiornati = NumeroArticoliAggiornati + row("Quantità")
                            End If
