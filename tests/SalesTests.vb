@@ -54,6 +54,16 @@ Public Class SalesTests
 
         Assert.Equal(2, banco.Get_VenditeArticolo("Q" & k).Count)
         Assert.Equal(riga.ID, banco.Get_Banco(String.Empty, Nothing, Today, "QS" & k).Single.ID)
+
+        ' A fractional quantity under a culture with the decimal comma.
+        Dim cultura = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("it-IT")
+        Try
+            Assert.True(banco.scriviNelBanco("Q" & k, 1.5F, "Vendita", 5, Today, 0, "", 0, "QF" & k, False, 22, False, 0, ""))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = cultura
+        End Try
+        Assert.Equal(1.5, CDbl(TestDb.Query("SELECT Quantità FROM Banco WHERE Seriale_codice = @p0", "QF" & k)))
     End Sub
 
     <Fact>

@@ -106,7 +106,7 @@ Public Class Banco
             SqlString += " VALUES"
             SqlString += "("
             SqlString += Formatter.Convert.String(Codice) & ","
-            SqlString += Quantità & ", "
+            SqlString += Formatter.Convert.Number(CDec(Quantità)) & ", "
             SqlString += Formatter.Convert.String(Causale) & ","
             SqlString += Formatter.Convert.Number(PrezzoFinaleVenditaConIVA) & ","
             SqlString += Formatter.Convert.Date(Data) & ","
