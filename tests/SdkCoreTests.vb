@@ -68,6 +68,9 @@ Public Class SdkCoreTests
         Assert.Equal(9, CInt(settings.Get("ProductHistory_1")))
         Assert.Equal(7, CInt(settings.Get("ProductHistory_2")))
 
+        settings.Delete(id, Enums.Impostazioni.LogServerAddress.ToString)
+        settings.Cache_Clear()
+        Assert.Null(Impostazioni.LogServer.Get().IPAddress)
         Impostazioni.LogServer.set("10.0.0.5", 4228)
         Assert.Equal("10.0.0.5", Impostazioni.LogServer.Get().IPAddress.ToString)
     End Sub

@@ -730,6 +730,10 @@ Public Class Impostazioni
 
                 defaults = String.Empty
 
+            Case Enums.Impostazioni.LogServerAddress.ToString.Trim.ToLower
+
+                defaults = New LogServerAddress
+
 
         End Select
 
@@ -1197,9 +1201,8 @@ Public Class Impostazioni
 
         End Sub
         ''' <summary>
-        ''' When nothing is stored, this does not fall back to a new address: defaults has no case
-        ''' for LogServerAddress, so Get throws NoNullAllowedException, which is rethrown. The new
-        ''' LogServerAddress is returned only when Get yields Nothing.
+        ''' When nothing is stored, defaults gives a new LogServerAddress, with no IPAddress and
+        ''' Port 0.
         ''' </summary>
         Public Shared Function [Get]() As LogServerAddress
 
