@@ -6,9 +6,9 @@ Imports DALVOTEC.Business.DataBase.Utilities.GenericValidator
 
 Namespace OleDB
     ''' <summary>
-    ''' Holds one OLE DB connection, opened in the constructor, and one transaction begun on the
-    ''' first statement. Every later statement and query shares that transaction until commit or
-    ''' rollback, and the next statement then begins a new one.
+    ''' Holds one OLE DB connection, opened in the constructor and closed by CloseConnection, and
+    ''' one transaction begun on the first statement. Every later statement and query shares that
+    ''' transaction until commit or rollback, and the next statement then begins a new one.
     ''' </summary>
     Public Class Proxy
         Inherits WrapperBaseClass
@@ -126,7 +126,7 @@ Namespace OleDB
                 ' ========================================================================================================================================================
             End If
         End Function
-        Private Sub CloseConnection()
+        Public Sub CloseConnection()
             Try
                 LocalConnection.Close()
             Catch ex As Exception

@@ -511,15 +511,11 @@ Public Class Wrapper
     ''' <remarks></remarks>
     Public Function get_DataSetStoredProcedure(ByVal StoredProcedureName As String, ByVal Parameters As String(), ByVal ParametersNames As String()) As DataSet
         Try
-            ' An empty array on either side runs the procedure without parameters. A Nothing array
-            ' makes .Length throw, and the handler then calls the same method, which treats
-            ' Nothing as no parameters.
-            If Parameters.Length = 0 OrElse ParametersNames.Length = 0 Then Return get_DataSetStoredProcedureLOCAL(StoredProcedureName)
+            ' A Nothing or empty array on either side runs the procedure without parameters.
+            If Parameters Is Nothing OrElse ParametersNames Is Nothing OrElse Parameters.Length = 0 OrElse ParametersNames.Length = 0 Then Return get_DataSetStoredProcedureLOCAL(StoredProcedureName)
             Return get_DataSetStoredProcedureLOCAL(StoredProcedureName, Parameters, ParametersNames)
         Catch ex As Exception
-            ' Any exception from the call with parameters also lands here, so that call runs a
-            ' second time. A second failure propagates to the caller.
-            Return get_DataSetStoredProcedureLOCAL(StoredProcedureName, Parameters, ParametersNames)
+            Throw ex
         End Try
     End Function
     ''' <summary>
@@ -1238,6 +1234,7 @@ Public Class Wrapper
                                 result = Resultaat(0)
                                 Exit While
                             End While
+                            Resultaat.Close()
                         Catch ex As Exception
                             Throw ex
                         Finally
