@@ -580,7 +580,7 @@ Public Class COM
                 .Provincia = Provincia.Trim
                 .Prefisso = Prefisso.Trim
                 .Regione = Regione.Trim
-                .Top(Utilities.Types.Search.Kind.Dataset) = Top
+                .Top(Utilities.Types.Kind.PrefissiTelefoniciNazionali) = Top
                 .id = id
                 .WordsCriteria = CType(WordsCriteria, Utilities.Types.Search.WordsMatchCriteria)
                 .CrossSearchCriteria = CType(CrossSearchCriteria, Utilities.Types.Search.CrossSearchFieldsCriteria)
@@ -668,7 +668,7 @@ Public Class COM
             With Engine.PrefissiTelefoniciInternazionali
                 .Paese = Paese.Trim
                 .Prefisso = Prefisso.Trim
-                .Top(Utilities.Types.Search.Kind.ClassArray) = Top
+                .Top(Utilities.Types.Kind.PrefissiTelefoniciInternazionali) = Top
                 .id = id
                 .WordsCriteria = CType(WordsCriteria, Utilities.Types.Search.WordsMatchCriteria)
                 .CrossSearchCriteria = CType(CrossSearchCriteria, Utilities.Types.Search.CrossSearchFieldsCriteria)
